@@ -1,0 +1,16 @@
+Option Strict Off
+Option Explicit On
+Partial Friend Class PayrollExportForm
+	Inherits System.Windows.Forms.Form
+	
+	''' <summary>
+	''' Overwrites the typed number with GenerateSVNr's result, so the original input is lost.
+	''' </summary>
+	Private Sub ctlSVNrCheck_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ctlSVNrCheck.Click
+		
+		Dim func As Object
+		func = GenerateSVNr(ctlSVNr.Text)
+		ctlSVNr.Text = CStr(func)
+		
+	End Sub
+End Class

@@ -1,0 +1,410 @@
+Imports ADODB
+
+Partial Friend Class PayrollExporter
+	
+	'Import of PM Lohnarten
+	Function fktLohnImpProc(ByVal strImpFile As String) As Object
+		
+		'Funktion ....: fktLohnImpProc
+		'Beschreibung : Import von Lohnarten
+		'Parameter ...: Name der Input-Datei
+		'Return-Wert .: Fehler-ID
+		
+		Dim rc As Object
+		Dim ID As Short
+		Dim byte1 As Byte
+		Dim intMaxLoh As Short
+		Dim strTemp As String
+		Dim strFeldAlt As String
+		Dim strFeld As String
+		Dim sngLen As Short
+		Dim lngAnz As Integer
+		Dim intFileFormat As Short
+		Dim intStelle As Short
+		Dim lngRecLen As Integer
+		Dim r As Short
+		Dim lngLohnLen As Integer
+		Dim intAnzBuch As Short
+		Dim intFileNr As Integer
+		Dim strSQL As String
+		Dim v As Object
+		Dim rst As New ADODB.Recordset
+		Dim rstMDB As New PayrollDatabase
+		Dim strVersion As String
+		
+		On Error GoTo Err_Renamed
+		
+		'Verbindung zur MDB-Datei herstellen
+		ID = 1
+		' A non-zero result ends the import before the table is cleared.
+		If rstMDB.ConInit(LohnExHelpers.strMDBFile, "<mdb-password>") > 0 Then
+			fktLohnImpProc = ""
+			Exit Function
+		End If
+		
+		ID = 2
+		' The target table is emptied before any line is read. With ID = 2, a runtime error here
+		' reports that the table could not be cleared.
+		rstMDB.LohnClear()
+		frmLohnEx1.ctlDatensätze.Text = ""
+		frmLohnEx1.ctlFil.Text = ""
+		frmLohnEx1.ctlMsg.Text = "Verbindung zu Datenbank " & LohnExHelpers.strMDBFile & " hergestellt..." & Chr(13)
+		
+		'Maximale Anzahl Loh'nen festellen
+		intMaxLoh = 0
+		' This counts every layout row across all line sizes. After the final decrement, intMaxLoh
+		' is the highest mdbRecord index. Example: 12 rows give 11, so the indices are 0 to 11.
+		strSQL = "SELECT * FROM tblJalleFenportLohn;"
+		rst.Open(strSQL, rstMDB.conMDB, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockOptimistic)
+		With rst
+			Do
+				intMaxLoh = intMaxLoh + 1
+				Call .MoveNext()
+			Loop While Not .EOF
+			.Close()
+		End With
+		intMaxLoh = intMaxLoh - 1
+		
+		'Format des Import-files
+		If frmLohnEx1.ctlFormatWebOpti.Checked = True Then intFileFormat = 0
+		If frmLohnEx1.ctlFomatWindows.Checked = True Then intFileFormat = 2
+		If frmLohnEx1.ctlFormatUnix.Checked = True Then intFileFormat = 1
+		
+		'Zeilenlänge der Input-Datei bestimmen
+		intFileNr = FreeFile()
+		FileOpen(intFileNr, strImpFile, OpenMode.Binary)
+		' The count starts at 1 so that the LF byte is included. Example: "ABC" followed by LF
+		' gives 4.
+		lngRecLen = 1
+		Do While Not EOF(intFileNr)
+			FileGet(intFileNr, byte1)
+			If byte1 = 10 Then Exit Do
+			lngRecLen = lngRecLen + 1
+		Loop 
+		FileClose(intFileNr)
+		
+		'Öffnet die Tabelle tblJalleFenportLohn und sucht den gefundenen Eintrag
+		ID = 2
+		lngLohnLen = 0
+		intStelle = 0
+		' Layout rows are chosen by the measured line length, so each stored layout is keyed by
+		' its line width.
+		strSQL = "SELECT * FROM tblJalleFenportLohn WHERE VerRowSize=" & lngRecLen & ";"
+		rst.Open(strSQL, rstMDB.conMDB, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockOptimistic)
+		If rst.EOF = True Then
+			rc = MsgBox("Die Zeilenlänge " & lngRecLen & " ist nicht kompatibel zu diesem Dateiformat!", MsgBoxStyle.OkCancel + MsgBoxStyle.Critical, LohnExHelpers.strVersion).ToString()
+			rst.Close()
+			fktLohnImpProc = ""
+			Exit Function
+		End If
+		
+		' The field widths are fixed per type and file format; only other types take their width
+		' from the Len column. Example: in format 2, fields N, D and one with Len 4 give 85 + 10 +
+		' 4 = 99, and the terminator then makes 101.
+		Do
+			strFeldAlt = rst.Fields("Type").Value
+			Select Case strFeldAlt
+				Case "N"
+					Select Case intFileFormat
+						Case 0
+							sngLen = 15
+						Case 1
+							sngLen = 30
+						Case 2
+							sngLen = 85
+					End Select
+				Case "B"
+					Select Case intFileFormat
+						Case 0
+							sngLen = 1
+						Case 1
+							sngLen = 3
+						Case 2
+							sngLen = 1
+					End Select
+				Case "D"
+					Select Case intFileFormat
+						Case 0
+							sngLen = 10
+						Case 1
+							sngLen = 10
+						Case 2
+							sngLen = 10
+					End Select
+				Case "Y"
+					Select Case intFileFormat
+						Case 0
+							sngLen = 3
+						Case 1
+							sngLen = 3
+						Case 2
+							sngLen = 5
+					End Select
+				Case "I"
+					Select Case intFileFormat
+						Case 0
+							sngLen = 10
+						Case 1
+							sngLen = 11
+						Case 2
+							sngLen = 11
+					End Select
+				Case "S"
+					Select Case intFileFormat
+						Case 0
+							sngLen = 5
+						Case 1
+							sngLen = 6
+						Case 2
+							sngLen = 6
+					End Select
+				Case Else
+					sngLen = rst.Fields("Len").Value
+			End Select
+			lngLohnLen = lngLohnLen + sngLen
+			intStelle = intStelle + 1
+			
+			Call rst.MoveNext()
+		Loop While Not rst.EOF
+		rst.Close()
+		' The terminator width must match the format codes used above, because the total is
+		' compared with the measured line length, which includes the terminator.
+		Select Case intFileFormat
+			Case 0
+				lngLohnLen = lngLohnLen + 1 'Eine Spalte für CR.
+			Case 1
+				lngLohnLen = lngLohnLen + 1 'Eine Spalte für LF.
+			Case 2
+				lngLohnLen = lngLohnLen + 2 'Zwei Spalten für CRLF.
+		End Select
+		
+		'Schaut nach, ob die Zeilenlänge mit der worklichen Zeilenlänge übereinstimmt
+		If lngRecLen <> lngLohnLen Then
+			' A length mismatch only warns. Choosing OK continues the import with the computed
+			' length.
+			rc = MsgBox("ACHTUNG: Die erwartete Zeilenlänge (" & lngLohnLen & ") stimmt nicht mit der tatsächlichen Zeilenlänge (" & lngRecLen & ") überein!" & Chr(13) & "BITTE ÜBERPRÜFEN SIE DAS DATEIFORMAT!", MsgBoxStyle.OkCancel + MsgBoxStyle.Critical, LohnExHelpers.strVersion)
+			If rc = MsgBoxResult.Cancel Then
+				fktLohnImpProc = 0
+				Exit Function
+			End If
+		End If
+		
+		'Bestimmt die Anzahl Datenzeilen in der Datei
+		intAnzBuch = FileLen(strImpFile) / lngLohnLen
+		ID = 3 'Öffnet die Datei und hinzufügen von Zeilen
+		intFileNr = FreeFile()
+		FileOpen(intFileNr, strImpFile, OpenMode.Input)
+		
+		ID = 4 'Einlesen der neue Datei in die Access-Datenbank
+		frmLohnEx1.ProgressBar1.Maximum = intAnzBuch
+		frmLohnEx1.ProgressBar1.Value = 0
+		frmLohnEx1.ProgressBar1.Visible = True
+		strVersion = "Geliefertes Import-Format:" & Chr(13) & Chr(10)
+		
+		Erase LohnExHelpers.mdbRecord
+		ReDim LohnExHelpers.mdbRecord(intMaxLoh)
+		lngAnz = 0 'Zählt wie viele Dateizeilen erfasst wurden
+		'Geht durch alle Zeilen der der Text-Datei
+		Do While Not EOF(intFileNr)
+			ID = 5 'Liest einen Zeilen ein
+			' Each record is read at its absolute 1-based byte position, so the line terminator is
+			' skipped without being parsed. Example: with a record length of 101, the third record
+			' (lngAnz = 2) starts at byte 203.
+			Seek(intFileNr, lngAnz * lngLohnLen + 1) 'Go to record(row) number x
+			strTemp = InputString(intFileNr, lngLohnLen)
+			intStelle = 0
+			r = 1
+			' ORDER BY LfdNr fixes the field order within a line. The earlier pass only sums
+			' widths, so its order does not matter.
+			strSQL = "SELECT * FROM tblJalleFenportLohn WHERE VerRowSize=" & lngRecLen & " ORDER BY LfdNr;"
+			rst.Open(strSQL, rstMDB.conMDB, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockOptimistic)
+			Do
+				rc = rst.Fields("Type").Value
+				' An empty Type ends parsing of this line, and the remaining layout rows are
+				' skipped.
+				If rc & "" = "" Then
+					ID = 8
+					Exit Do
+				End If
+				strFeldAlt = rc
+				Select Case strFeldAlt
+					Case "N"
+						Select Case intFileFormat
+							Case 0
+								sngLen = 15
+							Case 1
+								sngLen = 30
+							Case 2
+								sngLen = 85
+						End Select
+					Case "B"
+						Select Case intFileFormat
+							Case 0
+								sngLen = 1
+							Case 1
+								sngLen = 3
+							Case 2
+								sngLen = 1
+						End Select
+					Case "D"
+						Select Case intFileFormat
+							Case 0
+								sngLen = 10
+							Case 1
+								sngLen = 10
+							Case 2
+								sngLen = 10
+						End Select
+					Case "Y"
+						Select Case intFileFormat
+							Case 0
+								sngLen = 3
+							Case 1
+								sngLen = 3
+							Case 2
+								sngLen = 5
+						End Select
+					Case "I"
+						Select Case intFileFormat
+							Case 0
+								sngLen = 10
+							Case 1
+								sngLen = 11
+							Case 2
+								sngLen = 11
+						End Select
+					Case "S"
+						Select Case intFileFormat
+							Case 0
+								sngLen = 5
+							Case 1
+								sngLen = 6
+							Case 2
+								sngLen = 6
+						End Select
+					Case Else
+						sngLen = rst.Fields("Len").Value
+				End Select
+				
+				rc = rst.Fields("Contd").Value
+				If rc & "" = "" Then
+					ID = 7
+					Exit Do
+				End If
+				
+				strFeld = rc
+				
+				ID = 9
+				v = Mid(strTemp, r, sngLen)
+				
+				v = Trim(Mid(strTemp, r, sngLen))
+				
+				' The version fields are taken from the first line only.
+				If lngAnz = 0 Then
+					Select Case strFeld
+						Case "Dokument1"
+							strVersion = strVersion & "webOpti.PM Datenbankversion: " & v & Chr(13) & Chr(10)
+						Case "Dokument2"
+							strVersion = strVersion & "webOpti.PM Build: " & v & Chr(13) & Chr(10)
+					End Select
+				End If
+				
+				LohnExHelpers.mdbRecord(intStelle).strFeld = strFeld
+				LohnExHelpers.mdbRecord(intStelle).varWert = v
+				LohnExHelpers.mdbRecord(intStelle).strTyp = CStr(strFeldAlt)
+				
+				r = r + sngLen
+				intStelle = intStelle + 1
+				
+				Call rst.MoveNext()
+			Loop While Not rst.EOF
+			rst.Close()
+			
+			If lngAnz = 0 Then
+				frmLohnEx1.ctlMsg.Text = frmLohnEx1.ctlMsg.Text & strVersion & Chr(13) & Chr(10) & Chr(13) & Chr(10)
+				System.Windows.Forms.Application.DoEvents()
+			End If
+			
+			' Index 0 is the first field in LfdNr order and is shown as the personnel number.
+			frmLohnEx1.ctlMsg.Text = frmLohnEx1.ctlMsg.Text & "Personalnummer: " & LohnExHelpers.mdbRecord(0).varWert & "..."
+			
+			'Schreibt die Daten in die MDB-Datei
+			ID = 10
+			' A non-zero result from LohnAdd becomes the error ID, so codes 1000 to 1005 map to
+			' the messages below.
+			rc = rstMDB.LohnAdd()
+			If rc <> 0 Then
+				ID = rc
+				GoTo Err_Renamed
+			End If
+			
+			lngAnz = lngAnz + 1
+			frmLohnEx1.ProgressBar1.Value = lngAnz 'Balken ProgressBar weiterschieben
+			frmLohnEx1.ctlMsg.Text = frmLohnEx1.ctlMsg.Text & "OK" & Chr(13) & Chr(10)
+			System.Windows.Forms.Application.DoEvents()
+			
+			' Reading stops after the computed record count, even if bytes remain before EOF.
+			If lngAnz >= intAnzBuch Then Exit Do
+		Loop 
+		
+		'Schliesst die neue Datei
+		FileClose(intFileNr)
+		
+		frmLohnEx1.ctlDatensätze.Text = rstMDB.LohnCount()
+		frmLohnEx1.ctlFil.Text = rstMDB.LohnFil()
+		
+		'Ausgabe einer Meldung in der Dialog-Box
+		frmLohnEx1.ProgressBar1.Visible = False
+		frmLohnEx1.ctlMsg.Text = frmLohnEx1.ctlMsg.Text & lngAnz & " Datensätze erfolgreich importiert."
+		
+		frmLohnEx1.ctlLohnOK.CheckState = System.Windows.Forms.CheckState.Checked
+		
+		rstMDB.ConClose()
+		
+		fktLohnImpProc = 0
+		Exit Function
+		
+Err_Renamed: 
+		
+		'Bestimmt die Fehlerart
+		Select Case ID
+			Case 1
+				strTemp = "Die MDB-Datei " & LohnExHelpers.strMDBFile & " kann nicht geöffnet werden."
+			Case 2
+				strTemp = "Die Stammdatentabelle kann nicht geleert werden."
+			Case 3
+				strTemp = "Die INP-Datei " & strImpFile & " kann nicht geöffnet werden."
+			Case 4
+				strTemp = "Die INI-Datei " & My.Application.Info.DirectoryPath & "\tblJalleFenportStamm kann nicht gelesen werden."
+			Case 5
+				strTemp = "Fehler beim Einlesen einer Zeile."
+			Case 6
+				strTemp = "Unerwartetes Ende der INI-Datei. Eintrag 'Len' nicht gefunden."
+			Case 7
+				strTemp = "Unerwartetes Ende der INI-Datei. Eintrag 'Contd' nicht gefunden."
+			Case 8
+				strTemp = "Unerwartetes Ende der INI-Datei. Eintrag 'Type' nicht gefunden."
+			Case 9
+				strTemp = "Fehler beim Lesen der INP-Datei an Position " & r & "."
+				
+			Case 1000
+				strTemp = "Fehler beim Öffnen des Recordsets 'SELECT * FROM tblPTemp;'."
+			Case 1001
+				strTemp = "Fehler beim Hinzufügen einer Zeile in tblPTemp."
+			Case 1002
+				strTemp = "Fehler beim Eintragen eines Datenwertes vom Typ 'D'."
+			Case 1003
+				strTemp = "Fehler beim Eintragen eines Datenwertes vom Typ 'T' oder 'I'."
+			Case 1004
+				strTemp = "Fehler beim Speichern einer Zeile in tblPTemp."
+			Case 1005
+				strTemp = "Fehler beim Schliessen des Recordsets 'SELECT * FROM tblPTemp;'."
+			Case Else
+				strTemp = "Unbekannter Fehler (" & Err.Description & ")."
+		End Select
+		
+		'Meldet den Fehler
+		rc = MsgBox(strTemp & Chr(13) & "Fehler-ID=" & ID, MsgBoxStyle.Exclamation, LohnExHelpers.strVersion)
+		fktLohnImpProc = 0
+	End Function
+End Class

@@ -1,0 +1,426 @@
+Option Strict Off
+Option Explicit On
+
+Imports ADODB
+Imports VB = Microsoft.VisualBasic
+Partial Friend Class PayrollExporter
+	
+	''' <summary>
+	''' Imports every fixed-width line of the file into the savings-plan tables. Returns "" if the
+	''' database cannot be opened or no layout fits the line length, and 0 otherwise, also after an
+	''' error has been shown.
+	''' </summary>
+	Function fktVWLImpProc(ByVal strImpFile As String) As Object
+		
+		Dim db As PayrollDatabase
+		Dim rs As New ADODB.Recordset
+		
+		Dim strSQL As String
+		Dim strTyp As String
+		Dim strFeld As String
+		
+		Dim BreiteAnzahl As Short
+		Dim BreiteTyp As Short
+		Dim BreiteNum As Short
+		Dim Versions As Short
+		
+		Dim Zaehler As Short
+		Dim Len_Renamed As Short
+		
+		Dim intAnzahlSätze As Integer
+		
+		Dim intPos As Integer
+		Dim intRowSize As Integer
+		Dim intZeichenCodeSatz As Byte
+		
+		Dim intZeilenzaehler As Integer
+		Dim strEJMZeile As String
+		Dim varWert As Object
+		Dim varTestWert As Object
+		
+		Dim varQuit As Object
+		Dim strMeldung As String
+		Dim intImpFile As Integer
+		
+		Dim strReturnValue As Object
+		
+		Dim strStartTime As String
+		
+		On Error GoTo ImpError
+		'
+		'Open database
+		Versions = 1
+		db = New PayrollDatabase
+		If db.ConInit((strMDBFile), ("DB_PASSWORD_PLACEHOLDER")) > 0 Then
+			fktVWLImpProc = ""
+			Exit Function
+		End If
+		'
+		'Empty all tblJalleFenportXXX
+		Versions = 2
+		db.VWLClear()
+		'
+		'Aktualisieren der Statuszeilen
+		frmLohnEx1.ctlDatensätze.Text = ""
+		frmLohnEx1.ctlFil.Text = ""
+		frmLohnEx1.ctlMsg.Text = "Verbindung zu Datenbank " & strMDBFile & " hergestellt..." & Chr(13)
+		'
+		'Zähle die Anzahl Felder
+		BreiteAnzahl = 0
+		strSQL = "SELECT * FROM tblJalleFenportVWL;"
+		rs.Open((strSQL), (db.conMDB), CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
+		' Do...Loop Until runs the body once before testing EOF. One is then taken off, so the
+		' count is the row count minus one, used as the upper bound in ReDim: 20 rows give 19, so
+		' indexes run 0 to 19.
+		Do 
+			BreiteAnzahl = BreiteAnzahl + 1
+			rs.MoveNext()
+		Loop Until rs.EOF
+		rs.Close()
+		BreiteAnzahl = BreiteAnzahl - 1
+		'
+		'Zählen der Typ-Breite
+		If frmLohnEx1.ctlFormatWebOpti.Checked Then BreiteTyp = 0 'webOpti.PM
+		' The later checks win if several options are checked. With none checked, BreiteTyp stays
+		' 0.
+		If frmLohnEx1.ctlFomatWindows.Checked Then BreiteTyp = 2
+		If frmLohnEx1.ctlFormatUnix.Checked Then BreiteTyp = 1
+		'
+		'Oeffnen der IMP-Datei
+		intImpFile = FreeFile
+		
+		Microsoft.VisualBasic.FileOpen(intImpFile, strImpFile, OpenMode.Binary)
+		'
+		'
+		'Zählen der ersten Satzlänge
+		'
+		intPos = 1
+		' Counts bytes up to and including the first line feed (byte 10), so "ABC" + CR + LF gives
+		' 5. With no line feed it ends at the file length plus one.
+		Do Until EOF(intImpFile)
+			Microsoft.VisualBasic.FileGet(intImpFile, intZeichenCodeSatz)
+			If intZeichenCodeSatz = 10 Then
+				Exit Do
+				
+			End If
+			intPos = intPos + 1
+		Loop 
+		FileClose(intImpFile)
+		'
+		Versions = 2
+		Zaehler = 0
+		intRowSize = 0
+		'
+		strSQL = "SELECT * FROM tblJalleFenportVWL WHERE VerRowSize=" & CStr(intPos) & ";"
+		rs.Open((strSQL), (db.conMDB), CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
+		If rs.EOF Then
+			strReturnValue = MsgBox("Die Zeilenlänge " & CStr(intPos) & " ist nicht kompatibel zu diesem Dateiformat!", CType(MsgBoxStyle.Critical + MsgBoxStyle.OKCancel, MsgBoxStyle), strVersion)
+			rs.Close()
+			fktVWLImpProc = ""
+			Exit Function
+		End If
+		'
+		Do 
+			strTyp = rs.Fields("Type").Value
+			Select Case strTyp
+				Case "N" 'numerisch
+					Select Case BreiteTyp
+						Case 0
+							BreiteNum = 15
+						Case 1
+							BreiteNum = 30
+						Case 2
+							BreiteNum = 85
+					End Select
+				Case "B" 'Boolean
+					Select Case BreiteTyp
+						Case 0
+							BreiteNum = 1
+						Case 1
+							BreiteNum = 3
+						Case 2
+							BreiteNum = 1
+					End Select
+				Case "D" 'Datum
+					Select Case BreiteTyp
+						Case 0
+							BreiteNum = 10
+						Case 1
+							BreiteNum = 10
+						Case 2
+							BreiteNum = 10
+					End Select
+				Case "Y" 'Jahr
+					Select Case BreiteTyp
+						Case 0
+							BreiteNum = 3
+						Case 1
+							BreiteNum = 3
+						Case 2
+							BreiteNum = 5
+					End Select
+				Case "I" 'Zeit
+					Select Case BreiteTyp
+						Case 0
+							BreiteNum = 10
+						Case 1
+							BreiteNum = 11
+						Case 2
+							BreiteNum = 11
+					End Select
+				Case "S" 'Schlüssel
+					Select Case BreiteTyp
+						Case 0
+							BreiteNum = 5
+						Case 1
+							BreiteNum = 6
+						Case 2
+							BreiteNum = 6
+					End Select
+				Case Else
+					BreiteNum = CShort(rs.Fields("Len").Value)
+			End Select
+			intRowSize = intRowSize + BreiteNum
+			Zaehler = Zaehler + 1
+			rs.MoveNext()
+		Loop Until rs.EOF
+		rs.Close()
+		'
+		Select Case BreiteTyp 'Zeilenende berücksichtigen; wegen Zeilenende ( Chr(13)=1 )
+			' The line end adds one byte (LF) or two bytes (CR LF) to the row size.
+			Case 0 'webOpti.PM-Format
+				intRowSize = intRowSize + 1
+			Case 1 'Unix-Format
+				intRowSize = intRowSize + 1
+			Case 2 'Windows-Format
+				intRowSize = intRowSize + 2
+		End Select
+		'
+		If intPos <> intRowSize Then
+			strMeldung = "ACHTUNG: Die erwartete Zeilenlänge (" & CStr(intRowSize) & ") stimmt nicht mit der tatsächlichen Zeilenlänge (" & CStr(intPos) & ") überein!" & Chr(13) & "BITTE ÜBERPRÜFEN SIE DAS DATEIFORMAT!"
+			varQuit = MsgBox(strMeldung, CType(MsgBoxStyle.Critical + MsgBoxStyle.OKCancel, MsgBoxStyle), strVersion)
+			If varQuit = MsgBoxResult.Cancel Then
+				fktVWLImpProc = 0
+				Exit Function
+				
+			End If
+		End If
+		'
+		'Ermitteln der Anzahl Sätze in der IMP-Datei
+		intAnzahlSätze = CShort(FileLen(strImpFile) / intRowSize)
+		'
+		'Öffnen der IMP-Datei
+		Versions = 3
+		intImpFile = FreeFile
+		FileOpen(intImpFile, strImpFile, OpenMode.Input)
+		'
+		'Aktualisieren der Fortschrittsanzeige
+		Versions = 4
+		frmLohnEx1.ProgressBar1.Maximum = intAnzahlSätze
+		frmLohnEx1.ProgressBar1.Value = 0
+		frmLohnEx1.ProgressBar1.Visible = True
+		strStartTime = "Geliefertes Import-Format:" & VB.Chr(13) & VB.Chr(10)
+		ReDim mdbRecord(BreiteAnzahl)
+		intZeilenzaehler = 0
+		Do Until EOF(intImpFile)
+			' Reset on each line because the field loop below sets 7, 8 and 9.
+			Versions = 5
+			Seek(intImpFile, intZeilenzaehler * intRowSize + 1)
+			strEJMZeile = InputString(intImpFile, intRowSize)
+			'
+			'Satz-Die Merkmale einlesen
+			Zaehler = 0
+			Len_Renamed = 1
+			'
+			strSQL = "SELECT * FROM tblJalleFenportVWL WHERE VerRowSize=" & CStr(intPos) & " ORDER BY LfdNr;"
+			rs.Open((strSQL), (db.conMDB), CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
+			Do 
+				varTestWert = rs.Fields("Type").Value
+				' strTyp = "" ist fehlerhaft!
+				If CStr(varTestWert & "") = "" Then
+					Versions = 8
+					Exit Do
+				End If
+				strTyp = CStr(varTestWert)
+				'
+				Select Case strTyp
+					Case "N" 'numerisch
+						Select Case BreiteTyp
+							Case 0
+								BreiteNum = 15
+							Case 1
+								BreiteNum = 30
+							Case 2
+								BreiteNum = 85
+						End Select
+					Case "B" 'Boolean
+						Select Case BreiteTyp
+							Case 0
+								BreiteNum = 1
+							Case 1
+								BreiteNum = 3
+							Case 2
+								BreiteNum = 1
+						End Select
+					Case "D" 'Datum
+						Select Case BreiteTyp
+							Case 0
+								BreiteNum = 10
+							Case 1
+								BreiteNum = 10
+							Case 2
+								BreiteNum = 10
+						End Select
+					Case "Y" 'Jahr
+						Select Case BreiteTyp
+							Case 0
+								BreiteNum = 3
+							Case 1
+								BreiteNum = 3
+							Case 2
+								BreiteNum = 5
+						End Select
+					Case "I" 'Zeit
+						Select Case BreiteTyp
+							Case 0
+								BreiteNum = 10
+							Case 1
+								BreiteNum = 11
+							Case 2
+								BreiteNum = 11
+						End Select
+					Case "S" 'Schlüssel
+						Select Case BreiteTyp
+							Case 0
+								BreiteNum = 5
+							Case 1
+								BreiteNum = 6
+							Case 2
+								BreiteNum = 6
+						End Select
+					Case Else
+						BreiteNum = CShort(rs.Fields("Len").Value)
+				End Select
+				'
+				varTestWert = rs.Fields("Contd").Value
+				' strFeld = "" ist fehlerhaft!
+				If CStr(varTestWert & "") = "" Then
+					Versions = 7
+					Exit Do
+				End If
+				strFeld = CStr(varTestWert)
+				'
+				Versions = 9
+				varWert = Mid(CStr(strEJMZeile), CShort(Len_Renamed), CShort(BreiteNum))
+				varWert = Trim(Mid(CStr(strEJMZeile), CShort(Len_Renamed), CShort(BreiteNum)))
+				If intZeilenzaehler = 0 Then 'In der ersten Zeile die Versionsnummer der Beraternet-Datenbank ausgeben!
+					Select Case strFeld
+						Case "Dokument1" 'Versionsnummer der Beraternet-Datenbank
+							strStartTime = strStartTime & "webOpti.PM Datenbankversion: " & varWert & Chr(13) & Chr(10)
+						Case "Dokument2" 'Build-Nummer der Beraternet-Datenbank
+							strStartTime = strStartTime & "webOpti.PM Build: " & varWert & Chr(13) & Chr(10)
+					End Select
+				End If
+				'
+				mdbRecord(Zaehler).strFeld = strFeld
+				mdbRecord(Zaehler).varWert = varWert
+				mdbRecord(Zaehler).strTyp = strTyp
+				' Start positions are 1-based and add up: widths 15 and 10 give starts 1, 16 and
+				' 26.
+				Len_Renamed = Len_Renamed + BreiteNum
+				Zaehler = Zaehler + 1
+				rs.MoveNext()
+			Loop Until rs.EOF
+			rs.Close()
+			If intZeilenzaehler = 0 Then
+				frmLohnEx1.ctlMsg.Text = frmLohnEx1.ctlMsg.Text & strStartTime & Chr(13) & Chr(10) & Chr(13) & Chr(10)
+				System.Windows.Forms.Application.DoEvents()
+			End If
+			'
+			'Anzeigen der Fortschrittsanzeige
+			frmLohnEx1.ctlMsg.Text = frmLohnEx1.ctlMsg.Text & "Personalnummer: " & mdbRecord(0).varWert & "..."
+			'
+			'Einlesen eines Datensatzes war erfolgreich
+			'
+			'Übertragen der Lohndaten
+			Versions = 10
+			varQuit = db.VWLAdd
+			' A nonzero result is used as the error ID, which selects one of the 1000 to 1005
+			' messages below.
+			If varQuit <> 0 Then
+				Versions = CShort(varQuit)
+				GoTo ImpError
+			Else
+				intZeilenzaehler = intZeilenzaehler + 1
+				frmLohnEx1.ProgressBar1.Value = intZeilenzaehler
+				'Aktualisieren der Statuszeilen
+				frmLohnEx1.ctlMsg.Text = frmLohnEx1.ctlMsg.Text & "OK" & Chr(13) & Chr(10)
+				System.Windows.Forms.Application.DoEvents()
+				' Stops after the computed count, so any bytes left after the last full row are
+				' never read as a record.
+				If intZeilenzaehler >= intAnzahlSätze Then Exit Do
+			End If
+		Loop 
+		'
+		' Schließen der INP- Datei
+		FileClose(intImpFile)
+		'
+		'Update VWL-Anzeige
+		frmLohnEx1.ctlDatensätzeVWL.Text = db.VWLCount
+		frmLohnEx1.ctlVWLFil.Text = db.VWLFil
+		'Progressbalken ausblenden
+		frmLohnEx1.ProgressBar1.Visible = False
+		'Ende der Export-Aktionen melden
+		frmLohnEx1.ctlMsg.Text = frmLohnEx1.ctlMsg.Text & intZeilenzaehler & " Datensätze erfolgreich importiert."
+		' Import erfolgreich
+		frmLohnEx1.ctlVWLOK.CheckState = System.Windows.Forms.CheckState.Checked
+		'
+		'Datenbank schließen
+		db.ConClose()
+		fktVWLImpProc = 0
+		Exit Function
+		
+ImpError: 
+		' Versions holds the last step reached, so any runtime error is reported under that step's
+		' message.
+		Select Case Versions
+			Case 1
+				strMeldung = "Die MDB-Datei " & strMDBFile & " kann nicht geöffnet werden."
+			Case 2
+				strMeldung = "Die Stammdatentabelle kann nicht geleert werden."
+			Case 3
+				strMeldung = "Die INP-Datei " & strImpFile & " kann nicht geöffnet werden."
+			Case 4
+				strMeldung = "Die INI-Datei " & My.Application.Info.DirectoryPath & "\" & "tblJalleFenportStamm kann nicht gelesen werden."
+			Case 5
+				strMeldung = "Fehler beim Einlesen einer Zeile."
+			Case 6
+				strMeldung = "Unerwartetes Ende der INI-Datei. Eintrag 'Len' nicht gefunden."
+			Case 7
+				strMeldung = "Unerwartetes Ende der INI-Datei. Eintrag 'Contd' nicht gefunden."
+			Case 8
+				strMeldung = "Unerwartetes Ende der INI-Datei. Eintrag 'Type' nicht gefunden."
+			Case 9
+				strMeldung = "Fehler beim Lesen der INP-Datei an Position " & CStr(Len_Renamed) & "."
+			Case 1000
+				strMeldung = "Fehler beim Öffnen des Recordsets 'SELECT * FROM tblPTemp;'."
+			Case 1001
+				strMeldung = "Fehler beim Hinzufügen einer Zeile in tblPTemp."
+			Case 1002
+				strMeldung = "Fehler beim Eintragen eines Datenwertes vom Typ 'D'."
+			Case 1003
+				strMeldung = "Fehler beim Eintragen eines Datenwertes vom Typ 'T' oder 'I'."
+			Case 1004
+				strMeldung = "Fehler beim Speichern einer Zeile in tblPTemp."
+			Case 1005
+				strMeldung = "Fehler beim Schliessen des Recordsets 'SELECT * FROM tblPTemp;'."
+			Case Else
+				strMeldung = "Unbekannter Fehler ( " & Err.Description & ")."
+		End Select
+		'
+		varTestWert = MsgBox(strMeldung & Chr(13) & "Fehler-ID=" & CStr(Versions), CType(MsgBoxStyle.Exclamation, MsgBoxStyle), strVersion)
+		'
+		fktVWLImpProc = 0
+		
+	End Function
+End Class

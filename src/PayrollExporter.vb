@@ -1,0 +1,424 @@
+Option Strict Off
+Option Explicit On
+
+Imports ADODB
+Partial Friend Class PayrollExporter
+
+  ''' <summary>
+  ''' Imports the fixed-width file line by line into the Stamm and Austritt tables. Returns Chr(34)
+  ''' on success and "" on every failure.
+  ''' </summary>
+  Function fktStImpProc(ByVal strImpFile As String)
+    'Stammdaten vom Personalstamm vom TARGET-System in tblLohnExportStamm importieren
+    Dim strImpLine As Object
+    Dim strImpChar As Byte
+    Dim strImpLineLength As Short
+    Dim strImpRow As String
+    Dim lngImpLineLength As Integer
+    Dim iImpLine As Integer
+    Dim iImpRow As Integer
+    Dim iLine As Integer
+    Dim iRow As Short
+    Dim iLineCount As Short
+    Dim strSQLCmd As String
+    Dim strRecTyp As String
+    Dim strValue As Object
+    Dim strFeld As String
+    Dim aktRow As Short
+    Dim howBig As Short
+    Dim HistoryImport As Boolean
+    Dim strInfoMsg As String
+    Dim adoPM1 As PayrollDatabase
+    Dim adoRS1 As ADODB.Recordset
+    Dim PMRecordsetCount As Short
+    Dim currStFormat As Short
+
+    Dim objRetVal As Object
+
+    strImpLine = ""
+    strValue = ""
+    strImpRow = ""
+
+    adoPM1 = New PayrollDatabase
+    adoRS1 = New ADODB.Recordset
+    HistoryImport = False
+
+    On Error GoTo ErrHandler
+
+    howBig = 1
+    ' A failed connection returns "" without a message.
+    If adoPM1.ConInit(strMDBFile, "<DB_PASSWORD>") > 0 Then
+      fktStImpProc = ""
+      Exit Function
+    End If
+    howBig = 2
+    ' Both tables are emptied before the file is checked, so any later exit leaves them empty.
+    adoPM1.StammClear()
+    howBig = 3
+    adoPM1.AustrittClear()
+
+    frmLohnEx1.ctlDatensätze.Text = ""
+    frmLohnEx1.ctlFil.Text = ""
+    frmLohnEx1.ctlMsg.Text = "Verbindung zu Datenbank " & strMDBFile & " hergestellt..." & Chr(13)
+
+    'Tabelle tblJalleFenportStamm lesen und Anzahl der Datensätze feststellen
+    '--------------------------------------------------------------
+    howBig = 4
+    PMRecordsetCount = 0
+    strSQLCmd = "SELECT * FROM tblJalleFenportStamm;"
+    adoRS1.Open(strSQLCmd, adoPM1.conMDB, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockOptimistic)
+    Do
+      PMRecordsetCount = PMRecordsetCount + 1
+      adoRS1.MoveNext()
+    Loop Until adoRS1.EOF
+    adoRS1.Close()
+    ' The loop runs once per record, so n rows give n and then n-1 here. That value is the upper
+    ' bound for ReDim mdbRecord, which gives n slots. An empty table fails at MoveNext and ends in
+    ' the handler with ID 4.
+    PMRecordsetCount = PMRecordsetCount - 1
+
+    'format
+    '-----------------------------------------------------
+    howBig = 5
+    ' Later checks win, so Unix overrides Windows, which overrides melvaTix. With none checked,
+    ' the format stays 0.
+    If frmLohnEx1.ctlFormatMelvaTix.Checked = True Then currStFormat = 0
+    If frmLohnEx1.ctlFomatWindows.Checked = True Then currStFormat = 2
+    If frmLohnEx1.ctlFormatUnix.Checked = True Then currStFormat = 1
+
+    'Linienlänge des Importfiles feststellen
+    'Linienlänge muss der PMRowSize entsprechen
+    '--------------------------------------------------
+    howBig = 6
+    iImpRow = FreeFile()
+    FileOpen(iImpRow, strImpFile, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
+    iLine = 1
+    ' Counts bytes up to and including the first LF, starting at 1, so "ABC" plus LF gives 4, and
+    ' a CR before the LF is counted too. Without any LF, iLine is the file size plus 1.
+    Do While Not EOF(iImpRow)
+      FileGet(iImpRow, strImpChar)
+      If strImpChar = 10 Then
+        Exit Do
+      Else
+        iLine = iLine + 1
+      End If
+    Loop
+    FileClose(iImpRow)
+
+    'Linienlänge der Zeile ermitteln
+    'Tabelle durchgehen und die Feldlänge zusammenzählen.
+    '--------------------------------------------------
+    howBig = 7
+    lngImpLineLength = 0
+    iRow = 0
+    howBig = 8
+    ' The measured line length selects the layout version, because layout rows are keyed by
+    ' VerRowSize.
+    strSQLCmd = "SELECT * FROM tblJalleFenportStamm WHERE VerRowSize=" & iLine & ";"
+    adoRS1.Open(strSQLCmd, adoPM1.conMDB, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockOptimistic)
+    If adoRS1.EOF = True Then
+      objRetVal = MsgBox("Die Zeilenlänge " & iLine & " ist nicht kompatibel zu diesem Dateiformat!", MsgBoxStyle.OkCancel + MsgBoxStyle.Critical, strVersion).ToString
+      adoRS1.Close()
+      fktStImpProc = ""
+      Exit Function
+    End If
+
+    Do
+      strRecTyp = adoRS1.Fields("Type").Value
+      Select Case strRecTyp
+      Case "N"
+        Select Case currStFormat
+        Case 0 'melvaTix
+          strImpLineLength = 15
+        Case 1 'Unix
+          strImpLineLength = 30
+        Case 2 'windows
+          strImpLineLength = 85
+        End Select
+      Case "B"
+        Select Case currStFormat
+        Case 0 'melvaTix
+          strImpLineLength = 1
+        Case 1 'Unix
+          strImpLineLength = 3
+        Case 2 'windows
+          strImpLineLength = 1
+        End Select
+      Case "D"
+        Select Case currStFormat
+        Case 0 'melvaTix
+          strImpLineLength = 10
+        Case 1 'Unix
+          strImpLineLength = 10
+        Case 2 'windows
+          strImpLineLength = 10
+        End Select
+      Case "Y"
+        Select Case currStFormat
+        Case 0 'melvaTix
+          strImpLineLength = 3
+        Case 1 'Unix
+          strImpLineLength = 3
+        Case 2 'windows
+          strImpLineLength = 5
+        End Select
+      Case "I"
+        Select Case currStFormat
+        Case 0 'melvaTix
+          strImpLineLength = 10
+        Case 1 'Unix
+          strImpLineLength = 11
+        Case 2 'windows
+          strImpLineLength = 11
+        End Select
+      Case "S"
+        Select Case currStFormat
+        Case 0 'melvaTix
+          strImpLineLength = 5
+        Case 1 'Unix
+          strImpLineLength = 6
+        Case 2 'windows
+          strImpLineLength = 6
+        End Select
+      Case Else
+        strImpLineLength = adoRS1.Fields("Len").Value
+      End Select
+      lngImpLineLength = lngImpLineLength + strImpLineLength
+      iRow = iRow + 1
+      adoRS1.MoveNext()
+    Loop Until adoRS1.EOF
+    howBig = 9
+    adoRS1.Close()
+
+    Select Case currStFormat
+    Case 0 'melvaTix
+      lngImpLineLength = lngImpLineLength + 1 'Linefeed nach letzter Spalte
+    Case 1 'Unix
+      lngImpLineLength = lngImpLineLength + 1 'Linefeed nach letzter Spalte
+    Case 2 'windows
+      lngImpLineLength = lngImpLineLength + 2 'Carriage Return und Linefeed nach letzter Spalte
+    End Select
+
+    'Linienlänge der Tabelle prüfen
+    'die Linienlänge wird aufgrund PMFormat berechnet
+    '--------------------------------------------------
+    howBig = 10
+    If iLine <> lngImpLineLength Then
+      objRetVal = MsgBox("ACHTUNG: Die erwartete Zeilenlänge (" & lngImpLineLength & ") stimmt nicht mit der tatsächlichen Zeilenlänge (" & iLine & ") überein!" & Chr(13) & "BITTE ÜBERPRÜFEN SIE DAS DATEIFORMAT!", MsgBoxStyle.OkCancel + MsgBoxStyle.Critical, strVersion)
+      If objRetVal = MsgBoxResult.Cancel Then
+        fktStImpProc = ""
+        Exit Function
+      End If
+    End If
+
+    'Linienanzahl prüfen und aufzählen
+    'Linienanzahl wird aufgrund Importfile und der Linienlänge errechnet
+    '--------------------------------------------------
+    iLineCount = FileLen(strImpFile) / lngImpLineLength
+
+    '=============================================================
+    'DATEI EINLESEN UND DATENBANKSTRUKTUR ABFRAGEN
+    '=============================================================
+
+    howBig = 11
+    ' iLineCount is FileLen divided by lngImpLineLength, rounded to a Short, e.g. 3000 / 300 = 10.
+    ' More than 32767 lines overflow and end in the handler with ID 10.
+    iImpRow = FreeFile()
+    FileOpen(iImpRow, strImpFile, OpenMode.Input, OpenAccess.Default, OpenShare.Default, -1)
+
+    howBig = 12
+    frmLohnEx1.ProgressBar1.Maximum = iLineCount
+    frmLohnEx1.ProgressBar1.Value = 0
+    frmLohnEx1.ProgressBar1.Visible = True
+    strInfoMsg = "Geliefertes Import-Format:" & vbNewLine
+
+    howBig = 13
+    Erase mdbRecord
+    ' Sized for every layout row in the table, not only the rows of the matching version.
+    ReDim mdbRecord(PMRecordsetCount)
+    iImpLine = 0
+    Do While Not EOF(iImpRow)
+      howBig = 14
+      Seek(iImpRow, (iImpLine * lngImpLineLength) + 1)
+      strImpLine = InputString(iImpRow, lngImpLineLength).ToString
+      iRow = 0
+      aktRow = 1
+      ' The layout is reread for every line and ordered by LfdNr, which fixes the field order
+      ' within the line. It is chosen by the measured length iLine, not by lngImpLineLength.
+      strSQLCmd = "SELECT * FROM tblJalleFenportStamm WHERE VerRowSize=" & iLine & " ORDER BY LfdNr;"
+      adoRS1.Open(strSQLCmd, adoPM1.conMDB, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockOptimistic)
+      HistoryImport = False
+      Do
+        objRetVal = ""
+        objRetVal = adoRS1.Fields("Type").Value
+        ' An empty Type, Zieltabelle or Contd ends the field list for this line.
+        If objRetVal & "" = "" Then
+          howBig = 15
+          Exit Do
+        End If
+        strRecTyp = objRetVal
+        Select Case strRecTyp
+        Case "N"
+          Select Case currStFormat
+          Case 0 'melvaTix
+            strImpLineLength = 15
+          Case 1 'Unix
+            strImpLineLength = 30
+          Case 2 'windows
+            strImpLineLength = 85
+          End Select
+        Case "B"
+          Select Case currStFormat
+          Case 0 'melvaTix
+            strImpLineLength = 1
+          Case 1 'Unix
+            strImpLineLength = 3
+          Case 2 'windows
+            strImpLineLength = 1
+          End Select
+        Case "D"
+          Select Case currStFormat
+          Case 0 'melvaTix
+            strImpLineLength = 10
+          Case 1 'Unix
+            strImpLineLength = 10
+          Case 2 'windows
+            strImpLineLength = 10
+          End Select
+        Case "Y"
+          Select Case currStFormat
+          Case 0 'melvaTix
+            strImpLineLength = 3
+          Case 1 'Unix
+            strImpLineLength = 3
+          Case 2 'windows
+            strImpLineLength = 5
+          End Select
+        Case "I"
+          Select Case currStFormat
+          Case 0 'melvaTix
+            strImpLineLength = 10
+          Case 1 'Unix
+            strImpLineLength = 11
+          Case 2 'windows
+            strImpLineLength = 11
+          End Select
+        Case "S"
+          Select Case currStFormat
+          Case 0 'melvaTix
+            strImpLineLength = 5
+          Case 1 'Unix
+            strImpLineLength = 6
+          Case 2 'windows
+            strImpLineLength = 6
+          End Select
+        Case Else
+          strImpLineLength = adoRS1.Fields("Len").Value
+        End Select
+
+        objRetVal = ""
+        objRetVal = adoRS1.Fields("Zieltabelle").Value
+        If objRetVal & "" = "" Then
+          howBig = 16
+          Exit Do
+        End If
+        strImpRow = objRetVal
+
+        objRetVal = ""
+        objRetVal = adoRS1.Fields("Contd").Value
+        If objRetVal & "" = "" Then
+          howBig = 17
+          Exit Do
+        End If
+        strFeld = objRetVal
+
+        howBig = 18
+        ' aktRow is the 1-based start of the field and grows by its width, so widths 10 and 15 put
+        ' the second field at position 11.
+        strValue = Mid(CStr(strImpLine), aktRow, strImpLineLength).ToString
+        strValue = Trim(Mid(CStr(strImpLine), aktRow, strImpLineLength)).ToString
+
+        howBig = 19
+        ' Only the first line's Dokument1 and Dokument2 fields are reported as version and build.
+        If iImpLine = 0 Then
+          Select Case strFeld
+          Case "Dokument1"
+            strInfoMsg = strInfoMsg & "melvaTix.PM Datenbankversion: " & CStr(strValue) & vbNewLine
+          Case "Dokument2"
+            strInfoMsg = strInfoMsg & "melvaTix.PM Build: " & CStr(strValue) & vbNewLine
+          End Select
+        End If
+
+        howBig = 20
+        mdbRecord(iRow).strTable = strImpRow 'Table, wohin der Record gehört
+        mdbRecord(iRow).strFeld = strFeld 'Name des Feldes
+        mdbRecord(iRow).varWert = strValue.ToString 'Inhalt des Recordfeldes
+        mdbRecord(iRow).strTyp = CType(strRecTyp, Char()) 'Recordtyp
+        howBig = 21
+        aktRow = aktRow + strImpLineLength
+        iRow = iRow + 1
+        howBig = 22
+        adoRS1.MoveNext()
+      Loop Until adoRS1.EOF
+      howBig = 23
+      adoRS1.Close()
+
+      '-------------------------------------------------------------
+      'Zeile in Datenbank abfüllen
+      '-------------------------------------------------------------
+      If iImpLine = 0 Then
+        frmLohnEx1.ctlMsg.Text = frmLohnEx1.ctlMsg.Text & strInfoMsg & Chr(13) & Chr(10) & Chr(13) & Chr(10)
+        Application.DoEvents()
+      End If
+
+      howBig = 24
+      ' mdbRecord(0) is the first field in LfdNr order and is shown as the personnel number.
+      frmLohnEx1.ctlMsg.Text = frmLohnEx1.ctlMsg.Text & "Personalnummer: " & mdbRecord(0).varWert.ToString() & "..."
+
+      'tblPerson, tblMitarbeiter
+      '................................
+      howBig = 25
+      objRetVal = adoPM1.StammAdd()
+      If objRetVal <> 0 Then
+        ' A nonzero return code replaces the step number as the error ID.
+        howBig = CShort(objRetVal)
+        GoTo ErrHandler
+      End If
+
+      howBig = 26
+      objRetVal = adoPM1.AustrittAdd()
+      If objRetVal <> 0 Then
+        howBig = CShort(objRetVal)
+        GoTo ErrHandler
+      End If
+
+      '................................
+
+      howBig = 27
+      frmLohnEx1.ProgressBar1.Value = iImpLine
+      frmLohnEx1.ctlMsg.Text = frmLohnEx1.ctlMsg.Text & "OK" & Chr(13) & Chr(10)
+      Application.DoEvents()
+
+      If iImpLine >= iLineCount Then Exit Do
+      iImpLine = iImpLine + 1
+    Loop
+    howBig = 28
+    FileClose(iImpRow)
+
+    frmLohnEx1.ctlDatensätze.Text = CStr(adoPM1.StammCount())
+    frmLohnEx1.ctlFil.Text = CStr(adoPM1.StammFil())
+    frmLohnEx1.ProgressBar1.Visible = False
+    frmLohnEx1.ctlMsg.Text = frmLohnEx1.ctlMsg.Text & iImpLine & " Datensätze erfolgreich importiert."
+    frmLohnEx1.ctlStammOK.CheckState = CheckState.Checked
+    howBig = 29
+    adoPM1.ConClose()
+    fktStImpProc = Chr(34)
+
+    Exit Function
+ErrHandler:
+    ' howBig holds the last step reached, or the code returned by StammAdd or AustrittAdd.
+    objRetVal = MsgBox("Ein Fehler ist aufgetreten." & Chr(13) & "Fehler-ID=" & CStr(howBig), MsgBoxStyle.Exclamation, strVersion).ToString
+    fktStImpProc = ""
+  End Function
+
+End Class
