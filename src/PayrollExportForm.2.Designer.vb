@@ -1,4 +1,4 @@
-Partial Friend Class PayrollExportForm
+Partial Friend Class frmLohnEx1
 	Inherits System.Windows.Forms.Form
 #Region "Windows Form Designer generated code "
 	Public WithEvents ctlLATest As System.Windows.Forms.Button

@@ -1,6 +1,6 @@
 Option Strict Off
 Option Explicit On
-Partial Friend Class PayrollExportForm
+Partial Friend Class frmLohnEx1
 	Inherits System.Windows.Forms.Form
 	
 	''' <summary>

@@ -1,9 +1,9 @@
-Partial Friend Class PayrollExportForm
+Partial Friend Class frmLohnEx1
     Inherits System.Windows.Forms.Form
 #Region "Windows-Form-Designer-generierter Code "
 	<System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container()
-        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(PayrollExportForm))
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmLohnEx1))
         Me.ToolTip1 = New System.Windows.Forms.ToolTip(Me.components)
         Me.ctlOutput = New System.Windows.Forms.Button()
         Me.ctlStImpProc = New System.Windows.Forms.Button()

@@ -3,7 +3,7 @@ Imports Microsoft.Win32
 Imports PayrollExport.PayrollExporter
 
 
-Partial Friend Class PayrollExportForm
+Partial Friend Class frmLohnEx1
 	Inherits System.Windows.Forms.Form
 	Public WithEvents ctlPrueflauf As System.Windows.Forms.Button
     Public WithEvents ctlVerarbOK As System.Windows.Forms.CheckBox

@@ -100,7 +100,7 @@ Partial Friend Class PayrollExporter
         '   byte var  wird convertiert in char
 
         ' Format festlegen. Evntl. über cbo Format oder über Options).
-        If frmLohnEx1.ctlFormatMelvaTix.Checked Then
+        If frmLohnEx1.ctlFormatWebOpti.Checked Then
             shtFormat = 0
         End If
         ' The checks run in sequence, so Unix overrides Windows, and Windows overrides the first

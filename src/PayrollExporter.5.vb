@@ -441,6 +441,13 @@ ErrHandler:
 
     End Function
 
+    ' Ergebnisse von AutoUpdate
+    Public Enum AutoUpdateResult
+        NoUpdate = 0
+        UpdateStarted = 1
+        NoRemote = 2
+    End Enum
+
     ''' <summary>
     ''' Refreshes the record counts and period fields for each table. Returns "" if the database
     ''' cannot be opened, otherwise 0.

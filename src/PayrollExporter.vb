@@ -82,7 +82,7 @@ Partial Friend Class PayrollExporter
     howBig = 5
     ' Later checks win, so Unix overrides Windows, which overrides melvaTix. With none checked,
     ' the format stays 0.
-    If frmLohnEx1.ctlFormatMelvaTix.Checked = True Then currStFormat = 0
+    If frmLohnEx1.ctlFormatWebOpti.Checked = True Then currStFormat = 0
     If frmLohnEx1.ctlFomatWindows.Checked = True Then currStFormat = 2
     If frmLohnEx1.ctlFormatUnix.Checked = True Then currStFormat = 1
 
