@@ -231,6 +231,8 @@ Partial Friend Class PayrollExporter
             ' j is the 1-based character position in the line for Mid, and it moves forward by
             ' each field's width.
             j = 1
+            ' Each line is read against the layout from its first field on.
+            RsTemp.MoveFirst()
             Do
                 retval = RsTemp.Fields("Type").Value
                 ' An empty Type ends this line's field list.

@@ -23,13 +23,52 @@ Friend Module Ui
         End Using
     End Sub
 
+    ''' <summary>The rows of a query on the program's database.</summary>
+    Function Rows(ByVal sql As String) As List(Of Object())
+        Dim result As New List(Of Object())
+        Using db As New SqliteConnection("Data Source=" & IO.Path.Combine(ProgramDir(), "JalleFenport.mdb") & ";Version=3;")
+            db.Open()
+            Using cmd As New SqliteCommand(sql, db), reader As SqliteDataReader = cmd.ExecuteReader()
+                While reader.Read()
+                    Dim values(reader.FieldCount - 1) As Object
+                    reader.GetValues(values)
+                    result.Add(values)
+                End While
+            End Using
+        End Using
+        Return result
+    End Function
+
+    ''' <summary>
+    ''' Writes an import file in the Windows format after the layout table (tblJalleFenport...): one
+    ''' line per "field=value|field=value" text, fields not named stay blank.
+    ''' </summary>
+    Function ImportFile(ByVal layout As String, ByVal ParamArray lines() As String) As String
+        Dim widths As New Dictionary(Of String, Integer) From {{"N", 85}, {"B", 1}, {"D", 10}, {"Y", 5}, {"I", 11}, {"S", 6}}
+        Dim content As New System.Text.StringBuilder
+        For Each line As String In lines
+            Dim values As New Dictionary(Of String, String)
+            For Each pair As String In line.Split("|"c)
+                values(pair.Split("="c)(0)) = pair.Split("="c)(1)
+            Next
+            For Each field As Object() In Rows("SELECT Type, Len, Contd FROM " & layout & " ORDER BY LfdNr")
+                Dim width As Integer = If(widths.ContainsKey(CStr(field(0))), widths(CStr(field(0))), CInt(field(1)))
+                content.Append((If(values.ContainsKey(CStr(field(2))), values(CStr(field(2))), "")).PadRight(width))
+            Next
+            content.Append(vbCrLf)
+        Next
+        Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), layout & ".INP")
+        IO.File.WriteAllText(file, content.ToString(), System.Text.Encoding.ASCII)
+        Return file
+    End Function
+
     ''' <summary>
     ''' Starts LohnEx through its own Main on an STA thread. Once its window (the default instance
     ''' frmLohnEx1) has loaded, runs the test's steps on it, then closes it. Returns the texts of the
     ''' message boxes shown; each is answered by answer(text), or with its first button (OK, Ja)
     ''' when answer is Nothing.
     ''' </summary>
-    Function Start(ByVal steps As Action(Of PayrollExport.frmLohnEx1), Optional ByVal answer As Func(Of String, DialogResult) = Nothing) As List(Of String)
+    Function Start(ByVal steps As Action(Of PayrollExport.frmLohnEx1), Optional ByVal answer As Func(Of String, DialogResult) = Nothing, Optional ByVal pick As String = Nothing) As List(Of String)
         Dim shown As New List(Of String)
         Dim failure As Exception = Nothing
         Dim thread As New Thread(
@@ -41,7 +80,7 @@ Friend Module Ui
                 ' The default instance the program's start will show; its own Load handler runs first.
                 Dim main As PayrollExport.frmLohnEx1 = PayrollExport.My.MyProject.Forms.frmLohnEx1
                 AddHandler main.Load, Sub() loaded = True
-                AddHandler boxes.Tick, Sub() AnswerBoxes(handled, shown, answer)
+                AddHandler boxes.Tick, Sub() AnswerBoxes(handled, shown, answer, pick)
                 AddHandler ready.Tick,
                     Sub()
                         If Not loaded Then Exit Sub
@@ -65,13 +104,24 @@ Friend Module Ui
         Return shown
     End Function
 
-    Private Sub AnswerBoxes(ByVal handled As HashSet(Of Form), ByVal shown As List(Of String), ByVal answer As Func(Of String, DialogResult))
+    Private Sub AnswerBoxes(ByVal handled As HashSet(Of Form), ByVal shown As List(Of String), ByVal answer As Func(Of String, DialogResult), ByVal pick As String)
         For Each f As Form In New List(Of Form)(Application.OpenForms.Cast(Of Form)())
+            If f.GetType().Name = "DialogForm" AndAlso f.Visible AndAlso handled.Add(f) Then
+                ' A file dialog: the file name is typed in and the dialog confirmed, or cancelled without pick.
+                Dim dialog As Object = Field(f, "owner")
+                shown.Add(CType(dialog, FileDialog).Title)
+                If pick Is Nothing Then
+                    CType(Field(dialog, "cancelButton"), Button).PerformClick()
+                Else
+                    CType(Field(dialog, "fileNameComboBox"), ComboBox).Text = pick
+                    CType(Field(dialog, "openSaveButton"), Button).PerformClick()
+                End If
+            End If
             If f.GetType().Name = "MessageBoxForm" AndAlso f.Visible AndAlso handled.Add(f) Then
-                Dim text As String = CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f))
+                Dim text As String = CStr(Field(f, "msgbox_text"))
                 shown.Add(text)
                 If answer Is Nothing Then
-                    CType(f.GetType().GetField("buttons", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), Button())(0).PerformClick()
+                    CType(Field(f, "buttons"), Button())(0).PerformClick()
                 Else
                     f.DialogResult = answer(text)
                     f.Close()
@@ -79,5 +129,14 @@ Friend Module Ui
             End If
         Next
     End Sub
+
+    ''' <summary>A private field of Mono's dialog classes, searched up the class chain.</summary>
+    Private Function Field(ByVal target As Object, ByVal name As String) As Object
+        Dim type As Type = target.GetType()
+        Do Until type.GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance) IsNot Nothing
+            type = type.BaseType
+        Loop
+        Return type.GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(target)
+    End Function
 
 End Module
