@@ -671,3 +671,13 @@ INSERT INTO tblJalleFenportSAbr (VerRowSize, LfdNr, Type, Len, Contd) VALUES (21
 INSERT INTO tblJalleFenportSAbr (VerRowSize, LfdNr, Type, Len, Contd) VALUES (211, 5, 'T', 10, 'LA');
 INSERT INTO tblJalleFenportSAbr (VerRowSize, LfdNr, Type, Len, Contd) VALUES (211, 6, 'N', 85, 'SAbrLAAnzahl');
 INSERT INTO tblJalleFenportSAbr (VerRowSize, LfdNr, Type, Len, Contd) VALUES (211, 7, 'N', 85, 'SAbrLAWert');
+
+-- Reference data for the check run (Prüflauf): a few banks and tax offices.
+INSERT INTO tblBanken (Bankleitzahl, Bezeichnung) VALUES (10010010, 'Postbank Berlin');
+INSERT INTO tblBanken (Bankleitzahl, Bezeichnung) VALUES (20050550, 'Hamburger Sparkasse');
+INSERT INTO tblBanken (Bankleitzahl, Bezeichnung) VALUES (37040044, 'Commerzbank Köln');
+INSERT INTO tblBanken (Bankleitzahl, Bezeichnung) VALUES (50010517, 'ING-DiBa Frankfurt');
+INSERT INTO tblBanken (Bankleitzahl, Bezeichnung) VALUES (70150000, 'Stadtsparkasse München');
+INSERT INTO [tblFinanzämter] (Feld1, Feld2) VALUES ('Finanzamt Musterstadt-Nord', 2741);
+INSERT INTO [tblFinanzämter] (Feld1, Feld2) VALUES ('Finanzamt Musterstadt-Süd', 2742);
+INSERT INTO [tblFinanzämter] (Feld1, Feld2) VALUES ('Finanzamt Beispielhausen', 9143);

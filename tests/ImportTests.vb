@@ -5,15 +5,6 @@ Public Class ImportTests
     Private Const Staff1 As String = "persnr=101|Fil=7|name=Huber|vorname=Anna|geb=1980-05-17|ein=2015-04-01|BefristetBis=2024-1-5|geschl=w|kinder=0.5|blz=10010010|DatumAbmahnung=2020-02-03"
     Private Const Staff2 As String = "persnr=102|Fil=7|name=Maier|vorname=Ben|geb=1975-11-02|ein=2018-09-15|geschl=m|kinder=1|blz=20020020"
 
-    ''' <summary>Starts the program, picks the Windows format and the tab, and runs the steps there.</summary>
-    Private Function OnTab(ByVal page As Integer, ByVal steps As Action(Of PayrollExport.frmLohnEx1), Optional ByVal answer As Func(Of String, DialogResult) = Nothing, Optional ByVal pick As String = Nothing) As List(Of String)
-        Return Start(Sub(form)
-                         form.ctlFomatWindows.Checked = True
-                         form._SSTab1_1.SelectedIndex = page
-                         steps(form)
-                     End Sub, answer, pick)
-    End Function
-
     <Fact>
     Public Sub StaffImportFillsStaffAndLeaversWithConvertedTypes()
         Dim count As String = Nothing, fil As String = Nothing

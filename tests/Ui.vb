@@ -73,13 +73,14 @@ Friend Module Ui
         Dim failure As Exception = Nothing
         Dim thread As New Thread(
             Sub()
-                Dim handled As New HashSet(Of Form)
+                Dim handled As New Dictionary(Of Form, Integer)
                 Dim boxes As New System.Windows.Forms.Timer With {.Interval = 50}
                 Dim ready As New System.Windows.Forms.Timer With {.Interval = 100}
                 Dim loaded As Boolean = False
                 ' The default instance the program's start will show; its own Load handler runs first.
                 Dim main As PayrollExport.frmLohnEx1 = PayrollExport.My.MyProject.Forms.frmLohnEx1
                 AddHandler main.Load, Sub() loaded = True
+                AddHandler PayrollExport.My.MyProject.Application.UnhandledException, Sub(sender, e) failure = e.Exception
                 AddHandler boxes.Tick, Sub() AnswerBoxes(handled, shown, answer, pick)
                 AddHandler ready.Tick,
                     Sub()
@@ -104,9 +105,22 @@ Friend Module Ui
         Return shown
     End Function
 
-    Private Sub AnswerBoxes(ByVal handled As HashSet(Of Form), ByVal shown As List(Of String), ByVal answer As Func(Of String, DialogResult), ByVal pick As String)
+    ''' <summary>Starts the program, picks the Windows format and the tab (0 Allgemein to 5 Schätz-Abr.), and runs the steps there.</summary>
+    Function OnTab(ByVal page As Integer, ByVal steps As Action(Of PayrollExport.frmLohnEx1), Optional ByVal answer As Func(Of String, DialogResult) = Nothing, Optional ByVal pick As String = Nothing) As List(Of String)
+        Return Start(Sub(form)
+                         form.ctlFomatWindows.Checked = True
+                         form._SSTab1_1.SelectedIndex = page
+                         steps(form)
+                     End Sub, answer, pick)
+    End Function
+
+    Private Sub AnswerBoxes(ByVal handled As Dictionary(Of Form, Integer), ByVal shown As List(Of String), ByVal answer As Func(Of String, DialogResult), ByVal pick As String)
         For Each f As Form In New List(Of Form)(Application.OpenForms.Cast(Of Form)())
-            If f.GetType().Name = "DialogForm" AndAlso f.Visible AndAlso handled.Add(f) Then
+            ' A dialog is answered on its third sighting, once its modal loop surely runs.
+            If Not f.Visible Then Continue For
+            handled(f) = If(handled.ContainsKey(f), handled(f), 0) + 1
+            If handled(f) <> 3 Then Continue For
+            If f.GetType().Name = "DialogForm" Then
                 ' A file dialog: the file name is typed in and the dialog confirmed, or cancelled without pick.
                 Dim dialog As Object = Field(f, "owner")
                 shown.Add(CType(dialog, FileDialog).Title)
@@ -117,7 +131,7 @@ Friend Module Ui
                     CType(Field(dialog, "openSaveButton"), Button).PerformClick()
                 End If
             End If
-            If f.GetType().Name = "MessageBoxForm" AndAlso f.Visible AndAlso handled.Add(f) Then
+            If f.GetType().Name = "MessageBoxForm" Then
                 Dim text As String = CStr(Field(f, "msgbox_text"))
                 shown.Add(text)
                 If answer Is Nothing Then
