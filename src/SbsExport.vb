@@ -282,12 +282,12 @@ Module SbsExport
                             Case "F1"
                                 intErrNr = 4321
                                 If IsNumeric(rstSbSa.Fields(strSucheOptiFeld).Value) Then
-                                    strSBS = strSBS & Format(rstSbSa.Fields(strSucheOptiFeld).Value.ToString, "0.0")
+                                    strSBS = strSBS & Format(rstSbSa.Fields(strSucheOptiFeld).Value, "0.0")
                                 End If
                             Case "F2"
                                 intErrNr = 4322
                                 If IsNumeric(rstSbSa.Fields(strSucheOptiFeld).Value) Then
-                                    strSBS = strSBS & Format(rstSbSa.Fields(strSucheOptiFeld).Value.ToString, "0.00")
+                                    strSBS = strSBS & Format(rstSbSa.Fields(strSucheOptiFeld).Value, "0.00")
                                 End If
                             Case "B"
                                 intErrNr = 4323
@@ -493,16 +493,16 @@ Module SbsExport
                                 intErrNr = 4348
                                 ' Faktor 1 to 4 use PLohn, GLohn, TarZulage and TarZulageUP
                                 ' without the numeric check that F2 applies.
-                                strSBS = strSBS & Format(rstSbSa.Fields("PLohn").Value.ToString, "0.00")
+                                strSBS = strSBS & Format(rstSbSa.Fields("PLohn").Value, "0.00")
                             Case "Faktor 2"
                                 intErrNr = 4349
-                                strSBS = strSBS & Format(rstSbSa.Fields("GLohn").Value.ToString, "0.00")
+                                strSBS = strSBS & Format(rstSbSa.Fields("GLohn").Value, "0.00")
                             Case "Faktor 3"
                                 intErrNr = 4350
-                                strSBS = strSBS & Format(rstSbSa.Fields("TarZulage").Value.ToString, "0.00")
+                                strSBS = strSBS & Format(rstSbSa.Fields("TarZulage").Value, "0.00")
                             Case "Faktor 4"
                                 intErrNr = 4351
-                                strSBS = strSBS & Format(rstSbSa.Fields("TarZulageUP").Value.ToString, "0.00")
+                                strSBS = strSBS & Format(rstSbSa.Fields("TarZulageUP").Value, "0.00")
                             Case "Anrede"
                                 intErrNr = 4352
                                 ' geschl W gives 2. Everything else, including empty, gives 1.

@@ -552,8 +552,8 @@ Public Function fktStOutputDtvLodas() As Object
                                 Case "uv_schluessel_1#psd"
 
                                     intErrVerbose = 19044
-                                    varTest = rst.Fields("ttg").Value
-                                    ' Only ttg "k" gives 0020. Every other value, including an
+                                    varTest = rst.Fields("tber").Value
+                                    ' Only tber "k" gives 0020. Every other value, including an
                                     ' empty one, gives 0021.
                                     If varTest = "k" Then
                                         strTMP = strTMP & "0020"
