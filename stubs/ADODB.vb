@@ -165,9 +165,15 @@ Namespace ADODB
                             values(i) = reader(names(i))
                         Next
                     End Using
+                    ' ADO stays on the new record; DAO returns to the one before AddNew, or stays at EOF.
+                    Dim atEnd As Boolean = EOF
                     allRows.Add(values)
                     rows.Add(values)
-                    If Not daoRules Then pos = rows.Count - 1
+                    If Not daoRules Then
+                        pos = rows.Count - 1
+                    ElseIf atEnd Then
+                        pos = rows.Count
+                    End If
                 ElseIf pending.Count > 0 Then
                     Dim sets As New List(Of String), args As New List(Of Object)
                     For Each p As KeyValuePair(Of Integer, Object) In pending
@@ -197,6 +203,8 @@ Namespace ADODB
             End Try
             allRows.Remove(row)
             rows.Remove(row)
+            ' The deleted record stays current until a move: MoveNext goes on to the record after it.
+            pos -= 1
         End Sub
 
         ''' <summary>Moves to the first visible row from the start that meets the criteria; False if none.</summary>

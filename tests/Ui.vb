@@ -13,20 +13,28 @@ Friend Module Ui
 
     ''' <summary>Creates JalleFenport.mdb anew from the shipped script, then runs the given SQL on it.</summary>
     Sub NewDatabase(ParamArray statements() As String)
-        Dim file As String = IO.Path.Combine(ProgramDir(), "JalleFenport.mdb")
+        Create(IO.Path.Combine(ProgramDir(), "JalleFenport.mdb"), "JalleFenport.sql", statements)
+    End Sub
+
+    ''' <summary>Creates the Voks Lohn database stand-in anew where the shipped Voks.INI names it (beside the program).</summary>
+    Sub NewVoksDatabase()
+        Create(IO.Path.Combine(ProgramDir(), "VoksLohn.mdb"), "VoksLohn.sql", {})
+    End Sub
+
+    Private Sub Create(ByVal file As String, ByVal script As String, ByVal statements() As String)
         IO.File.Delete(file)
         Using db As New SqliteConnection("Data Source=" & file & ";Version=3;")
             db.Open()
-            Using cmd As New SqliteCommand(IO.File.ReadAllText(IO.Path.Combine(ProgramDir(), "JalleFenport.sql")) & String.Join(";" & vbLf, statements), db)
+            Using cmd As New SqliteCommand(IO.File.ReadAllText(IO.Path.Combine(ProgramDir(), script)) & String.Join(";" & vbLf, statements), db)
                 cmd.ExecuteNonQuery()
             End Using
         End Using
     End Sub
 
-    ''' <summary>The rows of a query on the program's database.</summary>
-    Function Rows(ByVal sql As String) As List(Of Object())
+    ''' <summary>The rows of a query on the program's database (or on the Voks Lohn stand-in).</summary>
+    Function Rows(ByVal sql As String, Optional ByVal database As String = "JalleFenport.mdb") As List(Of Object())
         Dim result As New List(Of Object())
-        Using db As New SqliteConnection("Data Source=" & IO.Path.Combine(ProgramDir(), "JalleFenport.mdb") & ";Version=3;")
+        Using db As New SqliteConnection("Data Source=" & IO.Path.Combine(ProgramDir(), database) & ";Version=3;")
             db.Open()
             Using cmd As New SqliteCommand(sql, db), reader As SqliteDataReader = cmd.ExecuteReader()
                 While reader.Read()
