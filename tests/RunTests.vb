@@ -1,3 +1,4 @@
+Imports System.Diagnostics
 Imports System.Windows.Forms
 
 ''' <summary>Stunden verarbeiten, Abrechnen, Prüflauf, SV-Nr, Protokoll speichern and Info.</summary>
@@ -49,18 +50,22 @@ Public Class RunTests
     <InlineData("Datev LODAS")>
     <InlineData("Voks Lohn")>
     <InlineData("SBS")>
-    Public Sub PayrollStopsAtTheLicenceCheck(ByVal format As String)
+    Public Sub PayrollStopsAtTheRefusedLicenceCheck(ByVal format As String)
         NewDatabase(Staff)
-        Dim shown As List(Of String) = OnTab(4, Sub(form)
-                                                 form.ctlStdVerarbeiten.PerformClick()
-                                                 form.ctlOutputFormat.Text = format
-                                                 form.ExKomplett.Checked = True
-                                                 form.ctlAbrechnen.PerformClick()
-                                             End Sub)
+        Dim server As Process = UpdateServer("1.0.0")
+        Try
+            Dim shown As List(Of String) = OnTab(4, Sub(form)
+                                                     form.ctlStdVerarbeiten.PerformClick()
+                                                     form.ctlOutputFormat.Text = format
+                                                     form.ExKomplett.Checked = True
+                                                     form.ctlAbrechnen.PerformClick()
+                                                 End Sub)
 
-        ' The licence server cannot be reached: the sync stops before any save dialog.
-        Assert.Equal("Unable to execute URL.", shown.Last())
-        Assert.DoesNotContain(shown, Function(s) s.Contains("Bewegungsdatenexport"))
+            ' The licence server refuses: the sync stops before any save dialog.
+            Assert.Equal({"Die Programmwartung ist abgelaufen."}, shown)
+        Finally
+            server.Kill()
+        End Try
     End Sub
 
     <Fact>

@@ -1,5 +1,6 @@
 ' Test helpers: a job runs on its own STA thread, as on the program's UI thread; the program's
 ' message boxes are answered as a user would answer them; each test starts from a fresh database.
+Imports System.Diagnostics
 Imports System.Threading
 Imports System.Windows.Forms
 Imports Mono.Data.Sqlite
@@ -103,7 +104,11 @@ Friend Module Ui
                     End Sub
                 boxes.Start()
                 ready.Start()
-                AppDomain.CurrentDomain.ExecuteAssembly(IO.Path.Combine(ProgramDir(), "LohnEx.exe"))
+                Try
+                    AppDomain.CurrentDomain.ExecuteAssembly(IO.Path.Combine(ProgramDir(), "LohnEx.exe"))
+                Catch ex As Exception
+                    failure = ex
+                End Try
                 boxes.Stop()
             End Sub)
         thread.SetApartmentState(ApartmentState.STA)
@@ -111,6 +116,30 @@ Friend Module Ui
         thread.Join()
         If failure IsNot Nothing Then Throw New Exception("Der Ablauf ist mit einem Fehler beendet.", failure)
         Return shown
+    End Function
+
+    ''' <summary>Starts the stand-in (stubs/updateserver.py) serving update.dat with the given version; stop it with Kill.</summary>
+    Function UpdateServer(ByVal version As String) As Process
+        Dim root As String = IO.Path.Combine(IO.Path.GetTempPath(), "update")
+        IO.Directory.CreateDirectory(IO.Path.Combine(root, "LohnEx"))
+        IO.File.WriteAllText(IO.Path.Combine(root, "LohnEx", "redir.dat"), "")
+        IO.File.WriteAllText(IO.Path.Combine(root, "LohnEx", "update.dat"), version & "|LohnEx.exe")
+        IO.File.WriteAllText(IO.Path.Combine(root, "LohnEx", "AutoUpdate.exe"), "Platzhalter")
+        Dim server As Process = Process.Start(New ProcessStartInfo("/usr/bin/python3", IO.Path.Combine(ProgramDir(), "updateserver.py") & " " & root) With {.UseShellExecute = False, .RedirectStandardError = True, .RedirectStandardOutput = True, .RedirectStandardInput = True})
+        ' Its own streams, drained: the inherited ones of the test host stall the program's windows.
+        server.BeginErrorReadLine()
+        server.BeginOutputReadLine()
+        For i As Integer = 1 To 50
+            Try
+                Using ftp As New Net.Sockets.TcpClient("127.0.0.1", 21)
+                    Return server
+                End Using
+            Catch ex As Net.Sockets.SocketException
+                Threading.Thread.Sleep(100)
+            End Try
+        Next
+        server.Kill()
+        Throw New Exception("Der Updateserver ist nicht gestartet.")
     End Function
 
     ''' <summary>Starts the program, picks the Windows format and the tab (0 Allgemein to 5 Schätz-Abr.), and runs the steps there.</summary>
