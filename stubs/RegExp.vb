@@ -1,5 +1,5 @@
 ' Stand-in for the third-party COM regular expression engine "RegExp" (Engine, EngineClass). It hands
-' on to System.Text.RegularExpressions: POSIX classes such as [:digit:] and \1 back-references are
+' on to System.Text.RegularExpressions: the POSIX class [:digit:] and \1 back-references are
 ' read as that engine writes them; a pattern .NET cannot read leaves the text as it is.
 Option Strict Off
 Imports System.Text.RegularExpressions
@@ -8,7 +8,7 @@ Namespace RegExp
 
     Public Class Engine
         Public Function Replace(ByVal Text As String, ByVal Pattern As String, ByVal Replacement As String) As String
-            Dim netPattern As String = Pattern.Replace("[:digit:]", "0-9").Replace("[:alpha:]", "a-zA-Z").Replace("[:space:]", "\s")
+            Dim netPattern As String = Pattern.Replace("[:digit:]", "0-9")
             Try
                 Return Regex.Replace(Text & "", netPattern, Regex.Replace(Replacement, "\\(\d)", "$$$1"))
             Catch ex As ArgumentException
