@@ -172,7 +172,7 @@ Public Class ImportTests
         Assert.Contains("Import Personalstammdaten (VWL)", shown)
         Assert.Equal(file, path)
         Assert.Single(Rows("SELECT * FROM tblVWL"))
-        Assert.Equal(IO.Path.GetDirectoryName(file), Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\MELSARIO\LohnEx").GetValue("LastInputDir"))
+        Assert.Equal(IO.Path.GetDirectoryName(file), Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\\MELSARIO\LohnEx").GetValue("LastInputDir"))
     End Sub
 
     <Fact>
