@@ -113,7 +113,7 @@ Friend Module Ui
             End Sub)
         thread.SetApartmentState(ApartmentState.STA)
         thread.Start()
-        thread.Join()
+        If Not thread.Join(TimeSpan.FromMinutes(2)) Then Throw New TimeoutException("Das Programm hat nach zwei Minuten nicht geendet: " & String.Join(" | ", shown))
         If failure IsNot Nothing Then Throw New Exception("Der Ablauf ist mit einem Fehler beendet.", failure)
         Return shown
     End Function
