@@ -10,11 +10,12 @@ Namespace Microsoft.VisualBasic.Compatibility.VB6
 
     Public Module Support
         ''' <summary>
-        ''' VB6 Format: Null gives "", an empty style gives the value as text, and text that reads
-        ''' as a number or a date is formatted as one.
+        ''' VB6 Format: Null gives "", an empty style gives the value as text as it is, and with a style
+        ''' text that reads as a number or a date is formatted as one.
         ''' </summary>
         Public Function Format(ByVal Expression As Object, Optional ByVal Style As String = "") As String
             If Expression Is Nothing OrElse IsDBNull(Expression) Then Return ""
+            If Style = "" Then Return CStr(Expression)
             If TypeOf Expression Is String Then
                 If IsNumeric(Expression) Then
                     Expression = CDbl(Expression)
@@ -22,7 +23,6 @@ Namespace Microsoft.VisualBasic.Compatibility.VB6
                     Expression = CDate(Expression)
                 End If
             End If
-            If Style = "" Then Return CStr(Expression)
             Return Strings.Format(Expression, Style)
         End Function
     End Module
