@@ -704,12 +704,12 @@ Module LohnExHelpers
                     strSQL = "SELECT * FROM tblBanken WHERE Bankleitzahl=" & lngTemp & ";"
                     rsAux.Open(strSQL, conLohnExDB.conMDB, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockOptimistic)
                     If rsAux.EOF Then
-                        strMsg = "Die BLZ " & lngTemp & " ist unbekannt." & vbCrLf
+                        strMsg = strMsg & "Die BLZ " & lngTemp & " ist unbekannt." & vbCrLf
                     End If
                     rsAux.Close()
                 Else
                     If rs.Fields("IBAN").Value & "" = "" Then
-                        strMsg = "Keine Bankverbindung angegeben." & vbCrLf
+                        strMsg = strMsg & "Keine Bankverbindung angegeben." & vbCrLf
                     End If
                 End If
 
@@ -719,14 +719,14 @@ Module LohnExHelpers
                 lngZeroCheck = 1009
 
                 If rs.Fields("geb").Value & "" = "" Then
-                    strMsg = "Kein Geburtsdatum angegeben." & vbCrLf
+                    strMsg = strMsg & "Kein Geburtsdatum angegeben." & vbCrLf
                 Else
                     datGeb = rs.Fields("geb").Value
                     If Year(datGeb) > VB.Year(Now) - 19 Then
-                        strMsg = "Das Geburtsjahr " & Year(datGeb).ToString & " scheint nicht zu stimmen." & vbCrLf
+                        strMsg = strMsg & "Das Geburtsjahr " & Year(datGeb).ToString & " scheint nicht zu stimmen." & vbCrLf
                     End If
                     If Year(datGeb) < VB.Year(Now) - 70 Then
-                        strMsg = "Das Geburtsjahr " & Year(datGeb).ToString & " scheint nicht zu stimmen." & vbCrLf
+                        strMsg = strMsg & "Das Geburtsjahr " & Year(datGeb).ToString & " scheint nicht zu stimmen." & vbCrLf
                     End If
                 End If
 
@@ -736,7 +736,7 @@ Module LohnExHelpers
                 lngZeroCheck = 1010
 
                 If rs.Fields("ein").Value & "" = "" Then
-                    strMsg = "Kein Eintrittsdatum angegeben." & vbCrLf
+                    strMsg = strMsg & "Kein Eintrittsdatum angegeben." & vbCrLf
                 End If
 
 
@@ -747,7 +747,7 @@ Module LohnExHelpers
 
                 dblKinder = NZD(rs.Fields("kinder").Value, 0)
                 If dblKinder > 0 And dblKinder < 0.5 Then
-                    strMsg = "Der Kinderfreibetrag von " & Format(dblKinder, "0.00") & " ist nicht möglich." & vbCrLf
+                    strMsg = strMsg & "Der Kinderfreibetrag von " & Format(dblKinder, "0.00") & " ist nicht möglich." & vbCrLf
                 End If
 
                 '************************************************************************************
@@ -835,20 +835,20 @@ Module LohnExHelpers
                             lngTemp = 11
                         End If
                         If lngTemp > 0 Then
-                            strMsg = "Die Versicherungsnummer " & strVS & " ist nicht möglich (Stelle " & lngTemp.ToString & ")." & vbCrLf
+                            strMsg = strMsg & "Die Versicherungsnummer " & strVS & " ist nicht möglich (Stelle " & lngTemp.ToString & ")." & vbCrLf
                         Else
                             lngQSMV = lngQSMV Mod 10
                             varTemp = Mid(strVS, 12, 1)
                             If IsNumeric(varTemp) Then
                                 If CInt(varTemp) <> lngQSMV Then
-                                    strMsg = "Die Versicherungsnummer " & strVS & " ist nicht möglich (Prüfziffer)." & vbCrLf
+                                    strMsg = strMsg & "Die Versicherungsnummer " & strVS & " ist nicht möglich (Prüfziffer)." & vbCrLf
                                 End If
                             Else
-                                strMsg = "Die Versicherungsnummer " & strVS & " ist nicht möglich (Stelle 12)." & vbCrLf
+                                strMsg = strMsg & "Die Versicherungsnummer " & strVS & " ist nicht möglich (Stelle 12)." & vbCrLf
                             End If
                         End If
                     Else
-                        strMsg = "Die Versicherungsnummer " & strVS & " ist nicht möglich (immer 12 Stellen)." & vbCrLf
+                        strMsg = strMsg & "Die Versicherungsnummer " & strVS & " ist nicht möglich (immer 12 Stellen)." & vbCrLf
 
                     End If
                 End If
@@ -861,7 +861,7 @@ Module LohnExHelpers
                 strVS = rs.Fields("sv").Value & ""
                 lngTemp = Len(strVS)
                 If (lngTemp > 1) And (lngTemp < 4) Then
-                    strMsg = "Der SV-Schlüssel " & strVS & " scheint nicht zu stimmen." & vbCrLf
+                    strMsg = strMsg & "Der SV-Schlüssel " & strVS & " scheint nicht zu stimmen." & vbCrLf
                 End If
 
                 '************************************************************************************
@@ -876,15 +876,15 @@ Module LohnExHelpers
                         strSQL = "SELECT * FROM tblFinanzämter WHERE Feld2=" & lngTemp & ";"
                         rsAux.Open(strSQL, conLohnExDB.conMDB, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockOptimistic)
                         If rsAux.EOF Then
-                            strMsg = "Die Finanzamt-Nummer " & lngTemp & " ist unbekannt." & vbCrLf
+                            strMsg = strMsg & "Die Finanzamt-Nummer " & lngTemp & " ist unbekannt." & vbCrLf
                         End If
                         rsAux.Close()
                     Else
-                        strMsg = "Die Finanzamt-Nummer " & strVS & " ist falsch." & vbCrLf
+                        strMsg = strMsg & "Die Finanzamt-Nummer " & strVS & " ist falsch." & vbCrLf
                     End If
                 Else
                     If rs.Fields("ttg").Value & "" <> "A" Then
-                        strMsg = "Keine Finanzamt-Nummer bei Tätigkeitsschlüssel " & rs.Fields("ttg").Value & " angegeben." & Chr(13) & Chr(10)
+                        strMsg = strMsg & "Keine Finanzamt-Nummer bei Tätigkeitsschlüssel " & rs.Fields("ttg").Value & " angegeben." & Chr(13) & Chr(10)
                     End If
                 End If
 

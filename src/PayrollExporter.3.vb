@@ -550,7 +550,7 @@ Partial Class PayrollExporter
                                         Case "ttg"
 
                                             lng = 1039
-                                            varFeld = rpersnummern.Fields.Item("ttg").Value
+                                            varFeld = rpersnummern.Fields.Item("ttg").Value & ""
                                             ' ttg L or A gives 0, and G gives 1. Any other value
                                             ' leaves the column empty. Standardentlohnung and GV
                                             ' also read ttg, so a new ttg code has to be added in
@@ -577,7 +577,7 @@ Partial Class PayrollExporter
                                         Case "konfess"
 
                                             lng = 1040
-                                            varTyp = rpersnummern.Fields.Item("konfess").Value
+                                            varTyp = rpersnummern.Fields.Item("konfess").Value & ""
                                             ' A gives 'ev' and B gives 'rk'. konfesse repeats this
                                             ' mapping for its own field, so change both together.
                                             If varTyp = "A" Then
@@ -594,7 +594,7 @@ Partial Class PayrollExporter
                                         Case "konfesse"
 
                                             lng = 1041
-                                            varTyp = rpersnummern.Fields.Item("konfesse").Value
+                                            varTyp = rpersnummern.Fields.Item("konfesse").Value & ""
                                             If varTyp = "A" Then
                                                 strDaten = strDaten & varZ1Ok & "'ev'"
                                             ElseIf varTyp = "B" Then 
@@ -689,7 +689,7 @@ Partial Class PayrollExporter
                                             lng = 1047
                                             ' Only the first three characters of kz are written.
                                             ' Shorter values leave the column empty.
-                                            If Len(rpersnummern.Fields.Item("kz").Value) >= 3 Then
+                                            If Len(rpersnummern.Fields.Item("kz").Value & "") >= 3 Then
                                                 strDaten = strDaten & varZ1Ok & Left(rpersnummern.Fields.Item("kz").Value, 3)
                                             Else 
                                                 If varZ1Ok <> "" Then
@@ -737,7 +737,7 @@ Partial Class PayrollExporter
                                             lng = 1051
                                             ' L or A gives 'Stundenlohn' and G gives 'Gehalt'.
                                             ' Keep this in step with the ttg and GV cases.
-                                            varFeld = rpersnummern.Fields.Item("ttg").Value
+                                            varFeld = rpersnummern.Fields.Item("ttg").Value & ""
                                             If (varFeld = "L") OrElse (varFeld = "A") Then
                                                 strDaten = strDaten & varZ1Ok & "'Stundenlohn'"
                                             ElseIf varFeld = "G" Then 
@@ -759,7 +759,7 @@ Partial Class PayrollExporter
                                         Case "GV"
 
                                             lng = 1053
-                                            varFeld = rpersnummern.Fields.Item("ttg").Value
+                                            varFeld = rpersnummern.Fields.Item("ttg").Value & ""
                                             ' L or G gives 'J' and A gives 'N'. This split differs
                                             ' from the ttg case, where A is grouped with L.
                                             If (varFeld = "L") OrElse (varFeld = "G") Then
@@ -917,7 +917,7 @@ Partial Class PayrollExporter
                                         Case "Strukturschlüssel"
 
                                             lng = 1065
-                                            varFeld = rpersnummern.Fields.Item("tber").Value
+                                            varFeld = rpersnummern.Fields.Item("tber").Value & ""
                                             ' tber "k" gives '0020'. Every other value, including
                                             ' an empty one, gives '0021'.
                                             If varFeld = "k" Then

@@ -49,7 +49,6 @@ Partial Friend Class PayrollExporter
 
         MDB.LAClear()
         frmLohnEx1.ctlDatensätzeLA.Text = ""
-        frmLohnEx1.ctlFil.Text = ""
         frmLohnEx1.ctlMsg.Text = "Verbindung zu Datenbank " & strMDBFile & " hergestellt..." & Chr(13)
 
         ' MaxCount in mdbRecord übergeben

@@ -61,8 +61,8 @@ Partial Friend Class PayrollExporter
 		db.VWLClear()
 		'
 		'Aktualisieren der Statuszeilen
-		frmLohnEx1.ctlDatensätze.Text = ""
-		frmLohnEx1.ctlFil.Text = ""
+		frmLohnEx1.ctlDatensätzeVWL.Text = ""
+		frmLohnEx1.ctlVWLFil.Text = ""
 		frmLohnEx1.ctlMsg.Text = "Verbindung zu Datenbank " & strMDBFile & " hergestellt..." & Chr(13)
 		'
 		'Zähle die Anzahl Felder

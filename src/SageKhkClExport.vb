@@ -271,7 +271,7 @@ Module SageKhkClExport
                                             'A = ev                   EV
                                             'B = rk                   RK
                                             'C = sons                Blank
-                                            Select Case rsTemp.Fields.Item("konfess").Value
+                                            Select Case rsTemp.Fields.Item("konfess").Value & ""
                                                 Case "A"
                                                     strString = strString & Chr(34) & "EV" & Chr(34)
                                                 Case "B"
@@ -285,7 +285,7 @@ Module SageKhkClExport
                                             'A = ev                   EV
                                             'B = rk                   RK
                                             'C = sons                Blank
-                                            Select Case rsTemp.Fields.Item("konfesse").Value
+                                            Select Case rsTemp.Fields.Item("konfesse").Value & ""
                                                 Case "A"
                                                     strString = strString & Chr(34) & "EV" & Chr(34)
                                                 Case "B"
@@ -297,7 +297,7 @@ Module SageKhkClExport
                                         Case "BG-Gefahrenklasse"
                                             ' Only "g" yields "0"; every other value, including an
                                             ' empty one, yields "1".
-                                            Select Case rsTemp.Fields.Item("tber").Value
+                                            Select Case rsTemp.Fields.Item("tber").Value & ""
                                                 Case "g"
                                                     strString = strString & Chr(34) & "0" & Chr(34)
                                                 Case Else
@@ -305,28 +305,28 @@ Module SageKhkClExport
                                             End Select
                                         Case "KV-Beitragsgruppe"
                                             '            Teile-String:    1.= KV,     2.=RV,     3.=AV,   4.=PV
-                                            If Len(rsTemp.Fields.Item("sv").Value) = 4 Then
+                                            If Len(rsTemp.Fields.Item("sv").Value & "") = 4 Then
                                                 strString = strString & Chr(34) & Mid(rsTemp.Fields.Item("sv").Value, 1, 1) & Chr(34)
                                             Else
                                                 strString = strString & Chr(34) & Chr(34) '""
                                             End If
                                         Case "RV-Beitragsgruppe"
                                             '            Teile-String:    1.= KV,     2.=RV,     3.=AV,   4.=PV
-                                            If Len(rsTemp.Fields.Item("sv").Value) = 4 Then
+                                            If Len(rsTemp.Fields.Item("sv").Value & "") = 4 Then
                                                 strString = strString & Chr(34) & Mid(rsTemp.Fields.Item("sv").Value, 2, 1) & Chr(34)
                                             Else
                                                 strString = strString & Chr(34) & Chr(34) '""
                                             End If
                                         Case "AV-Beitraggruppe"
                                             '            Teile-String:    1.= KV,     2.=RV,     3.=AV,   4.=PV
-                                            If Len(rsTemp.Fields.Item("sv").Value) = 4 Then
+                                            If Len(rsTemp.Fields.Item("sv").Value & "") = 4 Then
                                                 strString = strString & Chr(34) & Mid(rsTemp.Fields.Item("sv").Value, 3, 1) & Chr(34)
                                             Else
                                                 strString = strString & Chr(34) & Chr(34) '""
                                             End If
                                         Case "PV-Beitragsgruppe"
                                             '            Teile-String:    1.= KV,     2.=RV,     3.=AV,   4.=PV
-                                            If Len(rsTemp.Fields.Item("sv").Value) = 4 Then
+                                            If Len(rsTemp.Fields.Item("sv").Value & "") = 4 Then
                                                 strString = strString & Chr(34) & Mid(rsTemp.Fields.Item("sv").Value, 4, 1) & Chr(34)
                                             Else
                                                 strString = strString & Chr(34) & Chr(34) '""
@@ -336,7 +336,7 @@ Module SageKhkClExport
                                             '       L = Lohn
                                             '       A = Lohn 5 Arbeitstage
                                             '       G = Gehalt
-                                            Select Case rsTemp.Fields.Item("ttg").Value
+                                            Select Case rsTemp.Fields.Item("ttg").Value & ""
                                                 ' A ttg value other than L, A or G writes nothing
                                                 ' between the commas.
                                                 Case "L", "A"
@@ -346,7 +346,7 @@ Module SageKhkClExport
                                             End Select
                                         Case "Tätigkeitsschlüssel"
                                             '            Teile-String:    1. u. 2.-6.= Allgemein, Tarif-Art
-                                            If Len(rsTemp.Fields.Item("kz").Value) >= 3 Then
+                                            If Len(rsTemp.Fields.Item("kz").Value & "") >= 3 Then
                                                 strString = strString & Chr(34) & Left(rsTemp.Fields.Item("kz").Value, 3) & rsTemp.Fields.Item("B1").Value & rsTemp.Fields.Item("B2").Value & Chr(34)
                                             Else
                                                 strString = strString & Chr(34) & Chr(34) '""

@@ -552,7 +552,7 @@ Public Function fktStOutputDtvLodas() As Object
                                 Case "uv_schluessel_1#psd"
 
                                     intErrVerbose = 19044
-                                    varTest = rst.Fields("tber").Value
+                                    varTest = rst.Fields("tber").Value & ""
                                     ' Only tber "k" gives 0020. Every other value, including an
                                     ' empty one, gives 0021.
                                     If varTest = "k" Then
@@ -571,7 +571,7 @@ Public Function fktStOutputDtvLodas() As Object
 
                                     intErrVerbose = 19046
                                     'In Datev Lodas die elfstellige statistische Gebührenverzeichnisnummer (sgv), davon ersten 3 Stellen ergeben die ausgeübte Tätigkeit.
-                                    If Not Len(rst.Fields("kz").Value) < 3 Then
+                                    If Not Len(rst.Fields("kz").Value & "") < 3 Then
                                         strTMP = strTMP & Left(rst.Fields("kz").Value, 3)
                                     End If
 
@@ -600,7 +600,7 @@ Public Function fktStOutputDtvLodas() As Object
 
                                     intErrVerbose = 19048
                                     ' [*=evangelisch; ?=christlicher Andersgläubiger; A=andere]
-                                    varTest = rst.Fields("konfess").Value
+                                    varTest = rst.Fields("konfess").Value & ""
                                     ' "*" gives 0, "A" gives 1 and "B" gives 2. "?" leaves the
                                     ' column empty, and every other value gives 3.
                                     If varTest = "*" Then
@@ -618,7 +618,7 @@ Public Function fktStOutputDtvLodas() As Object
                                 Case "vertg_sonstige_kist_st_pfl#psd"
 
                                     intErrVerbose = 19049
-                                    varTest = rst.Fields("konfess").Value
+                                    varTest = rst.Fields("konfess").Value & ""
                                     ' Only the listed konfess codes are mapped. Any other value,
                                     ' including "A" and "B", leaves this column empty. The codes
                                     ' are compared as text, so "10" does not match "1".
@@ -647,7 +647,7 @@ Public Function fktStOutputDtvLodas() As Object
                                 Case "geschlecht#psd"
 
                                     intErrVerbose = 19050
-                                    varTest = rst.Fields("geschl").Value
+                                    varTest = rst.Fields("geschl").Value & ""
                                     ' Only M/m and W/w are mapped. Any other value leaves the
                                     ' column empty.
                                     If varTest = "M" Or varTest = "m" Then

@@ -3,12 +3,13 @@ Imports System.Windows.Forms
 ''' <summary>"Exportieren" for Datev L&amp;G, Datev LODAS, Sage KHK CL and SBS.</summary>
 Public Class ExportTests
 
-    ' Two employees of branch 1 as the staff import leaves them; Huber is a new hire (GedrucktAV 1).
+    ' Two employees of branch 1 as the staff import leaves them; Huber is a new hire (GedrucktAV 1),
+    ' Maier left the religion fields blank.
     Friend Shared ReadOnly Staff As String() = {
         "INSERT INTO tblPTemp (persnr, Fil, name, vorname, geb, ein, aus, geschl, ttg, tber, kz, konfess, konfesse, sv, adresse, plz, ort, Land1, blz, kto, IBAN, fa_nr, rv_nr, SteuerID, kinder, famstand, ausz, stklasse, kk, wostd, KSt, Gleitzone, B1, B2, PLohn, GLohn, TarZulage, TarZulageUP, GedrucktAV, fb_monat, Elternsch) " &
         "VALUES (101, 1, 'Huber', 'Anna', '1980-05-17 00:00:00', '2015-04-01 00:00:00', NULL, 'W', 'L', 'k', '713', 'A', 'B', '1111', 'Musterweg 12', '80331', 'München', 'D', 10010010, '123456', 'DE02100100100006820101', '9143', '65170839J003', '12345678901', 0.5, 1, 2, 3, 'AOK', 38.5, 10, 0, '1', '2', 15.5, 12, 1.25, 0.5, 1, 100, 1)",
         "INSERT INTO tblPTemp (persnr, Fil, name, vorname, geb, ein, aus, geschl, ttg, tber, kz, konfess, konfesse, sv, adresse, plz, ort, Land1, blz, kto, IBAN, fa_nr, rv_nr, SteuerID, kinder, famstand, ausz, stklasse, kk, wostd, KSt, Gleitzone, B1, B2, PLohn, GLohn, TarZulage, TarZulageUP, GedrucktAV, fb_monat, Elternsch) " &
-        "VALUES (102, 1, 'Maier', 'Ben', '1975-11-02 00:00:00', '2018-09-15 00:00:00', '2024-06-30 00:00:00', 'M', 'G', 'g', '521', 'B', 'A', '1111', 'Am Hang 3a', '1010', 'Wien', 'A', 20050550, '987654', '', '2741', '', '', 0, 0, 0, 1, 'TK', 40, 20, 1, '1', '1', 0, 2500, 0, 0, 0, 0, 0)",
+        "VALUES (102, 1, 'Maier', 'Ben', '1975-11-02 00:00:00', '2018-09-15 00:00:00', '2024-06-30 00:00:00', 'M', 'G', 'g', '521', NULL, NULL, '1111', 'Am Hang 3a', '1010', 'Wien', 'A', 20050550, '987654', '', '2741', '', '', 0, 0, 0, 1, 'TK', 40, 20, 1, '1', '1', 0, 2500, 0, 0, 0, 0, 0)",
         "INSERT INTO tblPAustritt (persnr, Fil, DatumAbmahnung, VertrwirdVerh) VALUES (101, 1, NULL, NULL)",
         "INSERT INTO tblPAustritt (persnr, Fil, DatumAbmahnung, VertrwirdVerh) VALUES (102, 1, '2024-05-02 00:00:00', 'Befristung endet')",
         "INSERT INTO tblLohn (persnr, Fil, MAleist01, MAleist04, MAleist08, MAleist09) VALUES (101, 1, 15.5, 120, 1, 2)",
@@ -46,9 +47,10 @@ Public Class ExportTests
                       "12;1;1;1;1;'AOK';'65170839J003';713;'0020';1",
                       "13;10010010;'123456';'DE02100100100006820101';'S'",
                       "14;01.04.2015;;03/2024;03/2024;'Stundenlohn';16,75;38,50;'N';5;1;'N';",
-                      "70;'ST01';15,50;03/2024", "70;'ST02';120,00;03/2024",
+                      "70;'ST01';15,50;03/2024", "70;'ST02';120,00;03/2024", "70;'ST03';0,00;03/2024", "70;'ST04';0,00;03/2024", "70;'ST05';0,00;03/2024",
                       "80;03/2024;'BS-4711';'Bausparkasse';37040044;'555';40,00;200;M;0;J;26,59;201",
-                      "[Mitarbeiter]", "4;102"}, lines.SkipWhile(Function(l) l <> "[Mandant]").Take(14))
+                      "[Mitarbeiter]", "4;102"}, lines.SkipWhile(Function(l) l <> "[Mandant]").Take(17))
+        Assert.Contains("11;03/2024;1;;;0,0;'2741';", lines)
         Assert.Contains("14;15.09.2018;30.06.2024;03/2024;03/2024;'Gehalt';0,00;40,00;'J';5;1;'J';'Befristung endet'", lines)
         Assert.EndsWith("Personalnummer: 102 (Bestand)...OK" & vbCrLf & "2 Datensätze erfolgreich exportiert.", log)
     End Sub
@@ -70,7 +72,8 @@ Public Class ExportTests
                       "4;101;1;10010010;'123456';'DE02100100100006820101';",
                       "5;101;;;38,50;0;2;0;;;;",
                       "1;102;'Maier';'Ben';02.11.1975;0;0;'Am Hang';'3a';;1010;'Wien';'A';15.09.2018;30.06.2024;",
-                      "2;102;1;1;1;1;0021;100,00;12345678;521;;1;'TK';"}, lines.SkipWhile(Function(l) l <> "[Stammdaten]").Take(8))
+                      "2;102;1;1;1;1;0021;100,00;12345678;521;;1;'TK';",
+                      "3;102;3;;1;;2741;;"}, lines.SkipWhile(Function(l) l <> "[Stammdaten]").Take(9))
         Assert.EndsWith("2 Datensätze erfolgreich exportiert.", log)
     End Sub
 
@@ -84,7 +87,7 @@ Public Class ExportTests
         Assert.Equal({"""PERS"",""000101"",""Huber"",""Anna"",""17051980"",""VH"",""EV"",""RK"",""5.0"",""71312"",""S"",""1"",""01042015"","""",""0""",
                       """SV"",""000101"",""1"",""1"",""1"",""1"",""1"",""AOK"",""65170839J003""",
                       """BANK"",""000101"",""10010010"",""123456"",""38.5"",""100.00"",""""",
-                      """PERS"",""000102"",""Maier"",""Ben"",""02111975"",""NV"",""RK"",""EV"","".0"",""52111"",""M"",""1"",""15092018"",""30062024"",""1""",
+                      """PERS"",""000102"",""Maier"",""Ben"",""02111975"",""NV"","""","""","".0"",""52111"",""M"",""1"",""15092018"",""30062024"",""1""",
                       """SV"",""000102"",""1"",""1"",""1"",""1"",""0"",""TK"",""""",
                       """BANK"",""000102"",""20050550"",""987654"",""40.0"","".00"","""""}, lines)
         Assert.EndsWith("000102 OK" & vbCrLf & "2 Datensätze erfolgreich exportiert.", log)
@@ -100,7 +103,7 @@ Public Class ExportTests
         Dim today As String = Date.Today.ToString("ddMMyy")
         Assert.Equal({"Firmen-Nr.;Personal-Nr.;Anrede;Name;Vorname;Straße o. HausNr.;Hausnummer;PLZ;Ort;Geburtsdatum;Geburtsland;Eintritt;Austritt;Familienstand;Kinderfreibetrag;Steuerklasse;KiSt-Schlüssel AN;Bundesland;Tätigkeits-Schl.;Berufsgruppe;Auszahlungsart;BLZ;Konto-Nr.;Faktor 1;Faktor 2;Wochenstunden;Gleitzone;Finanzamt;Kennung;Letzte Änderung",
                       "1;101;2;Huber;Anna;Musterweg;12;80331;München;17.05.1980;000;01.04.2015;;V;0,5;3;EV;09;71312;3;1;10010010;123456;15,50;12,00;38,50;0;9143;LE;" & today & ";",
-                      "1;102;1;Maier;Ben;Am Hang;3a;1010;Wien;02.11.1975;000;15.09.2018;30.06.2024;L;0,0;1;RK;09;52111;2;2;20050550;987654;0,00;2500,00;40,00;1;2741;LE;" & today & ";"}, lines)
+                      "1;102;1;Maier;Ben;Am Hang;3a;1010;Wien;02.11.1975;000;15.09.2018;30.06.2024;L;0,0;1;;09;52111;2;2;20050550;987654;0,00;2500,00;40,00;1;2741;LE;" & today & ";"}, lines)
         Assert.EndsWith("2 Datensätze erfolgreich exportiert.", log)
     End Sub
 

@@ -4,6 +4,8 @@ Public Class ImportTests
 
     Private Const Staff1 As String = "persnr=101|Fil=7|name=Huber|vorname=Anna|geb=1980-05-17|ein=2015-04-01|BefristetBis=2024-1-5|geschl=w|kinder=0.5|blz=10010010|DatumAbmahnung=2020-02-03"
     Private Const Staff2 As String = "persnr=102|Fil=7|name=Maier|vorname=Ben|geb=1975-11-02|ein=2018-09-15|geschl=m|kinder=1|blz=20020020"
+    ' The Stammdaten tab shows this employee (branch 5) until the next staff import.
+    Private Const StaffRow As String = "INSERT INTO tblPTemp (persnr, Fil, name) VALUES (301, 5, 'Huber')"
 
     <Fact>
     Public Sub StaffImportFillsStaffAndLeaversWithConvertedTypes()
@@ -44,22 +46,23 @@ Public Class ImportTests
                  End Sub)
 
         Assert.Equal("2", count)
-        Assert.Equal({New Object() {101L, 15.5, 14.0}, New Object() {102L, 12.25, DBNull.Value}}, Rows("SELECT persnr, MAleist01, MAleist17 FROM tblLohn ORDER BY persnr"))
+        Assert.Equal({New Object() {101L, 15.5, 14.0}, New Object() {102L, 12.25, 0.0}}, Rows("SELECT persnr, MAleist01, MAleist17 FROM tblLohn ORDER BY persnr"))
     End Sub
 
     <Fact>
     Public Sub WageTypeImportFillsWageTypes()
-        Dim count As String = Nothing
-        NewDatabase()
+        Dim count As String = Nothing, fil As String = Nothing
+        NewDatabase(StaffRow)
         Dim file As String = ImportFile("tblJalleFenportLohnarten", "Algorithmus=L/AStunden|Kurzel=STD|LABez=Stundenlohn|LAMand=100|BS=1|TransA=100", "Algorithmus=L/VWL|Kurzel=VWL|LABez=VWL|LAMand=200|BS=3|TransA=1")
 
         OnTab(2, Sub(form)
                      form.ctlLAImpFile.Text = file
                      form.ctlLAImpProc.PerformClick()
                      count = form.ctlDatensätzeLA.Text
+                     fil = form.ctlFil.Text
                  End Sub)
 
-        Assert.Equal("2", count)
+        Assert.Equal({"2", "5"}, {count, fil})
         Assert.Equal({New Object() {"L/AStunden", "STD", 1L, 100.0}, New Object() {"L/VWL", "VWL", 3L, 1.0}}, Rows("SELECT Algorithmus, Kurzel, BS, TransA FROM tblLohnarten ORDER BY Kurzel"))
     End Sub
 
@@ -79,7 +82,7 @@ Public Class ImportTests
                  End Sub)
 
         Assert.Equal({"2", "3", "2024"}, {count, month, year})
-        Assert.Equal({New Object() {10L, 8.5, "A"}, New Object() {11L, DBNull.Value, DBNull.Value}}, Rows("SELECT kw, T1d, T1d_code FROM tblStd ORDER BY kw"))
+        Assert.Equal({New Object() {10L, 8.5, "A"}, New Object() {11L, 0.0, DBNull.Value}}, Rows("SELECT kw, T1d, T1d_code FROM tblStd ORDER BY kw"))
     End Sub
 
     <Fact>
@@ -101,8 +104,8 @@ Public Class ImportTests
 
     <Fact>
     Public Sub SavingsPlanImportFillsContracts()
-        Dim count As String = Nothing, fil As String = Nothing
-        NewDatabase()
+        Dim count As String = Nothing, fil As String = Nothing, staff As String() = Nothing
+        NewDatabase(StaffRow)
         Dim file As String = ImportFile("tblJalleFenportVWL", "persnr=101|Fil=7|LfdNr=1|vwl_vertr=BS-4711|vwl_betr=40|vwl_von=2023-01-01", "persnr=102|Fil=7|LfdNr=1|vwl_vertr=BS-4712|vwl_betr=26.59")
 
         OnTab(3, Sub(form)
@@ -110,9 +113,11 @@ Public Class ImportTests
                      form.ctlVWLImpProc.PerformClick()
                      count = form.ctlDatensätzeVWL.Text
                      fil = form.ctlVWLFil.Text
+                     staff = {form.ctlDatensätze.Text, form.ctlFil.Text}
                  End Sub)
 
         Assert.Equal({"2", "7"}, {count, fil})
+        Assert.Equal({"1", "5"}, staff)
         Assert.Equal({New Object() {101L, "BS-4711", 40.0, #1/1/2023#}, New Object() {102L, "BS-4712", 26.59, DBNull.Value}}, Rows("SELECT persnr, vwl_vertr, vwl_betr, vwl_von FROM tblVWL ORDER BY persnr"))
     End Sub
 
@@ -129,7 +134,7 @@ Public Class ImportTests
                  End Sub)
 
         Assert.Equal({"2", "7", "2024", "3"}, shown)
-        Assert.Equal({New Object() {101L, "100", 160.0, 15.5}, New Object() {102L, "100", 80.5, DBNull.Value}}, Rows("SELECT persnr, LA, SAbrLAAnzahl, SAbrLAWert FROM tblSAbr ORDER BY persnr"))
+        Assert.Equal({New Object() {101L, "100", 160.0, 15.5}, New Object() {102L, "100", 80.5, 0.0}}, Rows("SELECT persnr, LA, SAbrLAAnzahl, SAbrLAWert FROM tblSAbr ORDER BY persnr"))
     End Sub
 
     <Fact>

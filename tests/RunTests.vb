@@ -4,13 +4,15 @@ Imports System.Windows.Forms
 ''' <summary>Stunden verarbeiten, Abrechnen, Prüflauf, SV-Nr, Protokoll speichern and Info.</summary>
 Public Class RunTests
 
-    ' Two employees of branch 7; 101 worked in week 10 of 2024 (4 to 10 March): 8 h on Monday, 7.5 h ill on Tuesday.
+    ' Two employees of branch 7; 101 worked in week 10 of 2024 (4 to 10 March): 8 h on Monday, 7.5 h ill on Tuesday;
+    ' 102 worked 4 h on Monday and left the advance (Abschlag1) blank.
     Private ReadOnly Staff As String() = {
         "INSERT INTO tblPTemp (persnr, Fil, name, vorname, KSt, ttg, geb, ein, blz, fa_nr, rv_nr, sv, kinder, MALEIST19, MALEIST20, Pfaend, VStrafe) VALUES (101, 7, 'Huber', 'Anna', 10, 'A', '1980-05-17 00:00:00', '2015-04-01 00:00:00', 10010010, '9143', '65170839J003', '1111', 0.5, 1, 2, 0, 0)",
-        "INSERT INTO tblPTemp (persnr, Fil, name, vorname, KSt, ttg, geb, ein, blz, fa_nr, rv_nr, sv, kinder, MALEIST19, MALEIST20, Pfaend, VStrafe) VALUES (102, 7, 'Maier', 'Ben', 10, 'A', '1975-11-02 00:00:00', '2018-09-15 00:00:00', 99999999, '9143', '65170839J003', '1111', 0, 0, 0, 0, 0)",
+        "INSERT INTO tblPTemp (persnr, Fil, name, vorname, KSt, ttg, geb, ein, blz, fa_nr, rv_nr, sv, kinder, MALEIST19, MALEIST20, Pfaend, VStrafe) VALUES (102, 7, 'Maier', 'Ben', 10, 'A', '1975-11-02 00:00:00', '2018-09-15 00:00:00', 99999999, '9143', '65170839J004', '1111', 0, 0, 0, 0, 0)",
         "INSERT INTO tblLohn (persnr, Fil, MAleist01, MAleist10, MAleist11, MAleist12, MAleist16, MAleist17) VALUES (101, 7, 15, 2, 1, 0.5, 12, 14.5)",
         "INSERT INTO tblLohn (persnr, Fil, MAleist01, MAleist10, MAleist11, MAleist12, MAleist16, MAleist17) VALUES (102, 7, 12, 0, 0, 0, 10, 12)",
         "INSERT INTO tblStd (persnr, Fil, Jahr, Monat, kw, T1d, T1d_code, T2d, T2d_code, ANleist02_anz, LMonat, ZMonat, kto_vaz_vormonat, Abschlag1) VALUES (101, 7, 2024, 3, 10, 8, 'A', 7.5, 'K', 3, 160, 12.5, 4, 1)",
+        "INSERT INTO tblStd (persnr, Fil, Jahr, Monat, kw, T1d, T1d_code) VALUES (102, 7, 2024, 3, 10, 4, 'A')",
         "INSERT INTO tblLohnZeiten (persnr, Fil, Jahr, Monat, Algorithmus, Lohnstufe, Stunden) VALUES (101, 7, 2024, 3, 'AStunden', 1, 2)"}
 
     <Fact>
@@ -24,9 +26,9 @@ Public Class RunTests
               End Sub)
 
         Assert.True(ticked)
-        Assert.Equal({New Object() {101L, "Huber", 6.0, 7.5, 8.0, 7.5, 2.0, 15.5, 14.5, 3.5, 160.0, 8.5, 3.0},
-                      New Object() {102L, "Maier", Nothing, Nothing, Nothing, Nothing, 0.0, 12.0, 12.0, 2.0, 0.0, 0.0, Nothing}},
-                     Rows("SELECT persnr, Name, AStunden, KStunden, ProdStunden, UnprodStunden, IRMAZ, Zuschlagslohn, azs31, PGLohn, LWert, KWert, ANleist02 FROM tblStdTemp ORDER BY persnr").Select(Function(r) r.Select(Function(v) If(IsDBNull(v), Nothing, v)).ToArray()).ToArray())
+        Assert.Equal({New Object() {101L, "Huber", 6.0, 7.5, 8.0, 7.5, 2.0, 15.5, 14.5, 3.5, 160.0, 8.5, 3.0, -1.0},
+                      New Object() {102L, "Maier", 4.0, 0.0, 4.0, 0.0, 0.0, 12.0, 12.0, 2.0, 0.0, 0.0, 0.0, 0.0}},
+                     Rows("SELECT persnr, Name, AStunden, KStunden, ProdStunden, UnprodStunden, IRMAZ, Zuschlagslohn, azs31, PGLohn, LWert, KWert, ANleist02, ANleist06 FROM tblStdTemp ORDER BY persnr"))
     End Sub
 
     <Fact>
@@ -92,7 +94,7 @@ Public Class RunTests
               End Sub)
 
         Assert.Contains("Personalnummer: 101 OK.", log)
-        Assert.Contains("Personalnummer: 102 " & vbCrLf & "Die BLZ 99999999 ist unbekannt.", log)
+        Assert.Contains("Personalnummer: 102 " & vbCrLf & "Die BLZ 99999999 ist unbekannt." & vbCrLf & "Die Versicherungsnummer 65170839J004 ist nicht möglich (Prüfziffer).", log)
         Assert.EndsWith("Überprüfung der Stammdaten abgeschlossen.", log)
     End Sub
 
