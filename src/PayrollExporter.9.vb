@@ -89,7 +89,7 @@ Partial Friend Class PayrollExporter
 		'Oeffnen der IMP-Datei
 		intImpFile = FreeFile
 		
-		Microsoft.VisualBasic.FileOpen(intImpFile, strImpFile, OpenMode.Binary)
+		FileOpen(intImpFile, strImpFile, OpenMode.Binary)
 		'
 		'
 		'Zählen der ersten Satzlänge
@@ -98,7 +98,7 @@ Partial Friend Class PayrollExporter
 		' Counts bytes up to and including the first line feed (byte 10), so "ABC" + CR + LF gives
 		' 5. With no line feed it ends at the file length plus one.
 		Do Until EOF(intImpFile)
-			Microsoft.VisualBasic.FileGet(intImpFile, intZeichenCodeSatz)
+			FileGet(intImpFile, intZeichenCodeSatz)
 			If intZeichenCodeSatz = 10 Then
 				Exit Do
 				

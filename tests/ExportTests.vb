@@ -18,6 +18,7 @@ Public Class ExportTests
         "INSERT INTO tblLohnarten (LAMand, Algorithmus, Kurzel, LABez) VALUES ('201', 'L/VWLAG', 'VWLAG', 'VWL AG-Anteil')"}
 
     ''' <summary>Runs "Exportieren" with the format and March 2024; returns the written lines (Nothing without file) and the boxes shown.</summary>
+    ''' <remarks>The files are read as Windows-1252, so "München" matches only where "ü" is the one byte FC.</remarks>
     Friend Shared Function Export(ByVal format As String, ByRef shown As List(Of String), Optional ByRef log As String = Nothing, Optional ByVal pick As Boolean = True) As String()
         Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), "export.txt")
         Dim msg As String = Nothing
@@ -30,7 +31,7 @@ Public Class ExportTests
                              msg = form.ctlMsg.Text
                          End Sub, pick:=If(pick, file, Nothing))
         log = msg
-        Return If(IO.File.Exists(file), IO.File.ReadAllLines(file), Nothing)
+        Return If(IO.File.Exists(file), IO.File.ReadAllLines(file, System.Text.Encoding.GetEncoding(1252)), Nothing)
     End Function
 
     <Fact>

@@ -2,7 +2,7 @@ Imports System.Windows.Forms
 
 Public Class ImportTests
 
-    Private Const Staff1 As String = "persnr=101|Fil=7|name=Huber|vorname=Anna|geb=1980-05-17|ein=2015-04-01|BefristetBis=2024-1-5|geschl=w|kinder=0.5|blz=10010010|DatumAbmahnung=2020-02-03"
+    Private Const Staff1 As String = "persnr=101|Fil=7|name=Müller|vorname=Anna|ort=München|geb=1980-05-17|ein=2015-04-01|BefristetBis=2024-1-5|geschl=w|kinder=0.5|blz=10010010|DatumAbmahnung=2020-02-03"
     Private Const Staff2 As String = "persnr=102|Fil=7|name=Maier|vorname=Ben|geb=1975-11-02|ein=2018-09-15|geschl=m|kinder=1|blz=20020020"
     ' The Stammdaten tab shows this employee (branch 5) until the next staff import.
     Private Const StaffRow As String = "INSERT INTO tblPTemp (persnr, Fil, name) VALUES (301, 5, 'Huber')"
@@ -23,9 +23,9 @@ Public Class ImportTests
 
         Assert.Equal("2", count)
         Assert.Equal("7", fil)
-        Dim staff As List(Of Object()) = Rows("SELECT persnr, name, geb, kinder, BefristetBis, blz FROM tblPTemp ORDER BY persnr")
+        Dim staff As List(Of Object()) = Rows("SELECT persnr, name, geb, kinder, BefristetBis, blz, ort FROM tblPTemp ORDER BY persnr")
         Assert.Equal(2, staff.Count)
-        Assert.Equal({101L, "Huber", #5/17/1980#, 0.5, DBNull.Value, 10010010L}, staff(0))
+        Assert.Equal({101L, "Müller", #5/17/1980#, 0.5, DBNull.Value, 10010010L, "München"}, staff(0))
         Assert.Equal(1.0, staff(1)(3))
         Dim leavers As List(Of Object()) = Rows("SELECT persnr, Fil, DatumAbmahnung FROM tblPAustritt ORDER BY persnr")
         Assert.Equal({101L, 7L, #2/3/2020#}, leavers(0))
@@ -157,7 +157,7 @@ Public Class ImportTests
 
         Assert.Equal(2, screens.Count)
         Assert.Contains("Nummer: 3 Feld: name Länge: 30 Inhalt:", screens(0))
-        Assert.Contains("|Huber ", screens(0))
+        Assert.Contains("|Müller ", screens(0))
         Assert.Contains("|Maier ", screens(1))
         Assert.Contains("Zeile: 2", screens(1))
     End Sub

@@ -49,7 +49,7 @@ Friend Module Ui
     End Function
 
     ''' <summary>
-    ''' Writes an import file in the Windows format after the layout table (tblJalleFenport...): one
+    ''' Writes an import file in the Windows format and code page (Windows-1252) after the layout table (tblJalleFenport...): one
     ''' line per "field=value|field=value" text, fields not named stay blank.
     ''' </summary>
     Function ImportFile(ByVal layout As String, ByVal ParamArray lines() As String) As String
@@ -67,7 +67,7 @@ Friend Module Ui
             content.Append(vbCrLf)
         Next
         Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), layout & ".INP")
-        IO.File.WriteAllText(file, content.ToString(), System.Text.Encoding.ASCII)
+        IO.File.WriteAllText(file, content.ToString(), System.Text.Encoding.GetEncoding(1252))
         Return file
     End Function
 
