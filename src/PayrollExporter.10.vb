@@ -20,7 +20,7 @@ Partial Friend Class PayrollExporter
         Dim rec As New ADODB.Recordset
         Dim bytInChar As Byte
         Dim intRowSize, intRecs As Integer
-        Dim intRows As Short
+        Dim intRows As Integer
         Dim errPos As Short
         Dim strSql As String
         Dim lngId As Short
@@ -65,6 +65,7 @@ Partial Friend Class PayrollExporter
         If My.Forms.frmLohnEx1.ctlFormatUnix.Checked = True Then lngFldLen = 1
 
         'Zeilenlänge des Imports ermitteln (Ende per Linefeed)
+        errPos = 3
         intFiles = FreeFile()
         FileOpen(intFiles, strImpFile, OpenMode.Binary)
         ' Starting at 1 makes the count include the terminating LF. For example, "ABC" + CR + LF
@@ -97,6 +98,7 @@ Partial Friend Class PayrollExporter
         If rec.EOF Then
             fld = MsgBox("Die Zeilenlänge " & intRowSize & " ist nicht kompatibel zu diesem Dateiformat!", MsgBoxStyle.OkCancel + MsgBoxStyle.Critical, strVersion).ToString()
             rec.Close()
+            db.ConClose()
             fktStd2ImpProc = ""
             Exit Function
         End If
@@ -176,7 +178,7 @@ Partial Friend Class PayrollExporter
             Case 2 '-> Windows: CR+LF pro Zeile
                 z = z + 2
         End Select
-        ' Converting to Short rounds to the nearest whole number. For example, a 3400-byte file
+        ' Converting to Integer rounds to the nearest whole number. For example, a 3400-byte file
         ' with z = 34 gives 100 rows, and a trailing partial line longer than half a row still
         ' counts as one.
         intRows = FileLen(strImpFile) / z
@@ -228,9 +230,10 @@ Partial Friend Class PayrollExporter
         Do While Not EOF(intFiles)
             errPos = 5
             ' File positions start at 1, so record n begins at n * z + 1. For example, with z = 34
-            ' the second record starts at byte 35.
+            ' the second record starts at byte 35. A last record without its line end is read up
+            ' to the end of the file.
             Seek(intFiles, intRecs * z + 1)
-            varLine = InputString(intFiles, z)
+            varLine = InputString(intFiles, Math.Min(z, FileLen(strImpFile) - intRecs * z))
 
             'Tabelle tblJalleFenportStd2 auslesen
             w = 0
@@ -241,11 +244,10 @@ Partial Friend Class PayrollExporter
             rec.Open(strSql, db.conMDB, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
             Do
                 fld = rec.Fields("Type").Value
-                ' An empty Type ends field parsing for this record. Fields read before that point
-                ' are still stored.
+                ' An empty Type stops the import with its message.
                 If fld & "" = "" Then
                     errPos = 8
-                    Exit Do
+                    GoTo Std2Err
                 End If
 
                 strType = fld
@@ -311,7 +313,7 @@ Partial Friend Class PayrollExporter
                 fld = rec.Fields("Contd").Value
                 If fld & "" = "" Then
                     errPos = 7
-                    Exit Do
+                    GoTo Std2Err
                 End If
 
                 strFeld = fld
@@ -390,9 +392,10 @@ Partial Friend Class PayrollExporter
         Exit Function
 
 ' Each errPos value names the stage that failed. errPos 2 stays in force from clearing the table
-' through the row-length checks, so a failure anywhere in that span shows the table-clearing
-' message.
+' through the row-length checks, except while the first line is measured (3), so a failure
+' anywhere else in that span shows the table-clearing message.
 Std2Err:
+        FileClose(intFiles)
         db.ConClose()
 
         If errPos = 1 Then

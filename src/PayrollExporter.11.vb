@@ -24,7 +24,7 @@ Partial Friend Class PayrollExporter
 		Dim lngRecLen As Integer
 		Dim r As Short
 		Dim lngLohnLen As Integer
-		Dim intAnzBuch As Short
+		Dim intAnzBuch As Integer
 		Dim intFileNr As Integer
 		Dim strSQL As String
 		Dim v As Object
@@ -71,6 +71,7 @@ Partial Friend Class PayrollExporter
 		If frmLohnEx1.ctlFormatUnix.Checked = True Then intFileFormat = 1
 		
 		'Zeilenlänge der Input-Datei bestimmen
+		ID = 3
 		intFileNr = FreeFile()
 		FileOpen(intFileNr, strImpFile, OpenMode.Binary)
 		' The count starts at 1 so that the LF byte is included. Example: "ABC" followed by LF
@@ -94,6 +95,7 @@ Partial Friend Class PayrollExporter
 		If rst.EOF = True Then
 			rc = MsgBox("Die Zeilenlänge " & lngRecLen & " ist nicht kompatibel zu diesem Dateiformat!", MsgBoxStyle.OkCancel + MsgBoxStyle.Critical, LohnExHelpers.strVersion).ToString()
 			rst.Close()
+			rstMDB.ConClose()
 			fktLohnImpProc = ""
 			Exit Function
 		End If
@@ -184,6 +186,7 @@ Partial Friend Class PayrollExporter
 			' length.
 			rc = MsgBox("ACHTUNG: Die erwartete Zeilenlänge (" & lngLohnLen & ") stimmt nicht mit der tatsächlichen Zeilenlänge (" & lngRecLen & ") überein!" & Chr(13) & "BITTE ÜBERPRÜFEN SIE DAS DATEIFORMAT!", MsgBoxStyle.OkCancel + MsgBoxStyle.Critical, LohnExHelpers.strVersion)
 			If rc = MsgBoxResult.Cancel Then
+				rstMDB.ConClose()
 				fktLohnImpProc = 0
 				Exit Function
 			End If
@@ -209,9 +212,10 @@ Partial Friend Class PayrollExporter
 			ID = 5 'Liest einen Zeilen ein
 			' Each record is read at its absolute 1-based byte position, so the line terminator is
 			' skipped without being parsed. Example: with a record length of 101, the third record
-			' (lngAnz = 2) starts at byte 203.
+			' (lngAnz = 2) starts at byte 203. A last line without its line end is read up to the
+			' end of the file.
 			Seek(intFileNr, lngAnz * lngLohnLen + 1) 'Go to record(row) number x
-			strTemp = InputString(intFileNr, lngLohnLen)
+			strTemp = InputString(intFileNr, Math.Min(lngLohnLen, FileLen(strImpFile) - lngAnz * lngLohnLen))
 			intStelle = 0
 			r = 1
 			' ORDER BY LfdNr fixes the field order within a line. The earlier pass only sums
@@ -220,11 +224,10 @@ Partial Friend Class PayrollExporter
 			rst.Open(strSQL, rstMDB.conMDB, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockOptimistic)
 			Do
 				rc = rst.Fields("Type").Value
-				' An empty Type ends parsing of this line, and the remaining layout rows are
-				' skipped.
+				' An empty Type stops the import with its message.
 				If rc & "" = "" Then
 					ID = 8
-					Exit Do
+					GoTo Err_Renamed
 				End If
 				strFeldAlt = rc
 				Select Case strFeldAlt
@@ -289,7 +292,7 @@ Partial Friend Class PayrollExporter
 				rc = rst.Fields("Contd").Value
 				If rc & "" = "" Then
 					ID = 7
-					Exit Do
+					GoTo Err_Renamed
 				End If
 				
 				strFeld = rc
@@ -365,6 +368,8 @@ Partial Friend Class PayrollExporter
 		Exit Function
 		
 Err_Renamed: 
+		FileClose(intFileNr)
+		rstMDB.ConClose()
 		
 		'Bestimmt die Fehlerart
 		Select Case ID
@@ -405,6 +410,6 @@ Err_Renamed:
 		
 		'Meldet den Fehler
 		rc = MsgBox(strTemp & Chr(13) & "Fehler-ID=" & ID, MsgBoxStyle.Exclamation, LohnExHelpers.strVersion)
-		fktLohnImpProc = 0
+		fktLohnImpProc = ID
 	End Function
 End Class

@@ -23,7 +23,7 @@ Partial Friend Class PayrollExporter
         Dim intFelder As Short 'Anzahl Felder des Datensatzes
         Dim intVerRowSize As Short
         Dim intnFile As Integer 'Number of the Import File
-        Dim intRows As Short 'Anzahl zu verarbeitender Zeilen
+        Dim intRows As Integer 'Anzahl zu verarbeitender Zeilen
         Dim intPosMDB As Short
         Dim intPosInp As Short
         Dim strMDBTyp As String
@@ -78,6 +78,7 @@ Partial Friend Class PayrollExporter
         If frmLohnEx1.ctlFormatUnix.Checked Then intVerRowSize = 1
 
         'Länge einer Datenzeile in Bytes ermitteln:
+        intPosMDB = 3
         intnFile = FreeFile()
         FileOpen(intnFile, strImpFile, OpenMode.Binary)
         ' Starting at 1 makes the count include the LF byte itself. "ABC" followed by CR LF gives
@@ -101,6 +102,7 @@ Partial Friend Class PayrollExporter
         If rsTemp.EOF Then
             intMsgBox = MsgBox("Die Zeilenlänge " & CStr(intLen) & " ist nicht kompatibel zu diesem Dateiformat!", MsgBoxStyle.OkCancel Or MsgBoxStyle.Critical, strVersion).ToString
             rsTemp.Close()
+            objMDB.ConClose()
             fktSAbrImpProc = ""
             Exit Function
         End If
@@ -187,9 +189,9 @@ Partial Friend Class PayrollExporter
                 intFldLen = intFldLen + 2 'Windows, 2 CR's
         End Select
 
-        ' CShort rounds to the nearest whole number, so a trailing partial record may count as a
-        ' row. More than 32767 rows overflow Short and raise an error.
-        intRows = CShort(FileLen(strImpFile) / intFldLen) 'Anzahl zu verarbeitender Zeilen ermitteln
+        ' CInt rounds to the nearest whole number, so a trailing partial record may count as a
+        ' row.
+        intRows = CInt(FileLen(strImpFile) / intFldLen) 'Anzahl zu verarbeitender Zeilen ermitteln
 
         'FehlerCheck:
         If intLen <= 2 Then
@@ -240,8 +242,9 @@ Partial Friend Class PayrollExporter
             ' intFldLen must match the real line length.
             Seek(intnFile, intCounter * intFldLen + 1)
             ' The slice includes the terminator bytes at its end. Field offsets never reach them,
-            ' because intFldLen counts them after all the field widths.
-            varWerteZeile = InputString(intnFile, intFldLen)
+            ' because intFldLen counts them after all the field widths. A last line without its
+            ' terminator is read up to the end of the file.
+            varWerteZeile = InputString(intnFile, Math.Min(intFldLen, FileLen(strImpFile) - intCounter * intFldLen))
 
             intFelder = 0
             intPosInp = 1
@@ -254,9 +257,8 @@ Partial Friend Class PayrollExporter
 
                 'Typ bestimmen, Länge ermitteln:
                 varTemp = rsTemp.Fields("Type").Value
-                ' An empty Type or Contd ends field reading for this line. The line is still
-                ' stored with the fields read so far.
-                If varTemp & "" = "" Then intPosMDB = 8 : Exit Do
+                ' An empty Type or Contd stops the import with its message.
+                If varTemp & "" = "" Then intPosMDB = 8 : GoTo PROC_ERR
                 strMDBTyp = CStr(varTemp)
                 Select Case strMDBTyp
                     Case "N"
@@ -319,7 +321,7 @@ Partial Friend Class PayrollExporter
 
                 'Zeile auslesen:
                 varTemp = rsTemp.Fields("Contd").Value
-                If varTemp & "" = "" Then intPosMDB = 7 : Exit Do
+                If varTemp & "" = "" Then intPosMDB = 7 : GoTo PROC_ERR
                 strFeldName = CStr(varTemp)
                 'Values:
                 intPosMDB = 9
@@ -379,6 +381,8 @@ Partial Friend Class PayrollExporter
         Exit Function
 ' Any error ends here with a message box naming the error ID, and the function still returns 0.
 PROC_ERR:
+        FileClose(intnFile)
+        objMDB.ConClose()
         Select Case intPosMDB
             Case 1
                 strTemp = "Die MDB-Datei " & LohnExHelpers.strMDBFile & " kann nicht geöffnet werden."

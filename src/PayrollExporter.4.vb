@@ -113,6 +113,7 @@ Partial Friend Class PayrollExporter
 
 
         ' Zeilenlänge der Datei ermitteln
+        lngRSeq = 3
         lngRetVal = FreeFile()
         FileOpen(lngRetVal, strImpFile, OpenMode.Binary)
         ' Starts at 1 so the LF byte is counted. For example, "ABC" followed by LF gives 4, and in
@@ -147,6 +148,7 @@ Partial Friend Class PayrollExporter
             ' The button pressed is ignored, so both OK and Cancel stop the import.
             XXX = MsgBox("Die Zeilenlänge " & lngZeilenlaenge & " ist nicht kompatibel zu diesem Dateiformat!", MsgBoxStyle.OkCancel + MsgBoxStyle.Critical, strVersion).ToString
             rs.Close()
+            MDB.ConClose()
             fktLAImpProc = ""
             Exit Function
         End If
@@ -258,6 +260,7 @@ Partial Friend Class PayrollExporter
         If lngZeilenlaenge <> lngSummeLen Then
             XXX = MsgBox("ACHTUNG: " & "Die erwartete Zeilenlänge (" & lngSummeLen & ") stimmt nicht mit der tatsächlichen Zeilenlänge (" & lngZeilenlaenge & ") überein!" & Chr(13) & "BITTE ÜBERPRÜFEN SIE DAS DATEIFORMAT!", MsgBoxStyle.OkCancel + MsgBoxStyle.Critical, strVersion)
             If XXX = MsgBoxResult.Cancel Then
+                MDB.ConClose()
                 fktLAImpProc = 0
                 Exit Function
             End If
@@ -304,8 +307,8 @@ Partial Friend Class PayrollExporter
 
             ' zeiger auf altuellen datensatz
             Seek(lngRetVal, (lngCountLA * lngSummeLen) + 1)
-            ' Zeile einlesen
-            z = InputString(lngRetVal, lngSummeLen)
+            ' Zeile einlesen, die letzte ohne Zeilenende bis zum Dateiende
+            z = InputString(lngRetVal, Math.Min(lngSummeLen, FileLen(strImpFile) - lngCountLA * lngSummeLen))
 
             '*************************************************
 
@@ -318,12 +321,10 @@ Partial Friend Class PayrollExporter
             rs.Open(strSQL, MDB.conMDB, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockOptimistic)
             Do
                 XXX = rs.Fields("Type").Value
-                ' An empty Type ends this record's fields without raising an error. lngRSeq is
-                ' overwritten further on.
                 If XXX & "" = "" Then
                     lngRSeq = 8
                     ' Abbruch, wenn kein Feldtyp existiert
-                    Exit Do
+                    GoTo Error1
                 End If
 
                 strFormat = XXX
@@ -411,7 +412,7 @@ Partial Friend Class PayrollExporter
                 If XXX & "" = "" Then
                     lngRSeq = 7
                     ' Abbruch, wenn kein Feldname existiert
-                    Exit Do
+                    GoTo Error1
                 End If
 
                 strValue = XXX
@@ -517,6 +518,8 @@ Partial Friend Class PayrollExporter
 
 
 Error1:
+        FileClose(lngRetVal)
+        MDB.ConClose()
         ' The message depends on the last step number set before the failure.
         Select Case lngRSeq
             Case 1
@@ -558,7 +561,7 @@ Error1:
 
         XXX = MsgBox(strMsg & Chr(13) & "Fehler-ID=" & lngRSeq, MsgBoxStyle.Exclamation, strVersion)
 
-        fktLAImpProc = 0
+        fktLAImpProc = ""
         Exit Function
 
     End Function

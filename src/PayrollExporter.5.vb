@@ -30,7 +30,7 @@ Partial Friend Class PayrollExporter
         Dim strLine As Object
         Dim retVal As Object
         Dim intFormat As Short
-        Dim intLen As Short
+        Dim intLen As Integer
         Dim intLenRecord As Integer
         Dim hin As Integer
         Dim b As Byte
@@ -75,6 +75,7 @@ Partial Friend Class PayrollExporter
         If frmLohnEx1.ctlFomatWindows.Checked Then intFormat = 2
         If frmLohnEx1.ctlFormatUnix.Checked Then intFormat = 1
 
+        i = 3
         hin = FreeFile()
         FileOpen(hin, strImpFile, OpenMode.Binary)
         'Ermitteln Zeilenlänge
@@ -99,6 +100,7 @@ Partial Friend Class PayrollExporter
         If (rdoStdTab.EOF) Then
             retVal = MsgBox("Die Zeilenlänge " & z & " ist nicht kompatibel zu diesem Dateiformat!", MsgBoxStyle.OkCancel Or MsgBoxStyle.Critical, strVersion).ToString
             rdoStdTab.Close()
+            mdlLohnEx.ConClose()
             fktStdImpProc = ""
             Exit Function
         End If
@@ -190,13 +192,14 @@ Partial Friend Class PayrollExporter
             retVal = MsgBox("ACHTUNG: Die erwartete Zeilenlänge (" & intLenRecord & ") stimmt nicht mit der tatsächlichen Zeilenlänge (" & z & ") überein!" & Chr(13) & "BITTE ÜBERPRÜFEN SIE DAS DATEIFORMAT!", MsgBoxStyle.OkCancel Or MsgBoxStyle.Critical, strVersion)
             ' OK continues the import with the computed record length despite the mismatch.
             If retVal = MsgBoxResult.Cancel Then
+                mdlLohnEx.ConClose()
                 fktStdImpProc = 0
                 Exit Function
             End If
         End If
 
-        ' The Double quotient is rounded into a Short, so a 999-byte file of 100-byte lines still
-        ' counts 10 records. A count above 32767 raises an error.
+        ' The Double quotient is rounded into an Integer, so a 999-byte file of 100-byte lines
+        ' still counts 10 records.
         intLen = FileLen(strImpFile) / intLenRecord 'Anzahl Datensätze im File
 
         i = 3
@@ -223,11 +226,12 @@ Partial Friend Class PayrollExporter
 
             ' Each record is read from its own computed offset, so every line must have exactly
             ' intLenRecord bytes. File positions start at 1, so with 100-byte lines record 0
-            ' starts at byte 1 and record 3 at byte 301.
+            ' starts at byte 1 and record 3 at byte 301. A last record without its line end is
+            ' read up to the end of the file.
             Seek(hin, intRecord * intLenRecord + 1)
 
             'Lesen eine Zeile
-            strLine = InputString(hin, intLenRecord)
+            strLine = InputString(hin, Math.Min(intLenRecord, FileLen(strImpFile) - intRecord * intLenRecord))
 
             'Treiben durch Datenfelder
             p = 0
@@ -239,11 +243,10 @@ Partial Friend Class PayrollExporter
             Do
                 'Query Typenfeld, Länge und Schlüssel
                 retVal = rdoStdTab.Fields("Type").Value
-                ' An empty Type ends the field loop. Slots not yet written keep the previous
-                ' record's values, since mdbRecord is cleared only once, before the record loop.
+                ' An empty Type stops the import with its message.
                 If retVal & "" = "" Then
                     i = 8
-                    Exit Do
+                    GoTo ErrHandler
                 End If
                 strTyp = retVal
                 Select Case strTyp
@@ -309,7 +312,7 @@ Partial Friend Class PayrollExporter
                 retVal = rdoStdTab.Fields("Contd").Value
                 If retVal & "" = "" Then
                     i = 7
-                    Exit Do
+                    GoTo ErrHandler
                 End If
                 strContd = retVal
 
@@ -399,6 +402,8 @@ Partial Friend Class PayrollExporter
 
         Exit Function
 ErrHandler:
+        FileClose(hin)
+        mdlLohnEx.ConClose()
 
         Select Case i
             Case 1

@@ -690,7 +690,9 @@ Partial Friend Class PayrollExporter
 
 err_fktStdVerarbeiten:
         ' After the message, the function ends without a Return, so the caller gets Nothing rather
-        ' than 0. The progress bar and ctlVerarbOK are left unchanged.
+        ' than 0. The progress bar and ctlVerarbOK are left unchanged. Closing the connection
+        ' opened at step 4 also closes its recordsets.
+        If i > 4 And i < 80 Then clsMDB.ConClose()
         X = MsgBox("Fehler in fktStdVerarbeiten" & Chr(13) & "Fehler-ID=" & CStr(i) & Chr(13) & Err.Description, MsgBoxStyle.Exclamation, LohnExHelpers.strVersion)
     End Function
 

@@ -87,6 +87,7 @@ Partial Friend Class PayrollExporter
 		If frmLohnEx1.ctlFormatUnix.Checked Then BreiteTyp = 1
 		'
 		'Oeffnen der IMP-Datei
+		Versions = 3
 		intImpFile = FreeFile
 		
 		FileOpen(intImpFile, strImpFile, OpenMode.Binary)
@@ -116,6 +117,7 @@ Partial Friend Class PayrollExporter
 		If rs.EOF Then
 			strReturnValue = MsgBox("Die Zeilenlänge " & CStr(intPos) & " ist nicht kompatibel zu diesem Dateiformat!", CType(MsgBoxStyle.Critical + MsgBoxStyle.OKCancel, MsgBoxStyle), strVersion)
 			rs.Close()
+			db.ConClose()
 			fktVWLImpProc = ""
 			Exit Function
 		End If
@@ -200,6 +202,7 @@ Partial Friend Class PayrollExporter
 			strMeldung = "ACHTUNG: Die erwartete Zeilenlänge (" & CStr(intRowSize) & ") stimmt nicht mit der tatsächlichen Zeilenlänge (" & CStr(intPos) & ") überein!" & Chr(13) & "BITTE ÜBERPRÜFEN SIE DAS DATEIFORMAT!"
 			varQuit = MsgBox(strMeldung, CType(MsgBoxStyle.Critical + MsgBoxStyle.OKCancel, MsgBoxStyle), strVersion)
 			If varQuit = MsgBoxResult.Cancel Then
+				db.ConClose()
 				fktVWLImpProc = 0
 				Exit Function
 				
@@ -207,7 +210,7 @@ Partial Friend Class PayrollExporter
 		End If
 		'
 		'Ermitteln der Anzahl Sätze in der IMP-Datei
-		intAnzahlSätze = CShort(FileLen(strImpFile) / intRowSize)
+		intAnzahlSätze = CInt(FileLen(strImpFile) / intRowSize)
 		'
 		'Öffnen der IMP-Datei
 		Versions = 3
@@ -226,7 +229,8 @@ Partial Friend Class PayrollExporter
 			' Reset on each line because the field loop below sets 7, 8 and 9.
 			Versions = 5
 			Seek(intImpFile, intZeilenzaehler * intRowSize + 1)
-			strEJMZeile = InputString(intImpFile, intRowSize)
+			'Die letzte Zeile ohne Zeilenende bis zum Dateiende lesen
+			strEJMZeile = InputString(intImpFile, Math.Min(intRowSize, FileLen(strImpFile) - intZeilenzaehler * intRowSize))
 			'
 			'Satz-Die Merkmale einlesen
 			Zaehler = 0
@@ -239,7 +243,7 @@ Partial Friend Class PayrollExporter
 				' strTyp = "" ist fehlerhaft!
 				If CStr(varTestWert & "") = "" Then
 					Versions = 8
-					Exit Do
+					GoTo ImpError
 				End If
 				strTyp = CStr(varTestWert)
 				'
@@ -306,7 +310,7 @@ Partial Friend Class PayrollExporter
 				' strFeld = "" ist fehlerhaft!
 				If CStr(varTestWert & "") = "" Then
 					Versions = 7
-					Exit Do
+					GoTo ImpError
 				End If
 				strFeld = CStr(varTestWert)
 				'
@@ -381,6 +385,8 @@ Partial Friend Class PayrollExporter
 		Exit Function
 		
 ImpError: 
+		FileClose(intImpFile)
+		db.ConClose()
 		' Versions holds the last step reached, so any runtime error is reported under that step's
 		' message.
 		Select Case Versions

@@ -68,7 +68,7 @@ Public Class ImportTests
 
     <Fact>
     Public Sub HoursImportFillsWeeksAndShowsTheMonth()
-        Dim count As String = Nothing, month As String = Nothing, year As String = Nothing
+        Dim count As String = Nothing, month As String = Nothing, year As String = Nothing, unterminated As String = Nothing
         NewDatabase()
         Dim file As String = ImportFile("tblJalleFenportStd", "persnr=101|Fil=7|Jahr=2024|Monat=3|kw=10|T1d=8.5|T1d_code=A", "persnr=101|Fil=7|Jahr=2024|Monat=3|kw=11|T2d=7.75|T2d_code=K")
 
@@ -79,15 +79,18 @@ Public Class ImportTests
                      count = form.ctlDatensätzeStd.Text
                      month = form.ctlStdInMonat.Text
                      year = form.ctlStdInJahr.Text
+                     CutLastLineEnd(file)
+                     form.ctlStdImpProc.PerformClick()
+                     unterminated = form.ctlDatensätzeStd.Text
                  End Sub)
 
-        Assert.Equal({"2", "3", "2024"}, {count, month, year})
+        Assert.Equal({"2", "3", "2024", "2"}, {count, month, year, unterminated})
         Assert.Equal({New Object() {10L, 8.5, "A"}, New Object() {11L, 0.0, DBNull.Value}}, Rows("SELECT kw, T1d, T1d_code FROM tblStd ORDER BY kw"))
     End Sub
 
     <Fact>
     Public Sub BookedHoursImportFillsWageTimes()
-        Dim count As String = Nothing
+        Dim count As String = Nothing, unterminated As String = Nothing
         NewDatabase()
         Dim file As String = ImportFile("tblJalleFenportStd2", "persnr=101|Fil=7|Jahr=2024|Monat=3|Algorithmus=AStunden|Lohnstufe=1|Stunden=20.5", "persnr=102|Fil=7|Jahr=2024|Monat=3|Algorithmus=KStunden|Lohnstufe=2|Stunden=4")
 
@@ -96,9 +99,12 @@ Public Class ImportTests
                      form.ctlStdImpFile.Text = file
                      form.ctlStdImpProc.PerformClick()
                      count = form.ctlDatensätzeStd.Text
+                     CutLastLineEnd(file)
+                     form.ctlStdImpProc.PerformClick()
+                     unterminated = form.ctlDatensätzeStd.Text
                  End Sub)
 
-        Assert.Equal("2", count)
+        Assert.Equal({"2", "2"}, {count, unterminated})
         Assert.Equal({New Object() {101L, "AStunden", 20.5}, New Object() {102L, "KStunden", 4.0}}, Rows("SELECT persnr, Algorithmus, Stunden FROM tblLohnZeiten ORDER BY persnr"))
     End Sub
 
@@ -125,14 +131,18 @@ Public Class ImportTests
     Public Sub EstimatedPayrollImportFillsItsTable()
         Dim shown As String() = Nothing
         NewDatabase()
-        Dim file As String = ImportFile("tblJalleFenportSAbr", "persnr=101|Fil=7|Jahr=2024|Monat=3|LA=100|SAbrLAAnzahl=160|SAbrLAWert=15.5", "persnr=102|Fil=7|Jahr=2024|Monat=3|LA=100|SAbrLAAnzahl=80.5")
+        Dim file As String = ImportFile("tblJalleFenportSAbr", "persnr=101|Fil=7|Jahr=2024|Monat=3|LA=100|SAbrLAAnzahl=160|SAbrLAWert=15.5", "persnr=102|Fil=7|Jahr=2024|Monat=3|LA=100|SAbrLAAnzahl=k.A.")
 
-        OnTab(5, Sub(form)
-                     form.ctlSAbrImpFile.Text = file
-                     form.ctlSAbrImpProc.PerformClick()
-                     shown = {form.ctlDatensätzeSAbr.Text, form.ctlSAbrFil.Text, form.ctlSAbrJahr.Text, form.ctlSAbrMonat.Text}
-                 End Sub)
+        Dim messages As List(Of String) = OnTab(5, Sub(form)
+                                                       form.ctlSAbrImpFile.Text = file
+                                                       form.ctlSAbrImpProc.PerformClick()
+                                                       ' The file that failed is corrected and read in again.
+                                                       ImportFile("tblJalleFenportSAbr", "persnr=101|Fil=7|Jahr=2024|Monat=3|LA=100|SAbrLAAnzahl=160|SAbrLAWert=15.5", "persnr=102|Fil=7|Jahr=2024|Monat=3|LA=100|SAbrLAAnzahl=80.5")
+                                                       form.ctlSAbrImpProc.PerformClick()
+                                                       shown = {form.ctlDatensätzeSAbr.Text, form.ctlSAbrFil.Text, form.ctlSAbrJahr.Text, form.ctlSAbrMonat.Text}
+                                                   End Sub)
 
+        Assert.Contains("Fehler beim Eintragen eines Datenwertes vom Typ 'T' oder 'I'." & vbCr & "Fehler-ID=1003", messages)
         Assert.Equal({"2", "7", "2024", "3"}, shown)
         Assert.Equal({New Object() {101L, "100", 160.0, 15.5}, New Object() {102L, "100", 80.5, 0.0}}, Rows("SELECT persnr, LA, SAbrLAAnzahl, SAbrLAWert FROM tblSAbr ORDER BY persnr"))
     End Sub

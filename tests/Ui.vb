@@ -71,6 +71,12 @@ Friend Module Ui
         Return file
     End Function
 
+    ''' <summary>Takes the line end off the last line of an import file.</summary>
+    Sub CutLastLineEnd(ByVal file As String)
+        Dim bytes() As Byte = IO.File.ReadAllBytes(file)
+        IO.File.WriteAllBytes(file, bytes.Take(bytes.Length - 2).ToArray())
+    End Sub
+
     ''' <summary>
     ''' Starts LohnEx through its own Main on an STA thread. Once its window (the default instance
     ''' frmLohnEx1) has loaded, runs the test's steps on it, then closes it. Returns the texts of the
