@@ -8,7 +8,7 @@ Partial Friend Class PayrollExporter
         Dim conMDB As New PayrollDatabase
         Dim RsTemp As New ADODB.Recordset
         Dim intImpFile As Integer
-        Dim intLine As Short
+        Dim intLine As Integer
         Dim bytRead As Byte
         Dim strSQL As String
         Dim iZeilenLänge As Integer
@@ -90,19 +90,23 @@ Partial Friend Class PayrollExporter
             ' measured line.
             strSQL = "SELECT MAX(VerRowSize) FROM " & strINITable & " WHERE VerRowSize<" & CStr(iZeilenLänge) & ";"
             RsTemp.Open(strSQL, conMDB.conMDB, 1, 3)
-            If RsTemp.EOF = True Then
+            ' MAX gives one row, Null when no layout is shorter.
+            If RsTemp.EOF = True OrElse IsDBNull(RsTemp.Fields(0).Value) Then
                 retval = MsgBox("Die Datei kann nicht getestet werden.", MsgBoxStyle.OKOnly + MsgBoxStyle.Information, strVersion).ToString
                 RsTemp.Close()
+                conMDB.ConClose()
                 fktStImpTest = ""
                 Exit Function
             End If
             intActualRowSize = RsTemp.Fields(0).Value
             retval = MsgBox("Die Datei wird mit dem Format '" & CStr(intActualRowSize) & "' getestet.", MsgBoxStyle.OKOnly + MsgBoxStyle.Information, strVersion).ToString
             RsTemp.Close()
-            ' Overwritten so that the ordered field query below reads the fallback layout.
+            ' Overwritten so that the ordered field query below reads the fallback layout, whose
+            ' row size is then summed from zero.
             iZeilenLänge = intActualRowSize
             strSQL = "SELECT * FROM " & strINITable & " WHERE VerRowSize=" & intActualRowSize & ";"
             RsTemp.Open(strSQL, conMDB.conMDB, 1, 3)
+            intActualRowSize = 0
         End If
 
         ' These width tables must stay equal to the ones in the display loop, or the row size and
@@ -196,6 +200,7 @@ Partial Friend Class PayrollExporter
         intLine = FileLen(strImpFile) / intActualRowSize
         If intLine = 0 Then
             retval = MsgBox("Die Importdatei ist leer.", MsgBoxStyle.OKOnly + MsgBoxStyle.Information, strVersion).ToString
+            conMDB.ConClose()
             fktStImpTest = 0
             Exit Function
         End If
@@ -224,8 +229,8 @@ Partial Friend Class PayrollExporter
             ' In die betreffende Zeile in der Import-Datei springen
             Seek(intImpFile, i * intActualRowSize + 1)
             intCounter = 5
-            ' Zeile aus der Importdatei auslesen.
-            strImportRow = InputString(intImpFile, intActualRowSize).ToString
+            ' Zeile aus der Importdatei auslesen, die letzte ohne Zeilenende bis zum Dateiende.
+            strImportRow = InputString(intImpFile, Math.Min(intActualRowSize, FileLen(strImpFile) - i * intActualRowSize)).ToString
             intCounter = 6
             intFelderZähler = 0
             ' j is the 1-based character position in the line for Mid, and it moves forward by
@@ -344,9 +349,12 @@ Partial Friend Class PayrollExporter
 
         RsTemp.Close()
         FileClose(intImpFile)
+        conMDB.ConClose()
         fktStImpTest = 0
         Exit Function
 ErrorHandler:
+        FileClose(intImpFile)
+        conMDB.ConClose()
         Select Case intCounter
             Case 1
                 strError = "Die INI-Datei " & My.Application.Info.DirectoryPath & "\tblJalleFenportStamm kann nicht gelesen werden."

@@ -19,7 +19,7 @@ Partial Friend Class PayrollExporter
     Dim iImpRow As Integer
     Dim iLine As Integer
     Dim iRow As Short
-    Dim iLineCount As Short
+    Dim iLineCount As Integer
     Dim strSQLCmd As String
     Dim strRecTyp As String
     Dim strValue As Object
@@ -119,6 +119,7 @@ Partial Friend Class PayrollExporter
     If adoRS1.EOF = True Then
       objRetVal = MsgBox("Die Zeilenlänge " & iLine & " ist nicht kompatibel zu diesem Dateiformat!", MsgBoxStyle.OkCancel + MsgBoxStyle.Critical, strVersion).ToString
       adoRS1.Close()
+      adoPM1.ConClose()
       fktStImpProc = ""
       Exit Function
     End If
@@ -206,6 +207,7 @@ Partial Friend Class PayrollExporter
     If iLine <> lngImpLineLength Then
       objRetVal = MsgBox("ACHTUNG: Die erwartete Zeilenlänge (" & lngImpLineLength & ") stimmt nicht mit der tatsächlichen Zeilenlänge (" & iLine & ") überein!" & Chr(13) & "BITTE ÜBERPRÜFEN SIE DAS DATEIFORMAT!", MsgBoxStyle.OkCancel + MsgBoxStyle.Critical, strVersion)
       If objRetVal = MsgBoxResult.Cancel Then
+        adoPM1.ConClose()
         fktStImpProc = ""
         Exit Function
       End If
@@ -221,8 +223,7 @@ Partial Friend Class PayrollExporter
     '=============================================================
 
     howBig = 11
-    ' iLineCount is FileLen divided by lngImpLineLength, rounded to a Short, e.g. 3000 / 300 = 10.
-    ' More than 32767 lines overflow and end in the handler with ID 10.
+    ' iLineCount is FileLen divided by lngImpLineLength, rounded, e.g. 3000 / 300 = 10.
     iImpRow = FreeFile()
     FileOpen(iImpRow, strImpFile, OpenMode.Input, OpenAccess.Default, OpenShare.Default, -1)
 
@@ -240,7 +241,8 @@ Partial Friend Class PayrollExporter
     Do While Not EOF(iImpRow)
       howBig = 14
       Seek(iImpRow, (iImpLine * lngImpLineLength) + 1)
-      strImpLine = InputString(iImpRow, lngImpLineLength).ToString
+      ' A last line without its line end is read up to the end of the file.
+      strImpLine = InputString(iImpRow, Math.Min(lngImpLineLength, FileLen(strImpFile) - iImpLine * lngImpLineLength)).ToString
       iRow = 0
       aktRow = 1
       ' The layout is reread for every line and ordered by LfdNr, which fixes the field order
@@ -251,10 +253,10 @@ Partial Friend Class PayrollExporter
       Do
         objRetVal = ""
         objRetVal = adoRS1.Fields("Type").Value
-        ' An empty Type, Zieltabelle or Contd ends the field list for this line.
+        ' An empty Type, Zieltabelle or Contd stops the import.
         If objRetVal & "" = "" Then
           howBig = 15
-          Exit Do
+          GoTo ErrHandler
         End If
         strRecTyp = objRetVal
         Select Case strRecTyp
@@ -320,7 +322,7 @@ Partial Friend Class PayrollExporter
         objRetVal = adoRS1.Fields("Zieltabelle").Value
         If objRetVal & "" = "" Then
           howBig = 16
-          Exit Do
+          GoTo ErrHandler
         End If
         strImpRow = objRetVal
 
@@ -328,7 +330,7 @@ Partial Friend Class PayrollExporter
         objRetVal = adoRS1.Fields("Contd").Value
         If objRetVal & "" = "" Then
           howBig = 17
-          Exit Do
+          GoTo ErrHandler
         End If
         strFeld = objRetVal
 
@@ -399,8 +401,8 @@ Partial Friend Class PayrollExporter
       frmLohnEx1.ctlMsg.Text = frmLohnEx1.ctlMsg.Text & "OK" & Chr(13) & Chr(10)
       Application.DoEvents()
 
-      If iImpLine >= iLineCount Then Exit Do
       iImpLine = iImpLine + 1
+      If iImpLine >= iLineCount Then Exit Do
     Loop
     howBig = 28
     FileClose(iImpRow)
@@ -416,6 +418,8 @@ Partial Friend Class PayrollExporter
 
     Exit Function
 ErrHandler:
+    FileClose(iImpRow)
+    adoPM1.ConClose()
     ' howBig holds the last step reached, or the code returned by StammAdd or AustrittAdd.
     objRetVal = MsgBox("Ein Fehler ist aufgetreten." & Chr(13) & "Fehler-ID=" & CStr(howBig), MsgBoxStyle.Exclamation, strVersion).ToString
     fktStImpProc = ""

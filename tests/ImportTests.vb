@@ -9,7 +9,7 @@ Public Class ImportTests
 
     <Fact>
     Public Sub StaffImportFillsStaffAndLeaversWithConvertedTypes()
-        Dim count As String = Nothing, fil As String = Nothing
+        Dim count As String = Nothing, fil As String = Nothing, unterminated As String = Nothing
         NewDatabase()
         Dim file As String = ImportFile("tblJalleFenportStamm", Staff1, Staff2)
 
@@ -19,9 +19,12 @@ Public Class ImportTests
                      form.ctlStImpProc.PerformClick()
                      count = form.ctlDatensätze.Text
                      fil = form.ctlFil.Text
+                     CutLastLineEnd(file)
+                     form.ctlStImpProc.PerformClick()
+                     unterminated = form.ctlDatensätze.Text
                  End Sub)
 
-        Assert.Equal("2", count)
+        Assert.Equal({"2", "2"}, {count, unterminated})
         Assert.Equal("7", fil)
         Dim staff As List(Of Object()) = Rows("SELECT persnr, name, geb, kinder, BefristetBis, blz, ort FROM tblPTemp ORDER BY persnr")
         Assert.Equal(2, staff.Count)
@@ -153,23 +156,31 @@ Public Class ImportTests
         NewDatabase()
         Dim file As String = ImportFile("tblJalleFenportStamm", Staff1, Staff2)
         Dim form As PayrollExport.frmLohnEx1 = Nothing
+        ' Lines longer than every layout are tested with the longest shorter one.
+        Dim wide As String = IO.Path.Combine(IO.Path.GetTempPath(), "breit.INP")
+        IO.File.WriteAllText(wide, IO.File.ReadAllText(file, Text.Encoding.GetEncoding(1252)).Replace(vbCrLf, "ZUSATZ" & vbCrLf), Text.Encoding.GetEncoding(1252))
 
-        OnTab(1, Sub(f)
-                     form = f
-                     f.ctlStamm1.Checked = True
-                     f.ctlStammImpFile.Text = file
-                     f.ctlStammTest.PerformClick()
-                 End Sub,
-                 Function(text)
-                     If text = "Nächste Zeile?" Then screens.Add(form.ctlMsg.Text)
-                     Return DialogResult.OK
-                 End Function)
+        Dim shown As List(Of String) = OnTab(1, Sub(f)
+                                                    form = f
+                                                    f.ctlStamm1.Checked = True
+                                                    f.ctlStammImpFile.Text = file
+                                                    f.ctlStammTest.PerformClick()
+                                                    f.ctlStammImpFile.Text = wide
+                                                    f.ctlStammTest.PerformClick()
+                                                End Sub,
+                                                Function(text)
+                                                    If text = "Nächste Zeile?" Then screens.Add(form.ctlMsg.Text)
+                                                    Return DialogResult.OK
+                                                End Function)
 
-        Assert.Equal(2, screens.Count)
+        Assert.Equal(4, screens.Count)
         Assert.Contains("Nummer: 3 Feld: name Länge: 30 Inhalt:", screens(0))
         Assert.Contains("|Müller ", screens(0))
         Assert.Contains("|Maier ", screens(1))
         Assert.Contains("Zeile: 2", screens(1))
+        Assert.Contains("Die Datei wird mit dem Format '1894' getestet.", shown)
+        Assert.Contains("|Müller ", screens(2))
+        Assert.Contains("Zeile: 2", screens(3))
     End Sub
 
     <Fact>
