@@ -169,6 +169,7 @@ Partial Class PayrollExporter
 			WinAK = "C:\TEMP"
 		Else
 			WinAK = CStr(regPath.GetValue("LastOutputDir"))
+			regPath.Close()
 		End If
 		
 		varLSchein = Pit_COM_DLL_1Dialogs_definst.FileSaveDialog(, , "TXT", "Stammdatenexport Datev L&G", WinAK, "LUG_STAMM.TXT").ToString
@@ -178,6 +179,7 @@ Partial Class PayrollExporter
 		' created.
 		If varLSchein & "" = "" Then
 			frmLohnEx1.ctlMsg.Text = "Stammdatenexport (L&G) abgebrochen."
+			mdb.ConClose()
 			ExportMasterData = 0
 			Exit Function
 		End If
@@ -189,6 +191,7 @@ Partial Class PayrollExporter
 			regPath = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\\MELSARIO\\LohnEx")
 		End If
 		regPath.SetValue("LastOutputDir", Pit_COM_DLL_1FileSystem_definst.SplitPath(5, fname2))
+		regPath.Close()
 		' An existing file of that name is deleted first, so each run replaces it.
 		If Pit_COM_DLL_1FileSystem_definst.FileExists(fname2) Then
 			Kill(fname2)
@@ -278,7 +281,7 @@ Partial Class PayrollExporter
 
             lng = 1019
 
-            For s = 70 To 80
+            For s = 70 To 79
 
                 lng = 1020
 
@@ -947,8 +950,8 @@ Partial Class PayrollExporter
                                             lng = 1068
                                             ' Reads the current tblPAustritt row for this
                                             ' employee. A non-empty DatumAbmahnung gives 'J',
-                                            ' otherwise 'N'.
-                                            If rspersAT.Fields.Item("DatumAbmahnung").Value.ToString <> "" Then
+                                            ' otherwise, or without such a row, 'N'.
+                                            If Not rspersAT.EOF AndAlso rspersAT.Fields.Item("DatumAbmahnung").Value.ToString <> "" Then
                                                 strDaten = strDaten & "'J'"
                                             Else
                                                 strDaten = strDaten & "'N'"
@@ -1089,7 +1092,7 @@ Partial Class PayrollExporter
                                                     lng = 1077
                                                     strDaten = strDaten & varZ1Ok & varFeld
                                                 End If
-                                            ElseIf varTab = "tblPAustritt" Then
+                                            ElseIf varTab = "tblPAustritt" AndAlso Not rspersAT.EOF Then
                                                 varTyp = .Fields.Item("Typ").Value
                                                 If varTyp = "T" Then
                                                     lng = 1078
@@ -1618,6 +1621,8 @@ Partial Class PayrollExporter
 		
 		
 ErrorHandle: 
+		FileClose(lngF)
+		If lng < 1120 Then mdb.ConClose()
 		
 		varPersNr = MsgBox("Es ist ein Fehler aufgetreten." & Chr(13) & Err.Description & Chr(13) & "Fehler-ID=" & lng, MsgBoxStyle.Exclamation, strVersion)
 		

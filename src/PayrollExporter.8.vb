@@ -108,6 +108,7 @@ Partial Friend Class PayrollExporter
             outputWorkDir = "C:\TEMP"
         Else
             outputWorkDir = HP.GetValue("LastOutputDir")
+            HP.Close()
         End If
 
         ' The folder is created before the dialog so that the dialog can open in it.
@@ -124,6 +125,7 @@ Partial Friend Class PayrollExporter
         ' is created.
         If strDatei & "" = "" Then
             frmLohnEx1.ctlMsg.Text = frmLohnEx1.ctlMsg.Text & "Bewegungsdatenexport (Datev Lohn & Gehalt) abgebrochen."
+            rstAlg.Close()
             Exit Function
         End If
         frmLohnEx1.ctlMsg.Text = "Bewegungsdatenexport (Datev Lohn & Gehalt)" & vbNewLine
@@ -136,6 +138,7 @@ Partial Friend Class PayrollExporter
         End If
         ' Only the folder part is stored, so the next export starts in the same folder.
         HP.SetValue("LastOutputDir", UpgradeSupport.Pit_COM_DLL_1FileSystem_definst.SplitPath(5, strFile))
+        HP.Close()
 
 
         ' Any existing file of that name is deleted before the new export is written.
@@ -378,10 +381,10 @@ Partial Friend Class PayrollExporter
         fktAbrBSyncLuG = 0
         Exit Function
 errTrap:
-        ' The result is 0 here just as on success, so the return value does not show whether the
-        ' export failed.
+        ' The result is the error ID, so the return value shows that the export failed.
+        FileClose(lngFreeFile)
         varTemp = MsgBox(Err.Description & vbCr & "Fehler-ID=" & CStr(errCode), MsgBoxStyle.Exclamation, strVersion)
-        fktAbrBSyncLuG = 0
+        fktAbrBSyncLuG = errCode
 
     End Function
 End Class

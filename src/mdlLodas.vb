@@ -411,7 +411,8 @@ Public Function fktStOutputDtvLodas() As Object
 
                             Else
 
-                                If objTMP = "tblPAustritt" Then
+                                ' A person without an exit record leaves these columns empty.
+                                If objTMP = "tblPAustritt" AndAlso Not rstPersAustritt.EOF Then
 
                                     varTest = .Fields("Typ").Value
                                     If varTest = "T" Then
@@ -585,12 +586,12 @@ Public Function fktStOutputDtvLodas() As Object
                                     ' 2 = Scheck
                                     ' 4 = Kasse
                                     varTest = rst.Fields("ausz").Value
-                                    ' Mapping as coded: ausz 0 gives "4", 1 gives "2" and 2 gives
-                                    ' "1". Any other value leaves the column empty.
+                                    ' ausz 0 gives "2", 1 gives "4" and 2 gives "1". Any other value
+                                    ' leaves the column empty.
                                     If varTest = 0 Then
-                                        strTMP = strTMP & "4"
-                                    ElseIf varTest = 1 Then
                                         strTMP = strTMP & "2"
+                                    ElseIf varTest = 1 Then
+                                        strTMP = strTMP & "4"
                                     ElseIf varTest = 2 Then
                                         ' Wenn Zahlungsart = Bank, dann 1 = Zahlung.
                                         strTMP = strTMP & "1"
@@ -781,7 +782,7 @@ Public Function fktStOutputDtvLodas() As Object
                                     intErrVerbose = 19061
                                     ' "0"= keine Abmahnung vorherig
                                     ' "1"= Abmahnung liegt vor
-                                    If Not rstPersAustritt.Fields("DatumAbmahnung").Value & "" = "" Then
+                                    If Not rstPersAustritt.EOF AndAlso Not rstPersAustritt.Fields("DatumAbmahnung").Value & "" = "" Then
                                         strTMP = strTMP & "1"
                                     Else
                                         strTMP = strTMP & "0"
@@ -795,7 +796,7 @@ Public Function fktStOutputDtvLodas() As Object
                                 Case "entlassungsanlass_1#psd"
 
                                     intErrVerbose = 19062
-                                    If Not rstPersAustritt.Fields("VertrwirdVerh").Value & "" = "" Then
+                                    If Not rstPersAustritt.EOF AndAlso Not rstPersAustritt.Fields("VertrwirdVerh").Value & "" = "" Then
                                         If Len(rstPersAustritt.Fields("VertrwirdVerh").Value) > 0 Then
                                             strTMP = strTMP & "'" & Mid(rstPersAustritt.Fields("VertrwirdVerh").Value, 1, 40) & "'"
                                         End If
@@ -806,7 +807,7 @@ Public Function fktStOutputDtvLodas() As Object
                                     intErrVerbose = 19063
                                     ' Grundlage für die Beendigung
                                     ' (Freifeld mit 40 Stellen)
-                                    If Not rstPersAustritt.Fields("VertrwirdVerh").Value & "" = "" Then
+                                    If Not rstPersAustritt.EOF AndAlso Not rstPersAustritt.Fields("VertrwirdVerh").Value & "" = "" Then
                                         If Len(rstPersAustritt.Fields("VertrwirdVerh").Value) > 40 Then
                                             strTMP = strTMP & "'" & Mid(rstPersAustritt.Fields("VertrwirdVerh").Value, 41, 40) & "'"
                                         End If
@@ -814,7 +815,7 @@ Public Function fktStOutputDtvLodas() As Object
                                 Case "entlassungsanlass_3#psd"
 
                                     intErrVerbose = 19064
-                                    If Not rstPersAustritt.Fields("VertrwirdVerh").Value & "" = "" Then
+                                    If Not rstPersAustritt.EOF AndAlso Not rstPersAustritt.Fields("VertrwirdVerh").Value & "" = "" Then
                                         If Len(rstPersAustritt.Fields("VertrwirdVerh").Value) > 80 Then
                                             strTMP = strTMP & "'" & Mid(rstPersAustritt.Fields("VertrwirdVerh").Value, 81, 40) & "'"
                                         End If
@@ -823,7 +824,7 @@ Public Function fktStOutputDtvLodas() As Object
                                 Case "entlassungsanlass_4#psd"
 
                                     intErrVerbose = 19065
-                                    If Not rstPersAustritt.Fields("VertrwirdVerh").Value & "" = "" Then
+                                    If Not rstPersAustritt.EOF AndAlso Not rstPersAustritt.Fields("VertrwirdVerh").Value & "" = "" Then
                                         If Len(rstPersAustritt.Fields("VertrwirdVerh").Value) > 120 Then
                                             strTMP = strTMP & "'" & Mid(rstPersAustritt.Fields("VertrwirdVerh").Value, 121, 40) & "'"
                                         End If
@@ -832,7 +833,7 @@ Public Function fktStOutputDtvLodas() As Object
                                 Case "entlassungsanlass_5#psd"
 
                                     intErrVerbose = 19066
-                                    If Not rstPersAustritt.Fields("VertrwirdVerh").Value & "" = "" Then
+                                    If Not rstPersAustritt.EOF AndAlso Not rstPersAustritt.Fields("VertrwirdVerh").Value & "" = "" Then
                                         If Len(rstPersAustritt.Fields("VertrwirdVerh").Value) > 160 Then
                                             strTMP = strTMP & "'" & Mid(rstPersAustritt.Fields("VertrwirdVerh").Value, 161, 40) & "'"
                                         End If
@@ -915,6 +916,7 @@ Public Function fktStOutputDtvLodas() As Object
 L1:
 
     ' Shows the error text and the step ID.
+    FileClose(intTexthandle)
     varTest = MsgBox(strTEMP & vbCr & Err.Description & vbCr & "Fehler-ID=" & intErrVerbose, MsgBoxStyle.Exclamation, strVersion)
 
 End Function
@@ -1377,8 +1379,6 @@ Public Function fktAbrBSyncLodas(ByRef mdb As PayrollDatabase, ByRef rstAbrechnu
                                                 intErrVerbose = 18050
                                                 dblBetrag = NZD(rstPersLohnZeiten.Fields(2).Value, 0)
 
-                                                intBuchungsschluessel = 1
-
                                                 intErrVerbose = 18051
                                                 ' transB formatieren
                                                 strTransA_String = IIf(dblTransB >= 0, "+", "") & CStr(CInt(dblTransB * 100))
@@ -1393,7 +1393,8 @@ Public Function fktAbrBSyncLodas(ByRef mdb As PayrollDatabase, ByRef rstAbrechnu
 
                                                 intErrVerbose = 18053
                                                 strTransA_String = VB6.Format(dblTransB, "0.00")
-                                                PrintLine(intTexthandle, conDatevSatznummerBewegungsdaten & ";" & VB6.Format(intP, "") & ";" & VB6.Format(Day(fktMonatBeg(lngJahr, intMonat)), "00") & "." & VB6.Format(Month(fktMonatBeg(lngJahr, intMonat)), "00") & "." & VB6.Format(Year(fktMonatBeg(lngJahr, intMonat)), "0000") & ";" & strTransA_String & ";" & VB6.Format(intBuchungsschluessel, "") & ";" & VB6.Format(rst.Fields("LAMand").Value, "") & ";" & strDATEVBetrag & ";" & strDATEVStunden & ";" & strTTGStunden & ";")
+                                                ' As in the first pass, a zero quantity writes no line.
+                                                If dblTransB <> 0 Then PrintLine(intTexthandle, conDatevSatznummerBewegungsdaten & ";" & VB6.Format(intP, "") & ";" & VB6.Format(Day(fktMonatBeg(lngJahr, intMonat)), "00") & "." & VB6.Format(Month(fktMonatBeg(lngJahr, intMonat)), "00") & "." & VB6.Format(Year(fktMonatBeg(lngJahr, intMonat)), "0000") & ";" & strTransA_String & ";" & VB6.Format(intBuchungsschluessel, "") & ";" & VB6.Format(rst.Fields("LAMand").Value, "") & ";" & strDATEVBetrag & ";" & strDATEVStunden & ";" & strTTGStunden & ";")
                                                 intErrVerbose = 18054
                                             End If
                                         Else
@@ -1415,7 +1416,7 @@ Public Function fktAbrBSyncLodas(ByRef mdb As PayrollDatabase, ByRef rstAbrechnu
 
             intErrVerbose = 18057
             intStammAnzahl = intStammAnzahl + 1
-            frmLohnEx1.ProgressBar1.Value = intStammAnzahl
+            frmLohnEx1.ProgressBar1.Value = Math.Min(intStammAnzahl, frmLohnEx1.ProgressBar1.Maximum)
             rstAbrechnungsdaten.MoveNext()
         Loop
 
@@ -1445,6 +1446,7 @@ Public Function fktAbrBSyncLodas(ByRef mdb As PayrollDatabase, ByRef rstAbrechnu
 L0:
 
     ' Errors also return 0, so the return value never tells the caller that the export failed.
+    FileClose(intTexthandle)
     varTest = MsgBox(strTEMP & vbCr & Err.Description & vbCr & "Fehler-ID=" & intErrVerbose, MsgBoxStyle.Exclamation, strVersion)
     fktAbrBSyncLodas = 0
 

@@ -17,6 +17,9 @@ Public Class ExportTests
         "INSERT INTO tblLohnarten (LAMand, Algorithmus, Kurzel, LABez) VALUES ('200', 'L/VWL', 'VWL', 'VWL Nettoabzug')",
         "INSERT INTO tblLohnarten (LAMand, Algorithmus, Kurzel, LABez) VALUES ('201', 'L/VWLAG', 'VWLAG', 'VWL AG-Anteil')"}
 
+    ' Maier once more as 103, with no row in tblPAustritt.
+    Private Shared ReadOnly WithoutExitRecord As String = Staff(1).Replace("(102, 1,", "(103, 1,")
+
     ''' <summary>Runs "Exportieren" with the format and March 2024; returns the written lines (Nothing without file) and the boxes shown.</summary>
     ''' <remarks>The files are read as Windows-1252, so "München" matches only where "ü" is the one byte FC.</remarks>
     Friend Shared Function Export(ByVal format As String, ByRef shown As List(Of String), Optional ByRef log As String = Nothing, Optional ByVal pick As Boolean = True) As String()
@@ -37,7 +40,7 @@ Public Class ExportTests
     <Fact>
     Public Sub DatevLuGWritesAClientAndARecordSetPerEmployee()
         Dim shown As List(Of String) = Nothing, log As String = Nothing
-        NewDatabase(Staff)
+        NewDatabase(Staff.Concat({WithoutExitRecord}).ToArray())
 
         Dim lines As String() = Export("Datev L&G", shown, log)
 
@@ -53,13 +56,14 @@ Public Class ExportTests
                       "[Mitarbeiter]", "4;102"}, lines.SkipWhile(Function(l) l <> "[Mandant]").Take(17))
         Assert.Contains("11;03/2024;1;;;0,0;'2741';", lines)
         Assert.Contains("14;15.09.2018;30.06.2024;03/2024;03/2024;'Gehalt';0,00;40,00;'J';5;1;'J';'Befristung endet'", lines)
-        Assert.EndsWith("Personalnummer: 102 (Bestand)...OK" & vbCrLf & "2 Datensätze erfolgreich exportiert.", log)
+        Assert.Contains("14;15.09.2018;30.06.2024;03/2024;03/2024;'Gehalt';0,00;40,00;'J';5;1;'N';", lines)
+        Assert.EndsWith("Personalnummer: 103 (Bestand)...OK" & vbCrLf & "3 Datensätze erfolgreich exportiert.", log)
     End Sub
 
     <Fact>
     Public Sub DatevLodasWritesOneLinePerRecordAndEmployee()
         Dim shown As List(Of String) = Nothing, log As String = Nothing
-        NewDatabase(Staff)
+        NewDatabase(Staff.Concat({WithoutExitRecord}).ToArray())
 
         Dim lines As String() = Export("Datev LODAS", shown, log)
 
@@ -75,7 +79,9 @@ Public Class ExportTests
                       "1;102;'Maier';'Ben';02.11.1975;0;0;'Am Hang';'3a';;1010;'Wien';'A';15.09.2018;30.06.2024;",
                       "2;102;1;1;1;1;0021;100,00;12345678;521;;1;'TK';",
                       "3;102;3;;1;;2741;;"}, lines.SkipWhile(Function(l) l <> "[Stammdaten]").Take(9))
-        Assert.EndsWith("2 Datensätze erfolgreich exportiert.", log)
+        Assert.Contains("4;102;2;20050550;'987654';;", lines)
+        Assert.Contains("5;103;;;40,00;1;2;0;;;;", lines)
+        Assert.EndsWith("3 Datensätze erfolgreich exportiert.", log)
     End Sub
 
     <Fact>
