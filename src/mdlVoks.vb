@@ -78,6 +78,8 @@ Partial Module mdlVoks
             lngMonat = CInt(varStr)
         Else
             varStr = MsgBox("Bitte geben Sie den Monat an!", vbInformation, strVersion)
+            mdb.ConClose()
+            Exit Function
         End If
         ' state year
         varStr = frmLohnEx1.ctlJahr.Text
@@ -85,6 +87,8 @@ Partial Module mdlVoks
             lngJahr = CInt(varStr)
         Else
             varStr = MsgBox("Bitte geben Sie das Jahr an!", vbInformation, strVersion)
+            mdb.ConClose()
+            Exit Function
         End If
 
         ' Tabelle Personalstamm
@@ -627,10 +631,12 @@ Partial Module mdlVoks
                 End If
                 ' set create/change info
                 intCount = 5125
-                ' Both the creation and the change stamp are set to today and the version text
-                ' on every export, for new and existing rows alike.
-                rstPersonalstamm.Fields("AngelegtAm").Value = Today
-                rstPersonalstamm.Fields("Angelegtvon").Value = strVersion
+                ' The creation stamp is set on new rows (EditMode 2, dbEditAdd), the change stamp
+                ' on every export.
+                If rstPersonalstamm.EditMode = 2 Then
+                    rstPersonalstamm.Fields("AngelegtAm").Value = Today
+                    rstPersonalstamm.Fields("Angelegtvon").Value = strVersion
+                End If
                 rstPersonalstamm.Fields("GeaendertAm").Value = Today
                 rstPersonalstamm.Fields("GeaendertVon").Value = strVersion
                 intCount = 5126
@@ -695,13 +701,14 @@ ErrorProc:
         ' ErrorProc does not resume. The function ends here with its result left at Nothing,
         ' which callers can tell apart from the 0 returned on success.
         varStr = MsgBox(strDS & vbCr & Err.Description & vbCr & "Fehler-ID=" & intCount, MsgBoxStyle.Exclamation, strVersion)
+        Call fktVoksConnect(lngStammFil, False, lngJahr)
     End Function
 
     ''' <summary>
     ''' Exports the tblSAbr hour totals for the month, year and StammFil on the form into
     ''' VO_Abr, VO_AbrDetails and VO_PersZeiten. Each employee with hours gets a settlement
-    ''' header, twelve monthly time rows and one detail row per matching wage type. Returns 0 on
-    ''' every path.
+    ''' header, twelve monthly time rows and one detail row per matching wage type. Returns 0, or
+    ''' the step number after an error.
     ''' </summary>
     Function fktAbrBSyncSVoks() As Object
         Dim lngJahr As Short
@@ -718,6 +725,7 @@ ErrorProc:
         Dim rstAbrDat As ADODB.Recordset = New ADODB.Recordset
         Dim rstQuery As ADODB.Recordset = New ADODB.Recordset
         Dim rstVO_Abr, rstVO_AbrDetails, rstVO_PersZeiten, rstQuery2 As dao.Recordset
+        Dim qdfMax As dao.QueryDef
         On Error GoTo ErrorProc
 
         ' Monat
@@ -726,6 +734,7 @@ ErrorProc:
             intMonat = CShort(varStr)
         Else
             varStr = MsgBox("Bitte geben Sie den Monat an!", vbInformation, strVersion)
+            Exit Function
         End If
         ' Jahr
         varStr = frmLohnEx1.ctlJahr.Text
@@ -733,6 +742,7 @@ ErrorProc:
             lngJahr = CInt(varStr)
         Else
             varStr = MsgBox("Bitte geben Sie das Jahr an!", vbInformation, strVersion)
+            Exit Function
         End If
         ' connect to Access-Database
         Call mdb.ConInit(strMDBFile, "<DB_PASSWORD>")
@@ -858,14 +868,18 @@ ErrorProc:
                                 intCount = 5221
                                 rstVO_Abr.AddNew()
                                 ' letzte vergebene Lfd-Nr. für Abr bestimmen
-                                strSQL = "SELECT MAX([Lfd Nr]) FROM VO_Abr;"
-                                rstQuery2 = dbDAO.OpenRecordset(strSQL, dao.RecordsetTypeEnum.dbOpenDynaset, dao.RecordsetOptionEnum.dbSeeChanges, dao.LockTypeEnum.dbOptimistic)
+                                qdfMax = dbDAO.CreateQueryDef("", "PARAMETERS pJahr Short; SELECT MAX([Lfd Nr]) FROM VO_Abr WHERE [Jahr]=[pJahr];")
+                                qdfMax.Parameters("pJahr").Value = lngJahr
+                                rstQuery2 = qdfMax.OpenRecordset(dao.RecordsetTypeEnum.dbOpenDynaset, dao.RecordsetOptionEnum.dbSeeChanges, dao.LockTypeEnum.dbOptimistic)
                                 varStr = rstQuery2.Fields(0).Value
-                                ' The highest Lfd Nr in VO_Abr must be at least year × 10 + 1.
+                                ' The year's first header follows year × 10, so it gets
+                                ' year × 10 + 1.
+                                If IsDBNull(varStr) Then varStr = lngJahr * 10
+                                ' The highest Lfd Nr of the year must be at least year × 10.
                                 ' A lower value is treated as an inconsistent database, and
                                 ' the jump to ErrorProc ends the whole run, not just this
                                 ' employee.
-                                If CInt(varStr) < lngJahr * 10 + 1 Then
+                                If CInt(varStr) < lngJahr * 10 Then
                                     ' Rueckmeldung • Ausgabe
                                     frmLohnEx1.ctlMsg.Text = frmLohnEx1.ctlMsg.Text & "Lohndatenbank inkonsistent (Lfd Nr)."
                                     GoTo ErrorProc
@@ -873,8 +887,7 @@ ErrorProc:
                                 rstQuery2.Close()
                                 ' The first four characters are kept and the rest is increased
                                 ' by one and appended, e.g. 20001 becomes 20002 and 200012
-                                ' becomes 200013. MAX is taken over the whole table, not per
-                                ' employee or year.
+                                ' becomes 200013. MAX is taken over the year's headers.
                                 lngVO_AbrLfdNr = CInt(Left(varStr, 4) & (CInt(Mid(varStr, 5)) + 1))
                                 intCount = 5222
                                 rstVO_Abr.Fields("Lfd Nr").Value = lngVO_AbrLfdNr
@@ -945,12 +958,12 @@ ErrorProc:
                                             intCount = 5233
                                             'letzte vergebene Lfd-Nr. für Abr-Details bestimmen
                                             intCount = 5235
-                                            ' Here the next Position comes from the highest
-                                            ' Position in the whole VO_AbrDetails table, not per
-                                            ' settlement as in fktAbrBSyncVoks. A Null MAX
-                                            ' starts at 1.
-                                            strSQL = "SELECT MAX([position]) FROM VO_AbrDetails;"
-                                            rstQuery2 = dbDAO.OpenRecordset(strSQL, dao.RecordsetTypeEnum.dbOpenDynaset, dao.RecordsetOptionEnum.dbSeeChanges, dao.LockTypeEnum.dbOptimistic)
+                                            ' The next Position comes from the highest Position
+                                            ' of this settlement, as in fktAbrBSyncVoks. A Null
+                                            ' MAX starts at 1.
+                                            qdfMax = dbDAO.CreateQueryDef("", "PARAMETERS pLfdNr Long; SELECT MAX([position]) FROM VO_AbrDetails WHERE [Lfd-Nr Abrechnung]=[pLfdNr];")
+                                            qdfMax.Parameters("pLfdNr").Value = lngVO_AbrLfdNr
+                                            rstQuery2 = qdfMax.OpenRecordset(dao.RecordsetTypeEnum.dbOpenDynaset, dao.RecordsetOptionEnum.dbSeeChanges, dao.LockTypeEnum.dbOptimistic)
                                             varStr = rstQuery2.Fields(0).Value
                                             'letzte Position für Abrechnung ermitteln
                                             If IsDBNull(varStr) Then
@@ -1037,15 +1050,16 @@ ErrorProc:
             rstVO_Abr.Close()
             rstLohnarten.Close()
             intCount = 5245
+            Call fktVoksConnect(lngStammFil, False, lngJahr)
         End If
         fktAbrBSyncSVoks = 0
         Exit Function
 
 ErrorProc:
-        ' ErrorProc shows only the step number, without the error description, and returns 0
-        ' like the success path, so the return value does not reveal a failure.
-        varStr = MsgBox(strErrMsg & vbCr & "Fehler-ID=" & intCount, MsgBoxStyle.Exclamation, strVersion)
-        fktAbrBSyncSVoks = 0
+        ' ErrorProc shows the error description and the step number, and returns the step
+        ' number, so the return value reveals a failure.
+        varStr = MsgBox(strErrMsg & vbCr & Err.Description & vbCr & "Fehler-ID=" & intCount, MsgBoxStyle.Exclamation, strVersion)
+        fktAbrBSyncSVoks = intCount
     End Function
 
     ''' <summary>
@@ -1061,6 +1075,7 @@ ErrorProc:
         Dim rstLohnarten As ADODB.Recordset = New ADODB.Recordset
         Dim rstQuery As ADODB.Recordset = New ADODB.Recordset ' Temp-Recordset für die Lohnarten 'Überstunden'
         Dim rstVO_Abr, rstVO_AbrDetails, rstQuery2 As dao.Recordset
+        Dim qdfMax As dao.QueryDef
         Dim rstLohn As ADODB.Recordset = New ADODB.Recordset
         Dim rstVO_Pers, rstVO_PersZeiten As dao.Recordset
         Dim rstPers As ADODB.Recordset = New ADODB.Recordset ' Personalstammdaten
@@ -1313,13 +1328,15 @@ ErrorProc:
                             intCount = 17030
                             rstVO_Abr.AddNew()
                             ' letzte vergebene Lfd-Nr. für Abr bestimmen
-                            strSQL = "SELECT MAX([Lfd Nr]) FROM VO_Abr;"
-                            rstQuery2 = dbDAO.OpenRecordset(strSQL, dao.RecordsetTypeEnum.dbOpenDynaset, dao.RecordsetOptionEnum.dbSeeChanges, dao.LockTypeEnum.dbOptimistic)
+                            qdfMax = dbDAO.CreateQueryDef("", "PARAMETERS pJahr Short; SELECT MAX([Lfd Nr]) FROM VO_Abr WHERE [Jahr]=[pJahr];")
+                            qdfMax.Parameters("pJahr").Value = lngJahr
+                            rstQuery2 = qdfMax.OpenRecordset(dao.RecordsetTypeEnum.dbOpenDynaset, dao.RecordsetOptionEnum.dbSeeChanges, dao.LockTypeEnum.dbOptimistic)
                             varStr = rstQuery2.Fields(0).Value
                             rstQuery2.Close()
+                            If IsDBNull(varStr) Then varStr = lngJahr * 10
                             ' Same check as at 705. Here the temporary recordset is already
                             ' closed before the jump.
-                            If CInt(varStr) < lngJahr * 10 + 1 Then
+                            If CInt(varStr) < lngJahr * 10 Then
                                 frmLohnEx1.ctlMsg.Text = frmLohnEx1.ctlMsg.Text & "Lohndatenbank inkonsistent (Lfd Nr)."
                                 GoTo ErrorProc
                             End If
@@ -1336,6 +1353,8 @@ ErrorProc:
                     End If
                     rstVO_Abr.Fields("Gesperrt").Value = False
                     rstVO_Abr.Update()
+                    ' After AddNew and Update DAO stands on the record before; back to this header.
+                    rstVO_Abr.FindFirst("[Lfd Nr] = " & lngVO_AbrLfdNr)
                     intCount = 17032
                     ' Abgerechnet = 0 means not yet settled. Only a settled month leads to the
                     ' overwrite questions below.
@@ -1369,6 +1388,7 @@ ErrorProc:
                                     ' processed in this run stay exported.
                                     rstVO_Abr.Close()
                                     rstVO_AbrDetails.Close()
+                                    rstVO_PersZeiten.Close()
                                     rstVWL.Close()
                                     rstPers.Close()
                                     rstLohn.Close()
@@ -1589,25 +1609,25 @@ ErrorProc:
                                                                 intCount = 17062
                                                                 rstVO_AbrDetails.Fields("Anzahl").Value = CInt(rstAbrechnungsdaten.Fields(varKeyValue).Value * 100) / 100
                                                                 rstVO_AbrDetails.Fields("BETRAG").Value = CDec((rstLohn.Fields("MAleist01").Value + rstLohn.Fields("MAleist11").Value) * rstLohnarten.Fields("TransA").Value / 100 + rstLohnarten.Fields("TransB").Value)
-                                                                rstVO_AbrDetails.Fields("Druckposition").Value = 1
+                                                                rstVO_AbrDetails.Fields("Druckposition").Value = 0
                                                                 blnUPStunden = False
                                                             Case 15 ' = Zeile + T1; Anzahl=1
                                                                 intCount = 17063
                                                                 rstVO_AbrDetails.Fields("Anzahl").Value = CInt(rstAbrechnungsdaten.Fields(varKeyValue).Value * 100) / 100
                                                                 rstVO_AbrDetails.Fields("BETRAG").Value = CDec((rstLohn.Fields("MAleist01").Value + rstLohn.Fields("MAleist11").Value) * rstLohnarten.Fields("TransA").Value / 100 + rstLohnarten.Fields("TransB").Value)
-                                                                rstVO_AbrDetails.Fields("Druckposition").Value = 0
+                                                                rstVO_AbrDetails.Fields("Druckposition").Value = 1
                                                                 blnUPStunden = False
                                                             Case 16 ' = Zeile + T2; Anzahl=0
                                                                 intCount = 17064
                                                                 rstVO_AbrDetails.Fields("Anzahl").Value = CInt(rstAbrechnungsdaten.Fields(varKeyValue).Value * 100) / 100
                                                                 rstVO_AbrDetails.Fields("BETRAG").Value = CDec((rstLohn.Fields("MAleist16").Value + rstLohn.Fields("MAleist12").Value) * rstLohnarten.Fields("TransA").Value / 100 + rstLohnarten.Fields("TransB").Value)
-                                                                rstVO_AbrDetails.Fields("Druckposition").Value = 1
+                                                                rstVO_AbrDetails.Fields("Druckposition").Value = 0
                                                                 blnUPStunden = False
                                                             Case 17 ' = Zeile + T2; Anzahl=1
                                                                 intCount = 17065
                                                                 rstVO_AbrDetails.Fields("Anzahl").Value = CInt(rstAbrechnungsdaten.Fields(varKeyValue).Value * 100) / 100
                                                                 rstVO_AbrDetails.Fields("BETRAG").Value = CDec((rstLohn.Fields("MAleist16").Value + rstLohn.Fields("MAleist12").Value) * rstLohnarten.Fields("TransA").Value / 100 + rstLohnarten.Fields("TransB").Value)
-                                                                rstVO_AbrDetails.Fields("Druckposition").Value = 0
+                                                                rstVO_AbrDetails.Fields("Druckposition").Value = 1
                                                                 blnUPStunden = False
                                                             ' For an unknown BS only a message is added; the row
                                                             ' is still saved at 1335 with Bezeichnung as the
@@ -1749,10 +1769,9 @@ ErrorProc:
                         intCount = 17088
                         rstVO_Pers = dbDAO.OpenRecordset("VO_Pers", dao.RecordsetTypeEnum.dbOpenDynaset, dao.RecordsetOptionEnum.dbSeeChanges, dao.LockTypeEnum.dbOptimistic)
                         intCount = 17089
-                        ' The search uses Personal-Nr only, without Jahr or Monat, so the
-                        ' first VO_Pers row found for the employee is the one whose print flag
-                        ' is set.
-                        rstVO_Pers.FindFirst("[Personal-Nr]=" & lngPersNr)
+                        ' The search uses Personal-Nr, Jahr and Monat, the key of the staff
+                        ' export, so the print flag is set on the exported month's row.
+                        rstVO_Pers.FindFirst("[Personal-Nr]=" & lngPersNr & " AND [Jahr]=" & lngJahr & " AND [Monat]=" & intMonat)
                         intCount = 17090
                         ' If no booking cleared blnUPStunden, the print flag is switched off
                         ' and a placeholder "Leerposition" of 1 × 0.01 is booked under the key
@@ -2050,6 +2069,7 @@ ErrorProc:
             Loop
             rstVO_Abr.Close()
             rstVO_AbrDetails.Close()
+            rstVO_PersZeiten.Close()
             rstVWL.Close()
             rstPers.Close()
             rstLohn.Close()

@@ -53,6 +53,8 @@ Namespace ADODB
         Private rows As New List(Of Object())
         Private pos As Integer
         Private filterText As String = ""
+        ''' <summary>Values of the @name parameters in the query (DAO QueryDef).</summary>
+        Friend ReadOnly Arguments As New Dictionary(Of String, Object)
         Protected pending As New Dictionary(Of Integer, Object)
         Protected adding As Boolean
         Protected editing As Boolean
@@ -76,7 +78,7 @@ Namespace ADODB
             Dim db As SqliteConnection = Connect()
             Try
                 If table IsNot Nothing Then types = Jet.ColumnTypes(db, table)
-                Using cmd As New SqliteCommand(sql, db), reader As SqliteDataReader = cmd.ExecuteReader()
+                Using cmd As New SqliteCommand(sql, db), reader As SqliteDataReader = Jet.Bind(cmd, Arguments).ExecuteReader()
                     For i As Integer = 0 To reader.FieldCount - 1
                         names.Add(reader.GetName(i))
                         If Not index.ContainsKey(reader.GetName(i)) Then index.Add(reader.GetName(i), i)
@@ -343,6 +345,13 @@ Friend Module Jet
             End While
         End Using
         Return types
+    End Function
+
+    Function Bind(ByVal cmd As SqliteCommand, ByVal args As Dictionary(Of String, Object)) As SqliteCommand
+        For Each arg As KeyValuePair(Of String, Object) In args
+            cmd.Parameters.Add(New SqliteParameter(arg.Key, arg.Value))
+        Next
+        Return cmd
     End Function
 
     Sub Run(ByVal db As SqliteConnection, ByVal sql As String, ByVal ParamArray args() As Object)

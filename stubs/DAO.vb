@@ -2,6 +2,8 @@
 ' to SQLite through the ADODB stand-in's Recordset: the .mdb file is an SQLite file. Only the members
 ' LohnEx calls are here.
 Option Strict Off
+Imports System.Collections.Generic
+Imports System.Text.RegularExpressions
 Imports Mono.Data.Sqlite
 
 Namespace DAO
@@ -39,9 +41,45 @@ Namespace DAO
             Return rs
         End Function
 
+        Public Function CreateQueryDef(ByVal Name As String, ByVal SQLText As String) As QueryDef
+            Return New QueryDef(connection, SQLText)
+        End Function
+
         Public Sub Close()
             connection.Close()
         End Sub
+    End Class
+
+    ''' <summary>A query whose PARAMETERS clause declares the [names] that Parameters sets before OpenRecordset.</summary>
+    Public Class QueryDef
+        Private ReadOnly connection As ADODB.Connection
+        Private ReadOnly sql As String
+        Public ReadOnly Parameters As New Dictionary(Of String, Parameter)(StringComparer.OrdinalIgnoreCase)
+
+        Friend Sub New(ByVal connection As ADODB.Connection, ByVal SQLText As String)
+            Me.connection = connection
+            Dim m As Match = Regex.Match(SQLText, "^\s*PARAMETERS\s+([^;]+);", RegexOptions.IgnoreCase)
+            sql = SQLText.Substring(m.Length)
+            If Not m.Success Then Return
+            For Each declaration As String In m.Groups(1).Value.Split(","c)
+                Dim name As String = declaration.Trim().Split(" "c)(0).Trim("["c, "]"c)
+                Parameters.Add(name, New Parameter)
+                sql = sql.Replace("[" & name & "]", "@" & name)
+            Next
+        End Sub
+
+        Public Function OpenRecordset(ByVal Type As RecordsetTypeEnum, ByVal Options As RecordsetOptionEnum, ByVal LockEdit As LockTypeEnum) As Recordset
+            Dim rs As New Recordset
+            For Each p As KeyValuePair(Of String, Parameter) In Parameters
+                rs.Arguments("@" & p.Key) = p.Value.Value
+            Next
+            rs.Open(sql, connection)
+            Return rs
+        End Function
+    End Class
+
+    Public Class Parameter
+        Public Property Value As Object
     End Class
 
     ''' <summary>

@@ -17,9 +17,9 @@ Friend Module Ui
         Create(IO.Path.Combine(ProgramDir(), "JalleFenport.mdb"), "JalleFenport.sql", statements)
     End Sub
 
-    ''' <summary>Creates the Voks Lohn database stand-in anew where the shipped Voks.INI names it (beside the program).</summary>
-    Sub NewVoksDatabase()
-        Create(IO.Path.Combine(ProgramDir(), "VoksLohn.mdb"), "VoksLohn.sql", {})
+    ''' <summary>Creates the Voks Lohn database stand-in anew where the shipped Voks.INI names it (beside the program), then runs the given SQL on it.</summary>
+    Sub NewVoksDatabase(ParamArray statements() As String)
+        Create(IO.Path.Combine(ProgramDir(), "VoksLohn.mdb"), "VoksLohn.sql", statements)
     End Sub
 
     Private Sub Create(ByVal file As String, ByVal script As String, ByVal statements() As String)

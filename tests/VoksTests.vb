@@ -45,6 +45,16 @@ Public Class VoksTests
 
         Assert.Contains("Mitarbeiter 101 wird übernommen.", log)
         Assert.Equal(2L, Rows("SELECT COUNT(*) FROM VO_Pers", Voks)(0)(0))
+
+        ' Without a month nothing is written.
+        shown = OnTab(1, Sub(form)
+                             form.ctlOutputFormat.Text = "Voks Lohn"
+                             form.ctlJahr.Text = "2024"
+                             form.ctlOutput.PerformClick()
+                         End Sub)
+
+        Assert.Contains("Bitte geben Sie den Monat an!", shown)
+        Assert.Equal(2L, Rows("SELECT COUNT(*) FROM VO_Pers", Voks)(0)(0))
     End Sub
 
     <Fact>
@@ -64,17 +74,19 @@ Public Class VoksTests
     Public Sub EstimatedPayrollWritesHeaderDetailsAndMonths()
         Dim shown As List(Of String) = Nothing
         NewDatabase(Estimate)
-        NewVoksDatabase()
+        ' A settlement of the year before, whose running numbers and positions are its own.
+        NewVoksDatabase("INSERT INTO VO_Abr ([Lfd Nr], [Personal-Nr], Jahr, Monat) VALUES (20231, 101, 2023, 12)",
+                        "INSERT INTO VO_AbrDetails ([Lfd-Nr Abrechnung], Position, Lohnart, Jahr, Monat) VALUES (20231, 7, 'STD', 2023, 12)")
 
         Dim log As String = Estimated("Voks Lohn", shown)
 
         Assert.Contains("Stundendaten für 101 werden übertragen...OK", log)
         Assert.Contains("Stundendaten für 102 werden übertragen...OK", log)
         Assert.Equal({New Object() {20241L, 101L, 2024L, 3L, False}, New Object() {20242L, 102L, 2024L, 3L, False}},
-                     Rows("SELECT [Lfd Nr], [Personal-Nr], Jahr, Monat, Gesperrt FROM VO_Abr ORDER BY [Lfd Nr]", Voks))
+                     Rows("SELECT [Lfd Nr], [Personal-Nr], Jahr, Monat, Gesperrt FROM VO_Abr WHERE Jahr = 2024 ORDER BY [Lfd Nr]", Voks))
         Assert.Equal({New Object() {20241L, 1L, "STD", "Stundenlohn", 160.5, 0.0}, New Object() {20241L, 2L, "PRAEM", "Prämie", 0.0, 150.0},
-                      New Object() {20242L, 3L, "STD", "Stundenlohn", 80.0, 0.0}},
-                     Rows("SELECT [Lfd-Nr Abrechnung], Position, Lohnart, Bezeichnung, Anzahl, BETRAG FROM VO_AbrDetails ORDER BY Position", Voks))
+                      New Object() {20242L, 1L, "STD", "Stundenlohn", 80.0, 0.0}},
+                     Rows("SELECT [Lfd-Nr Abrechnung], Position, Lohnart, Bezeichnung, Anzahl, BETRAG FROM VO_AbrDetails WHERE Jahr = 2024 ORDER BY [Lfd-Nr Abrechnung], Position", Voks))
         Assert.Equal(24L, Rows("SELECT COUNT(*) FROM VO_PersZeiten WHERE Jahr = 2024", Voks)(0)(0))
     End Sub
 
