@@ -100,6 +100,7 @@ Module SageKhkClExport
             ' An empty result from the dialog counts as Cancel.
             If (Aend & "") = "" Then
                 frmLohnEx1.ctlMsg.Text = "Stammdatenexport (KHK CL) abgebrochen."
+                clsMDB.ConClose()
                 Return 0
             Else
                 frmLohnEx1.ctlMsg.Text = "Stammdatenexport (KHK CL)" & vbCrLf & vbCrLf

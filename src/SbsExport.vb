@@ -141,6 +141,7 @@ Module SbsExport
             strOutputDir = "C:\TEMP"
         Else
             strOutputDir = regRegistry.GetValue("LastOutputDir")
+            regRegistry.Close()
         End If
 
         With UpgradeSupport.Pit_COM_DLL_1Dialogs_definst
@@ -170,6 +171,7 @@ Module SbsExport
             regRegistry = Registry.CurrentUser.CreateSubKey("Software\\MELSARIO\\LohnEx")
 		End If
         regRegistry.SetValue("LastOutputDir", UpgradeSupport.Pit_COM_DLL_1FileSystem_definst.SplitPath(5, strOutputFile)) 'Nur Directory holen
+        regRegistry.Close()
 
 		If UpgradeSupport.Pit_COM_DLL_1FileSystem_definst.FileExists(strOutputFile) Then
             Kill(strOutputFile)
@@ -577,6 +579,7 @@ ERR_fktSBSOutput:
 
         'UPGRADE_WARNING: Couldn't resolve default property of object varErg. Click for more: 'ms-help://MS.VSCC.v90/dfi_warning/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
         varErg = MsgBox(strSBSFeld & vbCr & Err.Description & vbCr & "Fehler-ID=" & intErrNr, MsgBoxStyle.Exclamation, strVersion)
+        FileClose(intTempFil)
     End Function
 
     ''' <summary>
@@ -678,6 +681,7 @@ ERR_fktSBSOutput:
             strOutputDir = "C:\TEMP"
         Else
             strOutputDir = regRegistry.GetValue("LastOutputDir")
+            regRegistry.Close()
         End If
 
         With UpgradeSupport.Pit_COM_DLL_1Dialogs_definst
@@ -710,6 +714,7 @@ ERR_fktSBSOutput:
             regRegistry = Registry.CurrentUser.CreateSubKey("Software\\MELSARIO\\LohnEx")
         End If
         regRegistry.SetValue("LastOutputDir", UpgradeSupport.Pit_COM_DLL_1FileSystem_definst.SplitPath(5, strOutputFile)) 'Nur Directory holen
+        regRegistry.Close()
 
         intErrNr = 16305
         lngZeilen = mdb.StdCount
@@ -754,9 +759,9 @@ ERR_fktSBSOutput:
 
             intErrNr = 16314
             ' MAleist01, 11, 12 and 16 are read from the first row this filter leaves. An employee
-            ' with no tblLohn row for persnr and Fil makes those reads fail at EOF, which ends the
-            ' whole export in the error handler.
+            ' with no tblLohn row for persnr and Fil is reported, and these rates count as 0.
             rstLohn.Filter = "persnr=" & lngPersNr & " AND Fil=" & lngFil
+            If rstLohn.EOF Then frmLohnEx1.ctlMsg.Text = frmLohnEx1.ctlMsg.Text & "FEHLER: Für den Mitarbeiter " & lngPersNr & " sind keine Stundenlöhne eingelesen!" & vbCrLf
 
             intErrNr = 16315
             ' Each entry is both a column name in rstAbrechnungsdaten and an Algorithmus value in
@@ -838,7 +843,7 @@ ERR_fktSBSOutput:
                                                     ' only decides the sign and whether a line is
                                                     ' written.
                                                     strStunden = Format(dblWert, "00000000")
-                                                    dblWert = CDbl(rstLohn.Fields("MAleist01").Value)
+                                                    dblWert = If(rstLohn.EOF, 0, CDbl(rstLohn.Fields("MAleist01").Value))
                                                     dblWert2 *= dblWert
                                                     dblWert = Math.Abs(dblWert * 100)
                                                     strSatz = Format(dblWert, "00000000")
@@ -857,7 +862,7 @@ ERR_fktSBSOutput:
                                                     dblWert2 = dblWert
                                                     dblWert = Math.Abs(dblWert * 100)
                                                     strStunden = Format(dblWert, "00000000")
-                                                    dblWert = CDbl(rstLohn.Fields("MAleist16").Value)
+                                                    dblWert = If(rstLohn.EOF, 0, CDbl(rstLohn.Fields("MAleist16").Value))
                                                     dblWert2 *= dblWert
                                                     dblWert = Math.Abs(dblWert * 100)
                                                     strSatz = Format(dblWert, "00000000")
@@ -1001,7 +1006,7 @@ ERR_fktSBSOutput:
                                                     ' The two tblLohn rates are added before scaling.
                                                     ' For example, 12.00 + 1.50 is written as
                                                     ' "00001350".
-                                                    dblWert = CDec(rstLohn.Fields("MAleist01").Value + rstLohn.Fields("MAleist11").Value)
+                                                    dblWert = If(rstLohn.EOF, 0, CDec(rstLohn.Fields("MAleist01").Value + rstLohn.Fields("MAleist11").Value))
                                                     dblWert2 *= dblWert
                                                     dblWert = Math.Abs(dblWert * 100)
                                                     strSatz = Format(dblWert, "00000000")
@@ -1020,7 +1025,7 @@ ERR_fktSBSOutput:
                                                     dblWert2 = dblWert
                                                     dblWert = Math.Abs(dblWert * 100)
                                                     strStunden = Format(dblWert, "00000000")
-                                                    dblWert = CDec(rstLohn.Fields("MAleist16").Value + rstLohn.Fields("MAleist12").Value)
+                                                    dblWert = If(rstLohn.EOF, 0, CDec(rstLohn.Fields("MAleist16").Value + rstLohn.Fields("MAleist12").Value))
                                                     dblWert2 *= dblWert
                                                     dblWert = Math.Abs(dblWert * 100)
                                                     strSatz = Format(dblWert, "00000000")
@@ -1142,7 +1147,7 @@ ERR_fktSBSOutput:
                                                 strZeile &= Format(intMonat, "00")
                                                 strZeile &= "00"
                                                 strZeile &= Format(lngPersNr, "000000")
-                                                strZeile &= Right(Format(rstLohnarten.Fields("LAMand").Value.ToString, "000"), 3)
+                                                strZeile &= Right(Format(CInt(rstLohnarten.Fields("LAMand").Value), "000"), 3)
 
                                                 intErrNr = 16363
                                                 dblWert = NZ(rstLohnZeiten.Fields(1).Value, 0)
@@ -1153,10 +1158,9 @@ ERR_fktSBSOutput:
                                                 dblWert2 *= dblWert
                                                 dblWert = Math.Abs(dblWert * 100)
                                                 strSatz = Format(dblWert, "00000000")
-                                                ' Unlike the first block, TransA is not divided by
-                                                ' 100 here. For example, TransA 150 gives 150 *
-                                                ' 10000 = 1500000, written as "01500000", not 15000.
-                                                dblWert = dblTrans
+                                                ' As in the first block, TransA is divided by 100:
+                                                ' TransA 150 is written as "00015000".
+                                                dblWert = dblTrans / 100
                                                 dblWert2 *= dblWert
                                                 dblWert = Math.Abs(dblWert * 10000)
                                                 strFaktor = Format(dblWert, "00000000")
@@ -1224,5 +1228,6 @@ ERR_fktSBSOutput:
 ERR_fktAbrBSyncSBS:
 
         varErg = MsgBox(strSBSFeld & vbCr & Err.Description & vbCr & "Fehler-ID=" & intErrNr, MsgBoxStyle.Exclamation, strVersion)
+        FileClose(intTempFil)
     End Function
 End Module

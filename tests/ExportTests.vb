@@ -112,6 +112,13 @@ Public Class ExportTests
                       "1;101;2;Huber;Anna;Musterweg;12;80331;München;17.05.1980;000;01.04.2015;;V;0,5;3;EV;09;71312;3;1;10010010;123456;15,50;12,00;38,50;0;9143;LE;" & today & ";",
                       "1;102;1;Maier;Ben;Am Hang;3a;1010;Wien;02.11.1975;000;15.09.2018;30.06.2024;L;0,0;1;;09;52111;2;2;20050550;987654;0,00;2500,00;40,00;1;2741;LE;" & today & ";"}, lines)
         Assert.EndsWith("2 Datensätze erfolgreich exportiert.", log)
+
+        ' A mapping row naming a field the staff data lacks stops the export; the file is closed.
+        NewDatabase(Staff.Concat({"INSERT INTO tblSBS (Reihenfolge, StammBew, SBSFeld, OptiFeld, FeldTyp, FeldLaenge) VALUES (99, 'S', 'Zusatz', 'Zusatzfeld', 'T', 10)"}).ToArray())
+        lines = Export("SBS", shown)
+
+        Assert.Contains(shown, Function(s) s.StartsWith("Das Feld 'Zusatzfeld' existiert nicht im Personalstamm."))
+        Assert.Single(lines)
     End Sub
 
     <Fact>
