@@ -21,7 +21,7 @@ Module mdlFiBu
         Dim strVerImp As String
         Dim lngImpFile As Integer
         Dim lngImpFileLen As Integer
-        Dim srtImpRowEnd As Short
+        Dim srtImpRowEnd As Integer
         Dim intImpRowCount As Short
         Dim intImpPos As Short
         Dim strImpStep As String
@@ -119,6 +119,7 @@ Module mdlFiBu
         If rs.EOF = True Then
             varOutput = MsgBox("Die Zeilenlänge " & lngImpRowSize & " ist nicht kompatibel zu diesem Dateiformat!", vbOKCancel + vbCritical, strVersion).ToString
             rs.Close()
+            conMDB.ConClose()
             fktFiBuImpProc = ""
             Exit Function
         Else
@@ -215,6 +216,7 @@ Module mdlFiBu
                                     "BITTE ÜBERPRÜFEN SIE DAS DATEIFORMAT!", vbOKCancel + vbCritical, strVersion).ToString
 
             If varOutput = MsgBoxResult.Cancel.ToString Then
+                conMDB.ConClose()
                 fktFiBuImpProc = ""
                 Exit Function
             End If
@@ -222,8 +224,7 @@ Module mdlFiBu
 
         'Anzahl Sätze bestimmen
         lngImpFileLen = FileLen(strImpFile)
-        ' "/" divides as Double and the assignment to Short rounds, so 1000 / 122 = 8.2 gives 8. A
-        ' result above 32767 raises an overflow error.
+        ' "/" divides as Double and the assignment to Integer rounds, so 1000 / 122 = 8.2 gives 8.
         srtImpRowEnd = lngImpFileLen / lngImpPos
 
         'Datei öffnen
@@ -258,8 +259,9 @@ Module mdlFiBu
             'Datensatz einlesen
             shortImpStep = 15
             ' Reads the whole stride, including the terminator. The fields cover only the leading
-            ' part, so the terminator bytes are never mapped.
-            strImpWert = InputString(lngImpFile, lngImpPos).ToString
+            ' part, so the terminator bytes are never mapped. A last record without its
+            ' terminator is read up to the end of the file.
+            strImpWert = InputString(lngImpFile, Math.Min(lngImpPos, FileLen(strImpFile) - longTemp * lngImpPos)).ToString
 
             'Initialisierung
             intImpLfdNr = 0
@@ -426,10 +428,10 @@ Module mdlFiBu
 
             shortImpStep = 40
             ' Three exits end the loop: EOF, reaching srtImpRowEnd, or fewer bytes left than one
-            ' stride. Example: 366 bytes at stride 122 leave 244, then 122, then 0, so three
-            ' records are read and longTemp ends at 3.
+            ' record without its terminator. Example: 366 bytes at stride 122 leave 244, then
+            ' 122, then 0, so three records are read and longTemp ends at 3.
             lngImpFileLen = lngImpFileLen - lngImpPos
-            If lngImpFileLen < lngImpPos Then Exit Do
+            If lngImpFileLen < lngImpPos - IIf(intFormat = 2, 2, 1) Then Exit Do
         Loop
 
         'Datei schließen
@@ -451,6 +453,8 @@ Module mdlFiBu
 
 ' shortImpStep names the last stage reached and is shown as the Fehler-ID.
 ErrorHandler:
+        FileClose(lngImpFile)
+        conMDB.ConClose()
         varOutput = MsgBox("Ein Fehler ist aufgetreten." & Chr(13) & "Fehlerbeschreibung: " & Err.Description & Chr(13) & "Fehler-ID=" & shortImpStep, MsgBoxStyle.Exclamation, strVersion).ToString
         fktFiBuImpProc = ""
 
@@ -499,6 +503,7 @@ ErrorHandler:
         ' A FiBuCount of zero ends the export before any file is chosen or created.
         If lngFiBuCount = 0 Then
             objOutput = MsgBox("Es sind keine Daten eingelesen worden.", vbInformation, strVersion)
+            conMDB.ConClose()
             fktStOutputFiBu = 0
             Exit Function
         End If
@@ -518,6 +523,7 @@ ErrorHandler:
         ' An empty dialog result is treated as a cancel.
         If objOutput & "" = "" Then
             frmLohnEx1.ctlMsg.Text = "Buchungsexport (Datev ReWe) abgebrochen."
+            conMDB.ConClose()
             fktStOutputFiBu = 0
             Exit Function
         End If
@@ -599,6 +605,7 @@ ErrorHandler:
         'Datei schließen
         shortStep = 29013
         FileClose(lngFile)
+        conMDB.ConClose()
 
         'Anzeige aktualisieren
         shortStep = 29014
@@ -610,6 +617,7 @@ ErrorHandler:
         Exit Function
 
 ErrorHandler:
+        FileClose(lngFile)
         objOutput = MsgBox(strTmpText & Chr(13) & Err.Description & Chr(13) & "Fehler-ID=" & shortStep, MsgBoxStyle.Exclamation, strVersion)
 
     End Function
