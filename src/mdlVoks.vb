@@ -707,8 +707,8 @@ ErrorProc:
     ''' <summary>
     ''' Exports the tblSAbr hour totals for the month, year and StammFil on the form into
     ''' VO_Abr, VO_AbrDetails and VO_PersZeiten. Each employee with hours gets a settlement
-    ''' header, twelve monthly time rows and one detail row per matching wage type. Returns 0, or
-    ''' the step number after an error.
+    ''' header, twelve monthly time rows and one detail row per matching wage type. Returns 0,
+    ''' Nothing without a month or year, or the step number after an error.
     ''' </summary>
     Function fktAbrBSyncSVoks() As Object
         Dim lngJahr As Short
