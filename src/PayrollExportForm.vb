@@ -41,6 +41,7 @@ Partial Friend Class frmLohnEx1
             lastinputdir = "C:\TEMP"
         Else
             lastinputdir = CType(mySub.GetValue("LastInputDir"), String)
+            mySub.Close()
         End If
         ' The filter list uses description/pattern pairs separated by Chr(0), not the "|" form of
         ' the .NET OpenFileDialog.
@@ -71,6 +72,7 @@ Partial Friend Class frmLohnEx1
             ' Stores the SplitPath result for this path. The file-select handlers read it back as
             ' their start folder.
             mySub.SetValue("LastInputDir", UpgradeSupport.Pit_COM_DLL_1FileSystem_definst.SplitPath(5, FilePath))
+            mySub.Close()
 
             lclsLohnEx.fktLAImpProc(FilePath)
         Else
@@ -156,6 +158,7 @@ Partial Friend Class frmLohnEx1
             lastinputdir = "C:\TEMP"
         Else
             lastinputdir = CType(mySub.GetValue("LastInputDir"), String)
+            mySub.Close()
         End If
         ctlSAbrImpFile.Text = UpgradeSupport.Pit_COM_DLL_1Dialogs_definst.OpenFileDialog(0, "INP Dateien (*.INP)" & Chr(0) & "*.INP" & Chr(0) & "Alle Dateien (*.*)" & Chr(0) & "*.*" & Chr(0), "Import Schätzabrechnungsdaten", lastinputdir)
     End Sub
@@ -215,6 +218,7 @@ Partial Friend Class frmLohnEx1
                 mySub = Registry.CurrentUser.CreateSubKey("Software\\MELSARIO\LohnEx")
             End If
             mySub.SetValue("LastInputDir", UpgradeSupport.Pit_COM_DLL_1FileSystem_definst.SplitPath(5, FilePath))
+            mySub.Close()
 
             ' ctlStamm1 picks the target table for the test: checked uses staff master data,
             ' unchecked uses the wage table. ctlStImpProc uses the same switch to choose between
@@ -239,6 +243,7 @@ Partial Friend Class frmLohnEx1
             lastinputdir = "C:\TEMP"
         Else
             lastinputdir = CType(mySub.GetValue("LastInputDir"), String)
+            mySub.Close()
         End If
         ctlStdImpFile.Text = UpgradeSupport.Pit_COM_DLL_1Dialogs_definst.OpenFileDialog(0, "INP Dateien (*.INP)" & Chr(0) & "*.INP" & Chr(0) & "Alle Dateien (*.*)" & Chr(0) & "*.*" & Chr(0), "Import Stundendaten", lastinputdir)
     End Sub
@@ -262,6 +267,7 @@ Partial Friend Class frmLohnEx1
                 mySub = Registry.CurrentUser.CreateSubKey("Software\\MELSARIO\LohnEx")
             End If
             mySub.SetValue("LastInputDir", UpgradeSupport.Pit_COM_DLL_1FileSystem_definst.SplitPath(5, FilePath))
+            mySub.Close()
             ' StdOptionOne selects between the two hours import routines. ctlStdTest must use the
             ' same switch, so that the test checks the table the import will fill.
             If StdOptionOne.Checked = True Then
@@ -333,6 +339,7 @@ Partial Friend Class frmLohnEx1
             mySub = Registry.CurrentUser.CreateSubKey("Software\\MELSARIO\LohnEx")
         End If
         mySub.SetValue("LastInterface", ctlOutputFormat.Text)
+        mySub.Close()
 
         ctlStammImpFile.Text = UpgradeSupport.Pit_COM_DLL_1Dialogs_definst.OpenFileDialog(0, "INP Dateien (*.INP)" & Chr(0) & "*.INP" & Chr(0) & "Alle Dateien (*.*)" & Chr(0) & "*.*" & Chr(0), "Import Personalstammdaten", lastinputdir)
 
@@ -356,6 +363,7 @@ Partial Friend Class frmLohnEx1
                 mySub = Registry.CurrentUser.CreateSubKey("Software\\MELSARIO\LohnEx")
             End If
             mySub.SetValue("LastInputDir", UpgradeSupport.Pit_COM_DLL_1FileSystem_definst.SplitPath(5, FilePath))
+            mySub.Close()
             ' This must stay in step with ctlStammTest_Click: checked imports staff master data,
             ' unchecked imports wage data.
             If ctlStamm1.Checked = True Then
@@ -379,6 +387,7 @@ Partial Friend Class frmLohnEx1
             lastinputdir = "C:\TEMP"
         Else
             lastinputdir = CType(mySub.GetValue("LastInputDir"), String)
+            mySub.Close()
         End If
         ctlVWLImpFile.Text = UpgradeSupport.Pit_COM_DLL_1Dialogs_definst.OpenFileDialog(0, "INP Dateien (*.INP)" & Chr(0) & "*.INP" & Chr(0) & "Alle Dateien (*.*)" & Chr(0) & "*.*" & Chr(0), "Import Personalstammdaten (VWL)", lastinputdir)
     End Sub
@@ -401,6 +410,7 @@ Partial Friend Class frmLohnEx1
                 mySub = Registry.CurrentUser.CreateSubKey("Software\\MELSARIO\LohnEx")
             End If
             mySub.SetValue("LastInputDir", UpgradeSupport.Pit_COM_DLL_1FileSystem_definst.SplitPath(5, FilePath))
+            mySub.Close()
 
             lclsLohnEx.fktVWLImpProc(FilePath)
         Else

@@ -6,8 +6,8 @@ Partial Friend Class PayrollExporter
     ''' <summary>
     ''' Reads a fixed-width hours file into the database, using the rows of tblJalleFenportStd2
     ''' whose VerRowSize equals the measured line length as the column layout. Returns "" when the
-    ''' connection fails or no layout exists for that length, and 0 in every other case, including
-    ''' after an error message.
+    ''' connection fails, no layout exists for that length or after an error message, and 0 in
+    ''' every other case.
     ''' </summary>
     Function fktStd2ImpProc(ByVal strImpFile As String) As Object
         Dim fld As Object
@@ -435,7 +435,7 @@ Std2Err:
         ' When Std2Err is reached by GoTo after Std2Add fails, no runtime error is active, so
         ' Err.Description is empty and only the mapped text and ID are shown.
         fld = MsgBox(strTmp & vbCr & "Fehler-ID=" & CStr(errPos) & vbCr & Err.Description, MsgBoxStyle.Exclamation, strVersion)
-        fktStd2ImpProc = 0
+        fktStd2ImpProc = ""
 
     End Function
 

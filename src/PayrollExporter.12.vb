@@ -7,7 +7,8 @@ Partial Friend Class PayrollExporter
 
     ''' <summary>
     ''' Imports the fixed-width file into the SAbr table and returns 0. It returns "" if the
-    ''' database cannot be opened or the line length has no matching definition. The layout comes
+    ''' database cannot be opened, the line length has no matching definition or an error is
+    ''' reported. The layout comes
     ''' from tblJalleFenportSAbr, and the rows whose VerRowSize equals the measured line length are
     ''' used.
     ''' </summary>
@@ -379,7 +380,7 @@ Partial Friend Class PayrollExporter
         objMDB.ConClose()
         fktSAbrImpProc = 0
         Exit Function
-' Any error ends here with a message box naming the error ID, and the function still returns 0.
+' Any error ends here with a message box naming the error ID, and the function returns "".
 PROC_ERR:
         FileClose(intnFile)
         objMDB.ConClose()
@@ -418,7 +419,7 @@ PROC_ERR:
                 strTemp = "Unbekannter Fehler (" & Err.Description & ")."
         End Select
         intMsgBox = MsgBox(strTemp & Chr(13) & "Fehler-ID=" & CStr(intPosMDB), MsgBoxStyle.Exclamation, strVersion)
-        fktSAbrImpProc = 0 'Funktion beenden
+        fktSAbrImpProc = "" 'Funktion beenden
     End Function
 
 End Class

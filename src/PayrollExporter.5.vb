@@ -8,9 +8,9 @@ Imports System.Data
 Partial Friend Class PayrollExporter
 
     ''' <summary>
-    ''' Imports a fixed-width master data file into the master data table. Returns 0 on success, on
-    ''' cancel and after a reported error, and "" when the database cannot be opened or no layout
-    ''' matches the line length.
+    ''' Imports a fixed-width master data file into the master data table. Returns 0 on success and
+    ''' on cancel, and "" when the database cannot be opened, no layout matches the line length or
+    ''' after a reported error.
     ''' </summary>
     Function fktStdImpProc(ByVal strImpFile As String)
 
@@ -441,7 +441,7 @@ ErrHandler:
         End Select
 
         retVal = MsgBox(strMsg & Chr(13) & "Fehler-ID=" & i, MsgBoxStyle.Exclamation, strVersion)
-        fktStdImpProc = 0
+        fktStdImpProc = ""
         Exit Function
 
     End Function

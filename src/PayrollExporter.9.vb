@@ -7,8 +7,8 @@ Partial Friend Class PayrollExporter
 	
 	''' <summary>
 	''' Imports every fixed-width line of the file into the savings-plan tables. Returns "" if the
-	''' database cannot be opened or no layout fits the line length, and 0 otherwise, also after an
-	''' error has been shown.
+	''' database cannot be opened, no layout fits the line length or an error has been shown, and
+	''' 0 otherwise.
 	''' </summary>
 	Function fktVWLImpProc(ByVal strImpFile As String) As Object
 		
@@ -426,7 +426,7 @@ ImpError:
 		'
 		varTestWert = MsgBox(strMeldung & Chr(13) & "Fehler-ID=" & CStr(Versions), CType(MsgBoxStyle.Exclamation, MsgBoxStyle), strVersion)
 		'
-		fktVWLImpProc = 0
+		fktVWLImpProc = ""
 		
 	End Function
 End Class

@@ -586,8 +586,8 @@ ERR_fktSBSOutput:
     ''' Writes the fixed-width movement data file. rstAbrechnungsdaten must be open and movable to
     ''' its first record. It must have persnr, Fil, every column named in strLeistung, and
     ''' Zuschlagslohn, azs31, PGLohn, ProdStunden and UnprodStunden. It is left at EOF and not
-    ''' closed. The return value stays 0 on every path, so callers cannot tell a cancel, a missing
-    ''' permission or an error from success by it.
+    ''' closed. The return value is the step number after an error and 0 on every other path, so
+    ''' callers cannot tell a cancel or a missing permission from success by it.
     ''' </summary>
     Function fktAbrBSyncSBS(ByRef mdb As PayrollDatabase, ByRef rstAbrechnungsdaten As Recordset, ByVal strTTG As String, ByRef strLeistung() As String, ByVal lngJahr As Integer, ByVal intMonat As Short) As Short
 
@@ -1229,5 +1229,6 @@ ERR_fktAbrBSyncSBS:
 
         varErg = MsgBox(strSBSFeld & vbCr & Err.Description & vbCr & "Fehler-ID=" & intErrNr, MsgBoxStyle.Exclamation, strVersion)
         FileClose(intTempFil)
+        fktAbrBSyncSBS = intErrNr
     End Function
 End Module

@@ -924,7 +924,7 @@ End Function
 ''' <summary>
 ''' Writes one wage posting file for the month. For every row of rstAbrechnungsdaten and every
 ''' column named in strLeistung, it writes postings from the column sum and from tblLohnZeiten.
-''' Always returns 0, and errors are only reported through a message box.
+''' Returns 0, or the error ID after an error has been reported through a message box.
 ''' </summary>
 Public Function fktAbrBSyncLodas(ByRef mdb As PayrollDatabase, ByRef rstAbrechnungsdaten As Recordset, ByVal strTTG As String, ByRef strLeistung() As String, ByVal lngJahr As Integer, ByVal intMonat As Short) As Short
     ' Datev Lodas Schnittstelle.
@@ -1445,10 +1445,10 @@ Public Function fktAbrBSyncLodas(ByRef mdb As PayrollDatabase, ByRef rstAbrechnu
 
 L0:
 
-    ' Errors also return 0, so the return value never tells the caller that the export failed.
+    ' Errors return the error ID, so the return value tells the caller that the export failed.
     FileClose(intTexthandle)
     varTest = MsgBox(strTEMP & vbCr & Err.Description & vbCr & "Fehler-ID=" & intErrVerbose, MsgBoxStyle.Exclamation, strVersion)
-    fktAbrBSyncLodas = 0
+    fktAbrBSyncLodas = intErrVerbose
 
 End Function
 

@@ -1065,7 +1065,8 @@ ErrorProc:
     ''' <summary>
     ''' Books the result columns listed in strLeistung as wage items into VO_Abr and
     ''' VO_AbrDetails. It also updates vacation and sick-day figures in VO_PersZeiten, sets the
-    ''' print flag in VO_Pers and adds employee and employer VWL items. Returns 0 on every exit.
+    ''' print flag in VO_Pers and adds employee and employer VWL items. Returns 0, or the step
+    ''' number after an error.
     ''' </summary>
     Function fktAbrBSyncVoks(ByRef mdb As PayrollDatabase, ByRef rstAbrechnungsdaten As ADODB.Recordset, ByRef strLeistung() As String, ByVal lngJahr As Integer, ByVal intMonat As Short) As Short
         ' uebergabe Abrechnungsdaten an Voks-Lohn
@@ -2088,8 +2089,9 @@ ErrorProc:
         Exit Function
 
 ErrorProc:
-        ' ErrorProc does not resume, and the function returns 0 here too, so a caller cannot
-        ' tell an error from success by the result.
+        ' ErrorProc does not resume. It returns the step number, so a caller can tell an error
+        ' from success by the result.
         varStr = MsgBox(strFrmCaption & vbCr & Err.Description & vbCr & "Fehler-ID=" & intCount, MsgBoxStyle.Exclamation, strVersion)
+        fktAbrBSyncVoks = intCount
     End Function
 End Module
