@@ -541,6 +541,7 @@ ErrHandler:
                 strHelp = ""
             Else
                 strHelp = regPMKey.GetValue("LastInterface")
+                regPMKey.Close()
             End If
             frmLohnEx1.ctlOutputFormat.Text = strHelp
             fktInit = True

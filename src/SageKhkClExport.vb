@@ -91,6 +91,7 @@ Module SageKhkClExport
                 strIniSection = "C:\TEMP"
             Else
                 strIniSection = regSubKey.GetValue("LastOutputDir")
+                regSubKey.Close()
             End If
 
             Aend = UpgradeSupport.Pit_COM_DLL_1Dialogs_definst.FileSaveDialog(0, False, "DIF", "Stammdatenexport Sage KHK CL", strIniSection, "KHK_STAMM.DIF")
@@ -116,6 +117,7 @@ Module SageKhkClExport
             End If
             ' The stored value is read back as the dialog's start folder on the next run.
             regSubKey.SetValue("LastOutputDir", UpgradeSupport.Pit_COM_DLL_1FileSystem_definst.SplitPath(5, strFileName))
+            regSubKey.Close()
 
             'Vorhandene Datei löschen
             If UpgradeSupport.Pit_COM_DLL_1FileSystem_definst.FileExists(strFileName) Then

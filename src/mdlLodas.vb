@@ -163,6 +163,7 @@ Public Function fktStOutputDtvLodas() As Object
             MyDir = "C:\TEMP"
         Else
             MyDir = reg.GetValue("LastOutputDir")
+            reg.Close()
         End If
 
         'File-Speichern-Dialog aufrufen
@@ -185,6 +186,7 @@ Public Function fktStOutputDtvLodas() As Object
             reg = Registry.CurrentUser.CreateSubKey("Software\\MELSARIO\\LohnEx")
         End If
         reg.SetValue("LastOutputDir", Pit_COM_DLL_1FileSystem_definst.SplitPath(5, strDateiname))
+        reg.Close()
 
         ' A file of the same name is deleted first, so the export always starts from an empty
         ' file.
@@ -1039,6 +1041,7 @@ Public Function fktAbrBSyncLodas(ByRef mdb As PayrollDatabase, ByRef rstAbrechnu
             MyDir = "C:\TEMP"
         Else
             MyDir = reg.GetValue("LastOutputDir")
+            reg.Close()
         End If
         ' Unlike the master data export, the start folder is created if it does not exist before
         ' the dialog opens.
@@ -1067,6 +1070,7 @@ Public Function fktAbrBSyncLodas(ByRef mdb As PayrollDatabase, ByRef rstAbrechnu
             reg = Registry.CurrentUser.CreateSubKey("Software\\MELSARIO\\LohnEx")
         End If
         reg.SetValue("LastOutputDir", Pit_COM_DLL_1FileSystem_definst.SplitPath(5, strDateiname))
+        reg.Close()
 
         If Pit_COM_DLL_1FileSystem_definst.FileExists(strDateiname) Then
             Kill(strDateiname)

@@ -515,6 +515,7 @@ ErrorHandler:
             strJahrPath = "C:\"
         Else
             strJahrPath = CStr(objReg.GetValue("LastOutputDirFiBu"))
+            objReg.Close()
         End If
 
         shortStep = 29005
@@ -538,6 +539,7 @@ ErrorHandler:
             objReg = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\\MELSARIO\\LohnEx")
         End If
         objReg.SetValue("LastOutputDirFiBu", UpgradeSupport.Pit_COM_DLL_1FileSystem_definst.SplitPath(5, strBackupFile))
+        objReg.Close()
 
         If UpgradeSupport.Pit_COM_DLL_1FileSystem_definst.FileExists(strBackupFile) Then
             Kill(strBackupFile)
