@@ -1208,7 +1208,7 @@ ERR_fktSBSOutput:
 
             intErrNr = 16370
             lngZeilen += 1
-            frmLohnEx1.ProgressBar1.Value = lngZeilen
+            frmLohnEx1.ProgressBar1.Value = Math.Min(lngZeilen, frmLohnEx1.ProgressBar1.Maximum)
             rstAbrechnungsdaten.MoveNext()
         Loop
 

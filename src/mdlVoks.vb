@@ -1187,8 +1187,8 @@ ErrorProc:
             rstAbrechnungsdaten.MoveFirst()
             ' Rueckmeldung • ProgressBar
             intCount = 17014
-            ' Maximum is StammCount, while Value counts rows of rstAbrechnungsdaten at 1713.
-            ' More result rows than StammCount make that assignment throw into ErrorProc.
+            ' Maximum is StammCount, while Value counts rows of rstAbrechnungsdaten. More result
+            ' rows than StammCount leave the bar at its maximum.
             lngStammCount = mdb.StammCount
             frmLohnEx1.ProgressBar1.Maximum = lngStammCount
             frmLohnEx1.ProgressBar1.Value = 0
@@ -2064,7 +2064,7 @@ ErrorProc:
                     End If
                 End If 'rstLohn.EOF
                 lngI = lngI + 1
-                frmLohnEx1.ProgressBar1.Value = lngI
+                frmLohnEx1.ProgressBar1.Value = Math.Min(lngI, frmLohnEx1.ProgressBar1.Maximum)
                 intCount = 17127
                 rstAbrechnungsdaten.MoveNext()
             Loop
