@@ -162,11 +162,12 @@ Friend Module Ui
             ' A dialog is answered on its third sighting, once its modal loop surely runs.
             If Not f.Visible Then Continue For
             handled(f) = If(handled.ContainsKey(f), handled(f), 0) + 1
-            If handled(f) <> 3 Then Continue For
+            ' A file dialog still filling a large folder may miss the answer; it is answered again each second.
+            If handled(f) Mod 20 <> 3 OrElse (handled(f) > 3 AndAlso f.GetType().Name <> "DialogForm") Then Continue For
             If f.GetType().Name = "DialogForm" Then
                 ' A file dialog: the file name is typed in and the dialog confirmed, or cancelled without pick.
                 Dim dialog As Object = Field(f, "owner")
-                shown.Add(CType(dialog, FileDialog).Title)
+                If handled(f) = 3 Then shown.Add(CType(dialog, FileDialog).Title)
                 If pick Is Nothing Then
                     CType(Field(dialog, "cancelButton"), Button).PerformClick()
                 Else
