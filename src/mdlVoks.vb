@@ -701,6 +701,8 @@ ErrorProc:
         ' ErrorProc does not resume. The function ends here with its result left at Nothing,
         ' which callers can tell apart from the 0 returned on success.
         varStr = MsgBox(strDS & vbCr & Err.Description & vbCr & "Fehler-ID=" & intCount, MsgBoxStyle.Exclamation, strVersion)
+        If intCount > 6 And intCount < 5136 Then rstVWL.Close()
+        If intCount > 5 And intCount < 5137 Then rstPers.Close()
         Call fktVoksConnect(lngStammFil, False, lngJahr)
     End Function
 

@@ -620,6 +620,8 @@ ErrorHandler:
 
 ErrorHandler:
         FileClose(lngFile)
+        If shortStep > 29008 And shortStep < 29013 Then objRS.Close()
+        If shortStep < 29013 Then conMDB.ConClose()
         objOutput = MsgBox(strTmpText & Chr(13) & Err.Description & Chr(13) & "Fehler-ID=" & shortStep, MsgBoxStyle.Exclamation, strVersion)
 
     End Function
