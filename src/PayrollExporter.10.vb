@@ -23,11 +23,11 @@ Partial Friend Class PayrollExporter
         Dim intRows As Integer
         Dim errPos As Short
         Dim strSql As String
-        Dim lngId As Short
+        Dim intFieldCount As Short
         Dim strType As String
         Dim strFeld As String
         Dim strTmp As String
-        Dim lngFldLen As Short
+        Dim intFormat As Short
 
         On Error GoTo Std2Err
 
@@ -45,24 +45,24 @@ Partial Friend Class PayrollExporter
         My.Forms.frmLohnEx1.ctlMsg.Text = "Verbindung zu Datenbank " & strMDBFile & " hergestellt..." & vbCr
 
         'Anzahl Zeilen in tblJalleFenportStd2 ermitteln
-        lngId = 0
+        intFieldCount = 0
         strSql = "SELECT * FROM tblJalleFenportStd2;"
         rec.Open(strSql, db.conMDB, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
         ' MoveNext runs before the EOF test, so an empty table raises an error here, which reaches
         ' Std2Err with errPos 2.
         Do
-            lngId = lngId + 1
+            intFieldCount = intFieldCount + 1
             rec.MoveNext()
         Loop While Not rec.EOF
         rec.Close()
-        ' lngId ends at the row count minus 1, so ReDim mdbRecord(lngId) gives one slot per table
-        ' row, counted across all layouts. Any single layout has no more fields than that.
-        lngId = lngId - 1
+        ' intFieldCount ends at the row count minus 1, so ReDim mdbRecord(intFieldCount) gives one
+        ' slot per table row, counted across all layouts. Any single layout has no more fields.
+        intFieldCount = intFieldCount - 1
 
         'Dateiformat festlegen
-        If My.Forms.frmLohnEx1.ctlFormatWebOpti.Checked = True Then lngFldLen = 0
-        If My.Forms.frmLohnEx1.ctlFomatWindows.Checked = True Then lngFldLen = 2
-        If My.Forms.frmLohnEx1.ctlFormatUnix.Checked = True Then lngFldLen = 1
+        If My.Forms.frmLohnEx1.ctlFormatWebOpti.Checked = True Then intFormat = 0
+        If My.Forms.frmLohnEx1.ctlFomatWindows.Checked = True Then intFormat = 2
+        If My.Forms.frmLohnEx1.ctlFormatUnix.Checked = True Then intFormat = 1
 
         'Zeilenlänge des Imports ermitteln (Ende per Linefeed)
         errPos = 3
@@ -96,7 +96,7 @@ Partial Friend Class PayrollExporter
         strSql = "SELECT * FROM tblJalleFenportStd2 WHERE VerRowSize=" & intRowSize & ";"
         rec.Open(strSql, db.conMDB, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
         If rec.EOF Then
-            fld = MsgBox("Die Zeilenlänge " & intRowSize & " ist nicht kompatibel zu diesem Dateiformat!", MsgBoxStyle.OkCancel + MsgBoxStyle.Critical, strVersion).ToString()
+            fld = MsgBox("Die Zeilenlänge " & intRowSize & " ist nicht kompatibel zu diesem Dateiformat!", MsgBoxStyle.OkCancel + MsgBoxStyle.Critical, strVersion)
             rec.Close()
             db.ConClose()
             fktStd2ImpProc = ""
@@ -106,7 +106,7 @@ Partial Friend Class PayrollExporter
             strFeld = rec.Fields("Type").Value
             Select Case strFeld
                 Case "N" 'Numeric
-                    Select Case lngFldLen
+                    Select Case intFormat
                         Case 0 '-> WebOpti: 15 Zeichen pro Numerisches Feld
                             x = 15
                         Case 1 '-> Unix: 30 Zeichen pro Numerisches Feld
@@ -115,7 +115,7 @@ Partial Friend Class PayrollExporter
                             x = 85
                     End Select
                 Case "B" 'Bool
-                    Select Case lngFldLen
+                    Select Case intFormat
                         Case 0 '-> WebOpti: 1 Zeichen pro Bool Feld
                             x = 1
                         Case 1 '-> Unix: 3 Zeichen pro Bool Feld
@@ -124,7 +124,7 @@ Partial Friend Class PayrollExporter
                             x = 1
                     End Select
                 Case "D" 'Datum
-                    Select Case lngFldLen
+                    Select Case intFormat
                         Case 0 '-> WebOpti: 10 Zeichen pro Datumsfeld
                             x = 10
                         Case 1 '-> Unix: 10 Zeichen pro Datumsfeld
@@ -133,7 +133,7 @@ Partial Friend Class PayrollExporter
                             x = 10
                     End Select
                 Case "Y" 'Year
-                    Select Case lngFldLen
+                    Select Case intFormat
                         Case 0 '-> WebOpti: 3 Zeichen pro Year
                             x = 3
                         Case 1 '-> Unix: 3 Zeichen pro Year
@@ -142,7 +142,7 @@ Partial Friend Class PayrollExporter
                             x = 5
                     End Select
                 Case "I" 'Integer
-                    Select Case lngFldLen
+                    Select Case intFormat
                         Case 0 '-> WebOpti: 10 Zeichen pro Integer
                             x = 10
                         Case 1 '-> Unix: 11 Zeichen pro Integer
@@ -151,7 +151,7 @@ Partial Friend Class PayrollExporter
                             x = 11
                     End Select
                 Case "S" 'String
-                    Select Case lngFldLen
+                    Select Case intFormat
                         Case 0 '-> WebOpti: 5 Zeichen pro String
                             x = 5
                         Case 1 '->  Unix: 6 Zeichen pro String
@@ -170,7 +170,7 @@ Partial Friend Class PayrollExporter
         rec.Close()
         ' The line terminator is part of the fixed row size. In the WebOpti example above, 33 + 1
         ' = 34.
-        Select Case lngFldLen
+        Select Case intFormat
             Case 0 '-> WebOpti: 1 newline pro Zeile
                 z = z + 1
             Case 1 '-> Unix: 1 newline pro Zeile
@@ -223,7 +223,7 @@ Partial Friend Class PayrollExporter
 
         strTmp = "Geliefertes Import-Format:" & vbCrLf
         mdbRecord = Nothing
-        ReDim mdbRecord(lngId)
+        ReDim mdbRecord(intFieldCount)
 
         'Daten in MDB schreiben
         intRecs = 0
@@ -253,7 +253,7 @@ Partial Friend Class PayrollExporter
                 strType = fld
                 Select Case strType
                     Case "N" 'Numeric
-                        Select Case lngFldLen
+                        Select Case intFormat
                             Case 0 '-> WebOpti: 15 Zeichen pro Numerisches Feld
                                 y = 15
                             Case 1 '-> Unix: 30 Zeichen pro Numerisches Feld
@@ -262,7 +262,7 @@ Partial Friend Class PayrollExporter
                                 y = 85
                         End Select
                     Case "B" 'Bool
-                        Select Case lngFldLen
+                        Select Case intFormat
                             Case 0 '-> WebOpti: 1 Zeichen pro Bool Feld
                                 y = 1
                             Case 1 '-> Unix: 3 Zeichen pro Bool Feld
@@ -271,7 +271,7 @@ Partial Friend Class PayrollExporter
                                 y = 1
                         End Select
                     Case "D" 'Datum
-                        Select Case lngFldLen
+                        Select Case intFormat
                             Case 0 '-> WebOpti: 10 Zeichen pro Datumsfeld
                                 y = 10
                             Case 1 '-> Unix: 10 Zeichen pro Datumsfeld
@@ -280,7 +280,7 @@ Partial Friend Class PayrollExporter
                                 y = 10
                         End Select
                     Case "Y" 'Year
-                        Select Case lngFldLen
+                        Select Case intFormat
                             Case 0 '-> WebOpti: 3 Zeichen pro Year
                                 y = 3
                             Case 1 '-> Unix: 3 Zeichen pro Year
@@ -289,7 +289,7 @@ Partial Friend Class PayrollExporter
                                 y = 5
                         End Select
                     Case "I" 'Integer
-                        Select Case lngFldLen
+                        Select Case intFormat
                             Case 0 '-> WebOpti: 10 Zeichen pro Integer
                                 y = 10
                             Case 1 '-> Unix: 11 Zeichen pro Integer
@@ -298,7 +298,7 @@ Partial Friend Class PayrollExporter
                                 y = 11
                         End Select
                     Case "S" 'String
-                        Select Case lngFldLen
+                        Select Case intFormat
                             Case 0 '-> WebOpti: 5 Zeichen pro String
                                 y = 5
                             Case 1 '->  Unix: 6 Zeichen pro String
@@ -318,7 +318,6 @@ Partial Friend Class PayrollExporter
 
                 strFeld = fld
                 errPos = 9
-                fld = Mid(varLine, k, y)
                 fld = Trim(Mid(varLine, k, y))
 
                 ' Version details are taken only from the first record, from the fields named

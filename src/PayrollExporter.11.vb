@@ -15,7 +15,7 @@ Partial Friend Class PayrollExporter
 		Dim byte1 As Byte
 		Dim intMaxLoh As Short
 		Dim strTemp As String
-		Dim strFeldAlt As String
+		Dim strTyp As String
 		Dim strFeld As String
 		Dim sngLen As Short
 		Dim lngAnz As Integer
@@ -29,15 +29,15 @@ Partial Friend Class PayrollExporter
 		Dim strSQL As String
 		Dim v As Object
 		Dim rst As New ADODB.Recordset
-		Dim rstMDB As New PayrollDatabase
-		Dim strVersion As String
+		Dim objMDB As New PayrollDatabase
+		Dim strFormatInfo As String
 		
-		On Error GoTo Err_Renamed
+		On Error GoTo ErrHandler
 		
 		'Verbindung zur MDB-Datei herstellen
 		ID = 1
 		' A non-zero result ends the import before the table is cleared.
-		If rstMDB.ConInit(LohnExHelpers.strMDBFile, "<mdb-password>") > 0 Then
+		If objMDB.ConInit(LohnExHelpers.strMDBFile, "<mdb-password>") > 0 Then
 			fktLohnImpProc = ""
 			Exit Function
 		End If
@@ -45,7 +45,7 @@ Partial Friend Class PayrollExporter
 		ID = 2
 		' The target table is emptied before any line is read. With ID = 2, a runtime error here
 		' reports that the table could not be cleared.
-		rstMDB.LohnClear()
+		objMDB.LohnClear()
 		frmLohnEx1.ctlDatensätze.Text = ""
 		frmLohnEx1.ctlFil.Text = ""
 		frmLohnEx1.ctlMsg.Text = "Verbindung zu Datenbank " & LohnExHelpers.strMDBFile & " hergestellt..." & Chr(13)
@@ -55,7 +55,7 @@ Partial Friend Class PayrollExporter
 		' This counts every layout row across all line sizes. After the final decrement, intMaxLoh
 		' is the highest mdbRecord index. Example: 12 rows give 11, so the indices are 0 to 11.
 		strSQL = "SELECT * FROM tblJalleFenportLohn;"
-		rst.Open(strSQL, rstMDB.conMDB, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockOptimistic)
+		rst.Open(strSQL, objMDB.conMDB, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockOptimistic)
 		With rst
 			Do
 				intMaxLoh = intMaxLoh + 1
@@ -91,11 +91,11 @@ Partial Friend Class PayrollExporter
 		' Layout rows are chosen by the measured line length, so each stored layout is keyed by
 		' its line width.
 		strSQL = "SELECT * FROM tblJalleFenportLohn WHERE VerRowSize=" & lngRecLen & ";"
-		rst.Open(strSQL, rstMDB.conMDB, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockOptimistic)
+		rst.Open(strSQL, objMDB.conMDB, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockOptimistic)
 		If rst.EOF = True Then
-			rc = MsgBox("Die Zeilenlänge " & lngRecLen & " ist nicht kompatibel zu diesem Dateiformat!", MsgBoxStyle.OkCancel + MsgBoxStyle.Critical, LohnExHelpers.strVersion).ToString()
+			rc = MsgBox("Die Zeilenlänge " & lngRecLen & " ist nicht kompatibel zu diesem Dateiformat!", MsgBoxStyle.OkCancel + MsgBoxStyle.Critical, LohnExHelpers.strVersion)
 			rst.Close()
-			rstMDB.ConClose()
+			objMDB.ConClose()
 			fktLohnImpProc = ""
 			Exit Function
 		End If
@@ -104,8 +104,8 @@ Partial Friend Class PayrollExporter
 		' from the Len column. Example: in format 2, fields N, D and one with Len 4 give 85 + 10 +
 		' 4 = 99, and the terminator then makes 101.
 		Do
-			strFeldAlt = rst.Fields("Type").Value
-			Select Case strFeldAlt
+			strTyp = rst.Fields("Type").Value
+			Select Case strTyp
 				Case "N"
 					Select Case intFileFormat
 						Case 0
@@ -186,7 +186,7 @@ Partial Friend Class PayrollExporter
 			' length.
 			rc = MsgBox("ACHTUNG: Die erwartete Zeilenlänge (" & lngLohnLen & ") stimmt nicht mit der tatsächlichen Zeilenlänge (" & lngRecLen & ") überein!" & Chr(13) & "BITTE ÜBERPRÜFEN SIE DAS DATEIFORMAT!", MsgBoxStyle.OkCancel + MsgBoxStyle.Critical, LohnExHelpers.strVersion)
 			If rc = MsgBoxResult.Cancel Then
-				rstMDB.ConClose()
+				objMDB.ConClose()
 				fktLohnImpProc = 0
 				Exit Function
 			End If
@@ -202,7 +202,7 @@ Partial Friend Class PayrollExporter
 		frmLohnEx1.ProgressBar1.Maximum = intAnzBuch
 		frmLohnEx1.ProgressBar1.Value = 0
 		frmLohnEx1.ProgressBar1.Visible = True
-		strVersion = "Geliefertes Import-Format:" & Chr(13) & Chr(10)
+		strFormatInfo = "Geliefertes Import-Format:" & Chr(13) & Chr(10)
 		
 		Erase LohnExHelpers.mdbRecord
 		ReDim LohnExHelpers.mdbRecord(intMaxLoh)
@@ -221,16 +221,16 @@ Partial Friend Class PayrollExporter
 			' ORDER BY LfdNr fixes the field order within a line. The earlier pass only sums
 			' widths, so its order does not matter.
 			strSQL = "SELECT * FROM tblJalleFenportLohn WHERE VerRowSize=" & lngRecLen & " ORDER BY LfdNr;"
-			rst.Open(strSQL, rstMDB.conMDB, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockOptimistic)
+			rst.Open(strSQL, objMDB.conMDB, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockOptimistic)
 			Do
 				rc = rst.Fields("Type").Value
 				' An empty Type stops the import with its message.
 				If rc & "" = "" Then
 					ID = 8
-					GoTo Err_Renamed
+					GoTo ErrHandler
 				End If
-				strFeldAlt = rc
-				Select Case strFeldAlt
+				strTyp = rc
+				Select Case strTyp
 					Case "N"
 						Select Case intFileFormat
 							Case 0
@@ -292,29 +292,27 @@ Partial Friend Class PayrollExporter
 				rc = rst.Fields("Contd").Value
 				If rc & "" = "" Then
 					ID = 7
-					GoTo Err_Renamed
+					GoTo ErrHandler
 				End If
 				
 				strFeld = rc
 				
 				ID = 9
-				v = Mid(strTemp, r, sngLen)
-				
 				v = Trim(Mid(strTemp, r, sngLen))
 				
 				' The version fields are taken from the first line only.
 				If lngAnz = 0 Then
 					Select Case strFeld
 						Case "Dokument1"
-							strVersion = strVersion & "webOpti.PM Datenbankversion: " & v & Chr(13) & Chr(10)
+							strFormatInfo = strFormatInfo & "webOpti.PM Datenbankversion: " & v & Chr(13) & Chr(10)
 						Case "Dokument2"
-							strVersion = strVersion & "webOpti.PM Build: " & v & Chr(13) & Chr(10)
+							strFormatInfo = strFormatInfo & "webOpti.PM Build: " & v & Chr(13) & Chr(10)
 					End Select
 				End If
 				
 				LohnExHelpers.mdbRecord(intStelle).strFeld = strFeld
 				LohnExHelpers.mdbRecord(intStelle).varWert = v
-				LohnExHelpers.mdbRecord(intStelle).strTyp = CStr(strFeldAlt)
+				LohnExHelpers.mdbRecord(intStelle).strTyp = strTyp
 				
 				r = r + sngLen
 				intStelle = intStelle + 1
@@ -324,7 +322,7 @@ Partial Friend Class PayrollExporter
 			rst.Close()
 			
 			If lngAnz = 0 Then
-				frmLohnEx1.ctlMsg.Text = frmLohnEx1.ctlMsg.Text & strVersion & Chr(13) & Chr(10) & Chr(13) & Chr(10)
+				frmLohnEx1.ctlMsg.Text = frmLohnEx1.ctlMsg.Text & strFormatInfo & Chr(13) & Chr(10) & Chr(13) & Chr(10)
 				System.Windows.Forms.Application.DoEvents()
 			End If
 			
@@ -335,10 +333,10 @@ Partial Friend Class PayrollExporter
 			ID = 10
 			' A non-zero result from LohnAdd becomes the error ID, so codes 1000 to 1005 map to
 			' the messages below.
-			rc = rstMDB.LohnAdd()
+			rc = objMDB.LohnAdd()
 			If rc <> 0 Then
 				ID = rc
-				GoTo Err_Renamed
+				GoTo ErrHandler
 			End If
 			
 			lngAnz = lngAnz + 1
@@ -353,8 +351,8 @@ Partial Friend Class PayrollExporter
 		'Schliesst die neue Datei
 		FileClose(intFileNr)
 		
-		frmLohnEx1.ctlDatensätze.Text = rstMDB.LohnCount()
-		frmLohnEx1.ctlFil.Text = rstMDB.LohnFil()
+		frmLohnEx1.ctlDatensätze.Text = objMDB.LohnCount()
+		frmLohnEx1.ctlFil.Text = objMDB.LohnFil()
 		
 		'Ausgabe einer Meldung in der Dialog-Box
 		frmLohnEx1.ProgressBar1.Visible = False
@@ -362,14 +360,14 @@ Partial Friend Class PayrollExporter
 		
 		frmLohnEx1.ctlLohnOK.CheckState = System.Windows.Forms.CheckState.Checked
 		
-		rstMDB.ConClose()
+		objMDB.ConClose()
 		
 		fktLohnImpProc = 0
 		Exit Function
 		
-Err_Renamed: 
+ErrHandler: 
 		FileClose(intFileNr)
-		rstMDB.ConClose()
+		objMDB.ConClose()
 		
 		'Bestimmt die Fehlerart
 		Select Case ID

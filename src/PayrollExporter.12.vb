@@ -22,7 +22,7 @@ Partial Friend Class PayrollExporter
         Dim intFldLen As Integer 'Länge des ganzen Datensatzes
         Dim intAnzDef As Short 'Anzahl Einträge der Tabellendefinition
         Dim intFelder As Short 'Anzahl Felder des Datensatzes
-        Dim intVerRowSize As Short
+        Dim intFormat As Short
         Dim intnFile As Integer 'Number of the Import File
         Dim intRows As Integer 'Anzahl zu verarbeitender Zeilen
         Dim intPosMDB As Short
@@ -74,9 +74,9 @@ Partial Friend Class PayrollExporter
 
         ' Format code 0 is webOpti, 1 is Unix (LF) and 2 is Windows (CR LF). It selects both the
         ' field widths and the number of terminator bytes.
-        If frmLohnEx1.ctlFormatWebOpti.Checked Then intVerRowSize = 0
-        If frmLohnEx1.ctlFomatWindows.Checked Then intVerRowSize = 2
-        If frmLohnEx1.ctlFormatUnix.Checked Then intVerRowSize = 1
+        If frmLohnEx1.ctlFormatWebOpti.Checked Then intFormat = 0
+        If frmLohnEx1.ctlFomatWindows.Checked Then intFormat = 2
+        If frmLohnEx1.ctlFormatUnix.Checked Then intFormat = 1
 
         'Länge einer Datenzeile in Bytes ermitteln:
         intPosMDB = 3
@@ -101,7 +101,7 @@ Partial Friend Class PayrollExporter
         strTemp = "SELECT * FROM tblJalleFenportSAbr WHERE VerRowSize=" & CStr(intLen) & ";"
         rsTemp.Open(strTemp, objMDB.conMDB, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockOptimistic)
         If rsTemp.EOF Then
-            intMsgBox = MsgBox("Die Zeilenlänge " & CStr(intLen) & " ist nicht kompatibel zu diesem Dateiformat!", MsgBoxStyle.OkCancel Or MsgBoxStyle.Critical, strVersion).ToString
+            intMsgBox = MsgBox("Die Zeilenlänge " & CStr(intLen) & " ist nicht kompatibel zu diesem Dateiformat!", MsgBoxStyle.OkCancel Or MsgBoxStyle.Critical, strVersion)
             rsTemp.Close()
             objMDB.ConClose()
             fktSAbrImpProc = ""
@@ -116,7 +116,7 @@ Partial Friend Class PayrollExporter
             ' listed here, such as T and K, take their width from the Len column.
             Select Case strMDBTyp
                 Case "N"
-                    Select Case intVerRowSize
+                    Select Case intFormat
                         Case 0
                             intLenOfValue = 15
                         Case 1
@@ -125,7 +125,7 @@ Partial Friend Class PayrollExporter
                             intLenOfValue = 85
                     End Select
                 Case "B"
-                    Select Case intVerRowSize
+                    Select Case intFormat
                         Case 0
                             intLenOfValue = 1
                         Case 1
@@ -134,7 +134,7 @@ Partial Friend Class PayrollExporter
                             intLenOfValue = 1
                     End Select
                 Case "D"
-                    Select Case intVerRowSize
+                    Select Case intFormat
                         Case 0
                             intLenOfValue = 10
                         Case 1
@@ -143,7 +143,7 @@ Partial Friend Class PayrollExporter
                             intLenOfValue = 10
                     End Select
                 Case "Y"
-                    Select Case intVerRowSize
+                    Select Case intFormat
                         Case 0
                             intLenOfValue = 3
                         Case 1
@@ -152,7 +152,7 @@ Partial Friend Class PayrollExporter
                             intLenOfValue = 5
                     End Select
                 Case "I"
-                    Select Case intVerRowSize
+                    Select Case intFormat
                         Case 0
                             intLenOfValue = 10
                         Case 1
@@ -162,7 +162,7 @@ Partial Friend Class PayrollExporter
                     End Select
                 ' Despite the note, S has a fixed width for each format here.
                 Case "S" 'Variable Länge!
-                    Select Case intVerRowSize
+                    Select Case intFormat
                         Case 0
                             intLenOfValue = 5
                         Case 1
@@ -181,7 +181,7 @@ Partial Friend Class PayrollExporter
         rsTemp.Close()
 
         'letztes Zeichenende noch addieren, Byteabstand beachten!
-        Select Case intVerRowSize
+        Select Case intFormat
             Case 0
                 intFldLen = intFldLen + 1
             Case 1
@@ -263,7 +263,7 @@ Partial Friend Class PayrollExporter
                 strMDBTyp = CStr(varTemp)
                 Select Case strMDBTyp
                     Case "N"
-                        Select Case intVerRowSize
+                        Select Case intFormat
                             Case 0
                                 intLenOfValue = 15
                             Case 1
@@ -272,7 +272,7 @@ Partial Friend Class PayrollExporter
                                 intLenOfValue = 85
                         End Select
                     Case "B"
-                        Select Case intVerRowSize
+                        Select Case intFormat
                             Case 0
                                 intLenOfValue = 1
                             Case 1
@@ -281,7 +281,7 @@ Partial Friend Class PayrollExporter
                                 intLenOfValue = 1
                         End Select
                     Case "D"
-                        Select Case intVerRowSize
+                        Select Case intFormat
                             Case 0
                                 intLenOfValue = 10
                             Case 1
@@ -290,7 +290,7 @@ Partial Friend Class PayrollExporter
                                 intLenOfValue = 10
                         End Select
                     Case "Y"
-                        Select Case intVerRowSize
+                        Select Case intFormat
                             Case 0
                                 intLenOfValue = 3
                             Case 1
@@ -299,7 +299,7 @@ Partial Friend Class PayrollExporter
                                 intLenOfValue = 5
                         End Select
                     Case "I"
-                        Select Case intVerRowSize
+                        Select Case intFormat
                             Case 0
                                 intLenOfValue = 10
                             Case 1
@@ -308,7 +308,7 @@ Partial Friend Class PayrollExporter
                                 intLenOfValue = 11
                         End Select
                     Case "S" 'Variable Länge!
-                        Select Case intVerRowSize
+                        Select Case intFormat
                             Case 0
                                 intLenOfValue = 5
                             Case 1
@@ -326,7 +326,6 @@ Partial Friend Class PayrollExporter
                 strFeldName = CStr(varTemp)
                 'Values:
                 intPosMDB = 9
-                varTemp = Mid(CStr(varWerteZeile), intPosInp, intLenOfValue)
                 ' The stored value is trimmed. intPosInp is 1-based and advances by each field's
                 ' width.
                 varTmp = Trim(Mid(CStr(varWerteZeile), intPosInp, intLenOfValue))

@@ -18,7 +18,6 @@ Partial Friend Class PayrollExporter
         Dim rs As ADODB.Recordset
         Dim strMsg As String
         Dim MDB As New PayrollDatabase
-        Dim strHTMLSeq As String
         Dim lngRSeq As Integer
         Dim strLAText As String
         Dim strFormat As String
@@ -27,7 +26,6 @@ Partial Friend Class PayrollExporter
         Dim strSQL As String
 
         ' Lohnarten-Text einholen
-        strHTMLSeq = ""
         strLAText = ""
 
         rs = New Recordset
@@ -76,13 +74,13 @@ Partial Friend Class PayrollExporter
         ' Länge einer "Verstümmelungs-Zeile"
         Dim lngZeilenlaenge As Integer
         Dim lngSummeLen As Integer
-        Dim lngAnzWinkel As Integer
-        Dim lngRetVal As Integer
+        Dim lngAnzDatensaetze As Integer
+        Dim lngFile As Integer
         Dim lngCountLA As Integer
         Dim lngPos As Integer
-        Dim lngAnzLohnarten As Integer
+        Dim lngResult As Integer
 
-        Dim XXX As Object
+        Dim retVal As Object
         Dim bytZeichen As Byte
 
         '25.08.2005 Win-Format wird anders behandelt als Unix-Format.
@@ -114,15 +112,15 @@ Partial Friend Class PayrollExporter
 
         ' Zeilenlänge der Datei ermitteln
         lngRSeq = 3
-        lngRetVal = FreeFile()
-        FileOpen(lngRetVal, strImpFile, OpenMode.Binary)
+        lngFile = FreeFile()
+        FileOpen(lngFile, strImpFile, OpenMode.Binary)
         ' Starts at 1 so the LF byte is counted. For example, "ABC" followed by LF gives 4, and in
         ' the Windows format the CR is counted too. A file with no LF gives its byte length plus
         ' 1.
         lngZeilenlaenge = 1
-        Do While Not EOF(lngRetVal)
+        Do While Not EOF(lngFile)
 
-            FileGet(lngRetVal, bytZeichen)
+            FileGet(lngFile, bytZeichen)
             If bytZeichen = 10 Then
                 Exit Do
             End If
@@ -130,7 +128,7 @@ Partial Friend Class PayrollExporter
             lngZeilenlaenge = lngZeilenlaenge + 1
 
         Loop
-        FileClose(lngRetVal)
+        FileClose(lngFile)
 
         lngRSeq = 2
         '*************************************************
@@ -146,7 +144,7 @@ Partial Friend Class PayrollExporter
 
         If rs.EOF Then
             ' The button pressed is ignored, so both OK and Cancel stop the import.
-            XXX = MsgBox("Die Zeilenlänge " & lngZeilenlaenge & " ist nicht kompatibel zu diesem Dateiformat!", MsgBoxStyle.OkCancel + MsgBoxStyle.Critical, strVersion).ToString
+            retVal = MsgBox("Die Zeilenlänge " & lngZeilenlaenge & " ist nicht kompatibel zu diesem Dateiformat!", MsgBoxStyle.OkCancel + MsgBoxStyle.Critical, strVersion)
             rs.Close()
             MDB.ConClose()
             fktLAImpProc = ""
@@ -258,8 +256,8 @@ Partial Friend Class PayrollExporter
 
         ' A mismatch only warns. After OK, lngSummeLen is still used as the record stride.
         If lngZeilenlaenge <> lngSummeLen Then
-            XXX = MsgBox("ACHTUNG: " & "Die erwartete Zeilenlänge (" & lngSummeLen & ") stimmt nicht mit der tatsächlichen Zeilenlänge (" & lngZeilenlaenge & ") überein!" & Chr(13) & "BITTE ÜBERPRÜFEN SIE DAS DATEIFORMAT!", MsgBoxStyle.OkCancel + MsgBoxStyle.Critical, strVersion)
-            If XXX = MsgBoxResult.Cancel Then
+            retVal = MsgBox("ACHTUNG: " & "Die erwartete Zeilenlänge (" & lngSummeLen & ") stimmt nicht mit der tatsächlichen Zeilenlänge (" & lngZeilenlaenge & ") überein!" & Chr(13) & "BITTE ÜBERPRÜFEN SIE DAS DATEIFORMAT!", MsgBoxStyle.OkCancel + MsgBoxStyle.Critical, strVersion)
+            If retVal = MsgBoxResult.Cancel Then
                 MDB.ConClose()
                 fktLAImpProc = 0
                 Exit Function
@@ -267,18 +265,18 @@ Partial Friend Class PayrollExporter
         End If
 
         ' Anzahl Lohn-Datensätze errechnen
-        lngAnzWinkel = FileLen(strImpFile) / lngSummeLen
+        lngAnzDatensaetze = FileLen(strImpFile) / lngSummeLen
 
         '*************************************************
         lngRSeq = 3
 
-        lngRetVal = FreeFile()
-        FileOpen(lngRetVal, strImpFile, OpenMode.Input)
+        lngFile = FreeFile()
+        FileOpen(lngFile, strImpFile, OpenMode.Input)
 
         '*************************************************
         lngRSeq = 4
 
-        frmLohnEx1.ProgressBar1.Maximum = lngAnzWinkel
+        frmLohnEx1.ProgressBar1.Maximum = lngAnzDatensaetze
         frmLohnEx1.ProgressBar1.Value = 0
         frmLohnEx1.ProgressBar1.Visible = True
 
@@ -292,7 +290,7 @@ Partial Friend Class PayrollExporter
         ' mdbRecord is cleared only here. Slots that a record does not reach keep the values of
         ' the record before it.
         ReDim mdbRecord(intMaxCount)
-        Do While Not EOF(lngRetVal)
+        Do While Not EOF(lngFile)
             If mdbRecord(0).varWert = 47 Then
                 ' Lohnschreiber
 
@@ -306,9 +304,9 @@ Partial Friend Class PayrollExporter
             lngRSeq = 5
 
             ' zeiger auf altuellen datensatz
-            Seek(lngRetVal, (lngCountLA * lngSummeLen) + 1)
+            Seek(lngFile, (lngCountLA * lngSummeLen) + 1)
             ' Zeile einlesen, die letzte ohne Zeilenende bis zum Dateiende
-            z = InputString(lngRetVal, Math.Min(lngSummeLen, FileLen(strImpFile) - lngCountLA * lngSummeLen))
+            z = InputString(lngFile, Math.Min(lngSummeLen, FileLen(strImpFile) - lngCountLA * lngSummeLen))
 
             '*************************************************
 
@@ -320,14 +318,14 @@ Partial Friend Class PayrollExporter
 
             rs.Open(strSQL, MDB.conMDB, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockOptimistic)
             Do
-                XXX = rs.Fields("Type").Value
-                If XXX & "" = "" Then
+                retVal = rs.Fields("Type").Value
+                If retVal & "" = "" Then
                     lngRSeq = 8
                     ' Abbruch, wenn kein Feldtyp existiert
                     GoTo Error1
                 End If
 
-                strFormat = XXX
+                strFormat = retVal
                 Select Case strFormat
 
                     Case "N"
@@ -408,19 +406,17 @@ Partial Friend Class PayrollExporter
                         shtLen = rs.Fields("Len").Value
                 End Select
 
-                XXX = rs.Fields("Contd").Value
-                If XXX & "" = "" Then
+                retVal = rs.Fields("Contd").Value
+                If retVal & "" = "" Then
                     lngRSeq = 7
                     ' Abbruch, wenn kein Feldname existiert
                     GoTo Error1
                 End If
 
-                strValue = XXX
+                strValue = retVal
                 lngRSeq = 9
 
                 ' Value auslesen
-                strValue2 = Mid(z, lngPos, shtLen)
-                ' The value without padding replaces the untrimmed one from the line above.
                 strValue2 = Trim(Mid(z, lngPos, shtLen))
 
                 ' Im ersten RowDurchgang
@@ -450,7 +446,7 @@ Partial Friend Class PayrollExporter
                 End If
 
                 mdbRecord(shtCount).varWert = strValue2
-                mdbRecord(shtCount).strTyp = CType(strFormat, Char())
+                mdbRecord(shtCount).strTyp = strFormat
 
                 ' The next field starts right after this one's width.
                 lngPos = lngPos + shtLen
@@ -480,12 +476,12 @@ Partial Friend Class PayrollExporter
             lngRSeq = 10
 
             ' Das neu EInlesene im SQL-Prog verarbeiten.
-            lngAnzLohnarten = MDB.LAAdd()
+            lngResult = MDB.LAAdd()
 
             ' A nonzero result from LAAdd becomes the error ID. Its values 1000 to 1005 match the
             ' messages in Error1.
-            If lngAnzLohnarten <> 0 Then
-                lngRSeq = lngAnzLohnarten
+            If lngResult <> 0 Then
+                lngRSeq = lngResult
                 GoTo Error1
             End If
 
@@ -496,13 +492,13 @@ Partial Friend Class PayrollExporter
             System.Windows.Forms.Application.DoEvents()
 
             ' Stops after the computed record count, even if the file holds more bytes.
-            If lngCountLA >= lngAnzWinkel Then
+            If lngCountLA >= lngAnzDatensaetze Then
                 Exit Do
             End If
 
         Loop
 
-        FileClose(lngRetVal)
+        FileClose(lngFile)
         ' Anzahl Lohnarten OK
         frmLohnEx1.ctlDatensätzeLA.Text = MDB.LACount()
         frmLohnEx1.ProgressBar1.Visible = False
@@ -518,7 +514,7 @@ Partial Friend Class PayrollExporter
 
 
 Error1:
-        FileClose(lngRetVal)
+        FileClose(lngFile)
         MDB.ConClose()
         ' The message depends on the last step number set before the failure.
         Select Case lngRSeq
@@ -559,7 +555,7 @@ Error1:
                 strMsg = "Unbekannter Fehler."
         End Select
 
-        XXX = MsgBox(strMsg & Chr(13) & "Fehler-ID=" & lngRSeq, MsgBoxStyle.Exclamation, strVersion)
+        retVal = MsgBox(strMsg & Chr(13) & "Fehler-ID=" & lngRSeq, MsgBoxStyle.Exclamation, strVersion)
 
         fktLAImpProc = ""
         Exit Function

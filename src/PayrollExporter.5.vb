@@ -98,7 +98,7 @@ Partial Friend Class PayrollExporter
         strSQL = "SELECT * FROM tblJalleFenportStd WHERE VerRowSize=" & z & ";"
         rdoStdTab.Open(strSQL, mdlLohnEx.conMDB, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
         If (rdoStdTab.EOF) Then
-            retVal = MsgBox("Die Zeilenlänge " & z & " ist nicht kompatibel zu diesem Dateiformat!", MsgBoxStyle.OkCancel Or MsgBoxStyle.Critical, strVersion).ToString
+            retVal = MsgBox("Die Zeilenlänge " & z & " ist nicht kompatibel zu diesem Dateiformat!", MsgBoxStyle.OkCancel Or MsgBoxStyle.Critical, strVersion)
             rdoStdTab.Close()
             mdlLohnEx.ConClose()
             fktStdImpProc = ""
@@ -320,7 +320,6 @@ Partial Friend Class PayrollExporter
                 ' fixed-width field.
                 i = 9
                 'Daten
-                strData = Mid(strLine, d, intLenData)
                 'Check auf Text
                 strData = Trim(Mid(strLine, d, intLenData))
 
@@ -510,13 +509,13 @@ ErrHandler:
         ' of 2 lets the user continue without the update check.
         lngAutoUpdateResult = AutoUpdate(Command, False)
         Select Case lngAutoUpdateResult
-            Case 0 'Keine Updates vorhanden
+            Case AutoUpdateResult.NoUpdate 'Keine Updates vorhanden
                 'Nichts machen
-            Case 1 'Update steht bereit
+            Case AutoUpdateResult.UpdateStarted 'Update steht bereit
                 End 'Das Programm wird beendet
-            Case 2
-                retVal = MsgBox("Es besteht keine Internetverbindung." & vbCr & "Soll das Programm ohne die Überprüfung auf bereitstehende Updates ausgeführt werden?", MsgBoxStyle.YesNo + MsgBoxStyle.Question, strVersion).ToString
-                If retVal.ToString = MsgBoxResult.No.ToString Then
+            Case AutoUpdateResult.NoRemote
+                retVal = MsgBox("Es besteht keine Internetverbindung." & vbCr & "Soll das Programm ohne die Überprüfung auf bereitstehende Updates ausgeführt werden?", MsgBoxStyle.YesNo + MsgBoxStyle.Question, strVersion)
+                If retVal = MsgBoxResult.No Then
                     End
                 End If
         End Select
@@ -547,8 +546,8 @@ ErrHandler:
             fktInit = True
         Else
             k = "Die Datei " & strMDBFile & " existiert nicht." & Chr(13) & "Bitte bearbeiten Sie die INI-Datei!"
-            retVal = MsgBox(k, MsgBoxStyle.Critical, strVersion).ToString
-            fktInit = 0
+            retVal = MsgBox(k, MsgBoxStyle.Critical, strVersion)
+            fktInit = False
         End If
 
     End Function

@@ -9,15 +9,15 @@ Partial Friend Class PayrollExporter
         Dim dtMTL() As Double
 
         Dim X As Object
-        Dim stdEndTag As Short
+        Dim intMonat As Short
         Dim KW As Integer
-        Dim KW6Anz As Integer
+        Dim intJahr As Integer
         Dim i As Short
         Dim intLeist As Short
-        Dim rs As Short
+        Dim intAnzahl As Short
         Dim PersNr As Integer
         Dim FilNr As Integer
-        Dim strTag As Short
+        Dim intWoTag As Short
         Dim intTag As Integer
 
         Dim clsMDB As New PayrollDatabase
@@ -82,7 +82,7 @@ Partial Friend Class PayrollExporter
         ' Its value should be 1 to 12.
         X = frmLohnEx1.ctlStdInMonat.Text
         If IsNumeric(X) Then
-            stdEndTag = CShort(X)
+            intMonat = CShort(X)
         Else
             X = MsgBox("Bitte lesen Sie zuerst Daten ein!", MsgBoxStyle.Information, LohnExHelpers.strVersion)
             Return 0
@@ -92,7 +92,7 @@ Partial Friend Class PayrollExporter
         ' The ctlStdInJahr value is passed as the first argument of every fktKW_To_Date call.
         X = frmLohnEx1.ctlStdInJahr.Text
         If IsNumeric(X) Then
-            KW6Anz = CInt(X)
+            intJahr = CInt(X)
         Else
             X = MsgBox("Bitte lesen Sie zuerst Daten ein!", MsgBoxStyle.Information, LohnExHelpers.strVersion)
             Return 0
@@ -126,12 +126,12 @@ Partial Friend Class PayrollExporter
 
         ' The row count only sets the progress maximum. CShort fails above 32767 rows, which jumps
         ' to the error handler.
-        rs = CShort(rsTempRead.Fields(0).Value)
+        intAnzahl = CShort(rsTempRead.Fields(0).Value)
         rsTempRead.Close()
 
         i = 9
         'Progressbalken einschalten
-        frmLohnEx1.ProgressBar1.Maximum = rs
+        frmLohnEx1.ProgressBar1.Maximum = intAnzahl
         frmLohnEx1.ProgressBar1.Value = 0
         frmLohnEx1.ProgressBar1.Visible = True
 
@@ -147,8 +147,8 @@ Partial Friend Class PayrollExporter
             frmLohnEx1.ctlMsg.Text = frmLohnEx1.ctlMsg.Text & "Keine Personaldaten vorhanden."
         Else
             i = 12
-            ' rs is reused as the progress counter once the count has been taken.
-            rs = 0
+            ' intAnzahl is reused as the progress counter once the count has been taken.
+            intAnzahl = 0
             Do
                 i = 13
                 PersNr = CInt(rsTempRead.Fields("persnr").Value)
@@ -311,7 +311,7 @@ Partial Friend Class PayrollExporter
 
                         ' In December, week 1 is looked up as week 53, so its days are matched
                         ' against December rather than January.
-                        If stdEndTag = 12 And KW = 1 Then
+                        If intMonat = 12 And KW = 1 Then
                             KW = 53
                         End If
                         'dtMTL uebergeben
@@ -331,32 +331,32 @@ Partial Friend Class PayrollExporter
                         ' Slots 0 to 7 map to fields T0d to T7d. Slots 0 and 1 both look up day 1
                         ' of week KW. Slot 0 stands for the day before day 1, and its month check
                         ' uses day 1's date.
-                        For strTag = 0 To 7
+                        For intWoTag = 0 To 7
                             i = 30
-                            strZeit = "T" & Format((strTag), "") & "d"
+                            strZeit = "T" & Format((intWoTag), "") & "d"
                             ' If no date comes back for a slot, that slot is skipped entirely.
-                            X = LohnExHelpers.fktKW_To_Date(KW6Anz, KW, IIf(strTag = 0, 1, strTag))
+                            X = LohnExHelpers.fktKW_To_Date(intJahr, KW, IIf(intWoTag = 0, 1, intWoTag))
 
                             If IsDate(X) = True Then
                                 i = 31
                                 ' Only days in the chosen month count. A week that spans two
                                 ' months adds only the slots whose date lies in that month.
-                                If DatePart(DateInterval.Month, CDate(LohnExHelpers.fktKW_To_Date(KW6Anz, KW, IIf(strTag = 0, 1, strTag)))) = stdEndTag Then
+                                If DatePart(DateInterval.Month, CDate(LohnExHelpers.fktKW_To_Date(intJahr, KW, IIf(intWoTag = 0, 1, intWoTag)))) = intMonat Then
 
                                     i = 32
 
                                     ' Slot 0 example: if day 1 is the 5th, slot 0 fills tag04. If
                                     ' day 1 is the 1st, intTag is 0, so no day field is written,
                                     ' but the hours are still summed below.
-                                    If strTag = 0 Then
-                                        intTag = DatePart(DateInterval.Day, CDate(LohnExHelpers.fktKW_To_Date(KW6Anz, KW, 1)))
+                                    If intWoTag = 0 Then
+                                        intTag = DatePart(DateInterval.Day, CDate(LohnExHelpers.fktKW_To_Date(intJahr, KW, 1)))
                                         If intTag = 1 Then
                                             intTag = 0
                                         Else
-                                            intTag = DatePart(DateInterval.Day, DateAdd(DateInterval.Day, -1, CDate(LohnExHelpers.fktKW_To_Date(KW6Anz, KW, 1))))
+                                            intTag = DatePart(DateInterval.Day, DateAdd(DateInterval.Day, -1, CDate(LohnExHelpers.fktKW_To_Date(intJahr, KW, 1))))
                                         End If
                                     Else
-                                        intTag = DatePart(DateInterval.Day, CDate(LohnExHelpers.fktKW_To_Date(KW6Anz, KW, strTag)))
+                                        intTag = DatePart(DateInterval.Day, CDate(LohnExHelpers.fktKW_To_Date(intJahr, KW, intWoTag)))
                                     End If
 
                                     'Tagesfeld bestimmen
@@ -469,7 +469,7 @@ Partial Friend Class PayrollExporter
 
                             i = 38
 
-                        Next strTag
+                        Next intWoTag
 
                         i = 39
 
@@ -667,8 +667,8 @@ Partial Friend Class PayrollExporter
                 i = 75
                 rsTempRead.MoveNext()
                 i = 76
-                rs = rs + 1
-                frmLohnEx1.ProgressBar1.Value = rs
+                intAnzahl = intAnzahl + 1
+                frmLohnEx1.ProgressBar1.Value = intAnzahl
                 i = 77
             Loop Until rsTempRead.EOF
             i = 78

@@ -2,7 +2,6 @@ Option Strict Off
 Option Explicit On
 
 Imports VB = Microsoft.VisualBasic
-Imports Microsoft.Office.Interop
 
 Partial Friend Class PayrollExporter
 
@@ -17,9 +16,8 @@ Partial Friend Class PayrollExporter
     Public Function fktStdAbrechnen(ByVal strTyp As String) As Object
         Dim objMDB As PayrollDatabase = New PayrollDatabase
         Dim rsStdTemp As New ADODB.Recordset
-        Dim strLohnArtWert As New ADODB.Recordset
+        Dim rsLohnarten As New ADODB.Recordset
         Dim strStdTyp As String
-        Dim typ As String
         Dim strSql As String
         Dim blnStart As Boolean
         Dim objret As Object
@@ -50,8 +48,7 @@ Partial Friend Class PayrollExporter
         ' one-element array.
         ReDim Headerfelder(0)
         Headerfelder(0) = ""
-        typ = strTyp
-        Select Case typ
+        Select Case strTyp
             Case Is = "A" 'Abrechnung
                 ' ReDim without Preserve drops the default entry. Upper bound 54 gives 55 names
                 ' and must match the last index assigned below.
@@ -129,7 +126,7 @@ Partial Friend Class PayrollExporter
             rsStdTemp.Open(strSql, objMDB.conMDB, ADODB.CursorTypeEnum.adOpenDynamic, ADODB.LockTypeEnum.adLockOptimistic)
 
             strSql = "SELECT * FROM tblLohnarten;"
-            strLohnArtWert.Open(strSql, objMDB.conMDB, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
+            rsLohnarten.Open(strSql, objMDB.conMDB, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
 
             ' With an empty tblStdTemp nothing is exported, but both recordsets are still closed
             ' and 0 is returned.
@@ -148,7 +145,7 @@ Partial Friend Class PayrollExporter
             End If
 
             ' Only rsStdTemp and the connection are handed to the exports.
-            strLohnArtWert.Close()
+            rsLohnarten.Close()
 
             If blnStart = True Then
 

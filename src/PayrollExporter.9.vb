@@ -22,10 +22,10 @@ Partial Friend Class PayrollExporter
 		Dim BreiteAnzahl As Short
 		Dim BreiteTyp As Short
 		Dim BreiteNum As Short
-		Dim Versions As Short
+		Dim intSchritt As Short
 		
 		Dim Zaehler As Short
-		Dim Len_Renamed As Short
+		Dim intFeldPos As Short
 		
 		Dim intAnzahlSätze As Integer
 		
@@ -44,20 +44,20 @@ Partial Friend Class PayrollExporter
 		
 		Dim strReturnValue As Object
 		
-		Dim strStartTime As String
+		Dim strFormatInfo As String
 		
 		On Error GoTo ImpError
 		'
 		'Open database
-		Versions = 1
+		intSchritt = 1
 		db = New PayrollDatabase
-		If db.ConInit((strMDBFile), ("DB_PASSWORD_PLACEHOLDER")) > 0 Then
+		If db.ConInit(strMDBFile, "DB_PASSWORD_PLACEHOLDER") > 0 Then
 			fktVWLImpProc = ""
 			Exit Function
 		End If
 		'
 		'Empty all tblJalleFenportXXX
-		Versions = 2
+		intSchritt = 2
 		db.VWLClear()
 		'
 		'Aktualisieren der Statuszeilen
@@ -68,7 +68,7 @@ Partial Friend Class PayrollExporter
 		'Zähle die Anzahl Felder
 		BreiteAnzahl = 0
 		strSQL = "SELECT * FROM tblJalleFenportVWL;"
-		rs.Open((strSQL), (db.conMDB), CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
+		rs.Open(strSQL, db.conMDB, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
 		' Do...Loop Until runs the body once before testing EOF. One is then taken off, so the
 		' count is the row count minus one, used as the upper bound in ReDim: 20 rows give 19, so
 		' indexes run 0 to 19.
@@ -87,7 +87,7 @@ Partial Friend Class PayrollExporter
 		If frmLohnEx1.ctlFormatUnix.Checked Then BreiteTyp = 1
 		'
 		'Oeffnen der IMP-Datei
-		Versions = 3
+		intSchritt = 3
 		intImpFile = FreeFile
 		
 		FileOpen(intImpFile, strImpFile, OpenMode.Binary)
@@ -108,14 +108,14 @@ Partial Friend Class PayrollExporter
 		Loop 
 		FileClose(intImpFile)
 		'
-		Versions = 2
+		intSchritt = 2
 		Zaehler = 0
 		intRowSize = 0
 		'
 		strSQL = "SELECT * FROM tblJalleFenportVWL WHERE VerRowSize=" & CStr(intPos) & ";"
-		rs.Open((strSQL), (db.conMDB), CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
+		rs.Open(strSQL, db.conMDB, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
 		If rs.EOF Then
-			strReturnValue = MsgBox("Die Zeilenlänge " & CStr(intPos) & " ist nicht kompatibel zu diesem Dateiformat!", CType(MsgBoxStyle.Critical + MsgBoxStyle.OKCancel, MsgBoxStyle), strVersion)
+			strReturnValue = MsgBox("Die Zeilenlänge " & CStr(intPos) & " ist nicht kompatibel zu diesem Dateiformat!", MsgBoxStyle.Critical + MsgBoxStyle.OKCancel, strVersion)
 			rs.Close()
 			db.ConClose()
 			fktVWLImpProc = ""
@@ -200,7 +200,7 @@ Partial Friend Class PayrollExporter
 		'
 		If intPos <> intRowSize Then
 			strMeldung = "ACHTUNG: Die erwartete Zeilenlänge (" & CStr(intRowSize) & ") stimmt nicht mit der tatsächlichen Zeilenlänge (" & CStr(intPos) & ") überein!" & Chr(13) & "BITTE ÜBERPRÜFEN SIE DAS DATEIFORMAT!"
-			varQuit = MsgBox(strMeldung, CType(MsgBoxStyle.Critical + MsgBoxStyle.OKCancel, MsgBoxStyle), strVersion)
+			varQuit = MsgBox(strMeldung, MsgBoxStyle.Critical + MsgBoxStyle.OKCancel, strVersion)
 			If varQuit = MsgBoxResult.Cancel Then
 				db.ConClose()
 				fktVWLImpProc = 0
@@ -213,36 +213,36 @@ Partial Friend Class PayrollExporter
 		intAnzahlSätze = CInt(FileLen(strImpFile) / intRowSize)
 		'
 		'Öffnen der IMP-Datei
-		Versions = 3
+		intSchritt = 3
 		intImpFile = FreeFile
 		FileOpen(intImpFile, strImpFile, OpenMode.Input)
 		'
 		'Aktualisieren der Fortschrittsanzeige
-		Versions = 4
+		intSchritt = 4
 		frmLohnEx1.ProgressBar1.Maximum = intAnzahlSätze
 		frmLohnEx1.ProgressBar1.Value = 0
 		frmLohnEx1.ProgressBar1.Visible = True
-		strStartTime = "Geliefertes Import-Format:" & VB.Chr(13) & VB.Chr(10)
+		strFormatInfo = "Geliefertes Import-Format:" & VB.Chr(13) & VB.Chr(10)
 		ReDim mdbRecord(BreiteAnzahl)
 		intZeilenzaehler = 0
 		Do Until EOF(intImpFile)
 			' Reset on each line because the field loop below sets 7, 8 and 9.
-			Versions = 5
+			intSchritt = 5
 			Seek(intImpFile, intZeilenzaehler * intRowSize + 1)
 			'Die letzte Zeile ohne Zeilenende bis zum Dateiende lesen
 			strEJMZeile = InputString(intImpFile, Math.Min(intRowSize, FileLen(strImpFile) - intZeilenzaehler * intRowSize))
 			'
 			'Satz-Die Merkmale einlesen
 			Zaehler = 0
-			Len_Renamed = 1
+			intFeldPos = 1
 			'
 			strSQL = "SELECT * FROM tblJalleFenportVWL WHERE VerRowSize=" & CStr(intPos) & " ORDER BY LfdNr;"
-			rs.Open((strSQL), (db.conMDB), CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
+			rs.Open(strSQL, db.conMDB, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
 			Do 
 				varTestWert = rs.Fields("Type").Value
 				' strTyp = "" ist fehlerhaft!
 				If CStr(varTestWert & "") = "" Then
-					Versions = 8
+					intSchritt = 8
 					GoTo ImpError
 				End If
 				strTyp = CStr(varTestWert)
@@ -309,20 +309,19 @@ Partial Friend Class PayrollExporter
 				varTestWert = rs.Fields("Contd").Value
 				' strFeld = "" ist fehlerhaft!
 				If CStr(varTestWert & "") = "" Then
-					Versions = 7
+					intSchritt = 7
 					GoTo ImpError
 				End If
 				strFeld = CStr(varTestWert)
 				'
-				Versions = 9
-				varWert = Mid(CStr(strEJMZeile), CShort(Len_Renamed), CShort(BreiteNum))
-				varWert = Trim(Mid(CStr(strEJMZeile), CShort(Len_Renamed), CShort(BreiteNum)))
+				intSchritt = 9
+				varWert = Trim(Mid(strEJMZeile, intFeldPos, BreiteNum))
 				If intZeilenzaehler = 0 Then 'In der ersten Zeile die Versionsnummer der Beraternet-Datenbank ausgeben!
 					Select Case strFeld
 						Case "Dokument1" 'Versionsnummer der Beraternet-Datenbank
-							strStartTime = strStartTime & "webOpti.PM Datenbankversion: " & varWert & Chr(13) & Chr(10)
+							strFormatInfo = strFormatInfo & "webOpti.PM Datenbankversion: " & varWert & Chr(13) & Chr(10)
 						Case "Dokument2" 'Build-Nummer der Beraternet-Datenbank
-							strStartTime = strStartTime & "webOpti.PM Build: " & varWert & Chr(13) & Chr(10)
+							strFormatInfo = strFormatInfo & "webOpti.PM Build: " & varWert & Chr(13) & Chr(10)
 					End Select
 				End If
 				'
@@ -331,13 +330,13 @@ Partial Friend Class PayrollExporter
 				mdbRecord(Zaehler).strTyp = strTyp
 				' Start positions are 1-based and add up: widths 15 and 10 give starts 1, 16 and
 				' 26.
-				Len_Renamed = Len_Renamed + BreiteNum
+				intFeldPos = intFeldPos + BreiteNum
 				Zaehler = Zaehler + 1
 				rs.MoveNext()
 			Loop Until rs.EOF
 			rs.Close()
 			If intZeilenzaehler = 0 Then
-				frmLohnEx1.ctlMsg.Text = frmLohnEx1.ctlMsg.Text & strStartTime & Chr(13) & Chr(10) & Chr(13) & Chr(10)
+				frmLohnEx1.ctlMsg.Text = frmLohnEx1.ctlMsg.Text & strFormatInfo & Chr(13) & Chr(10) & Chr(13) & Chr(10)
 				System.Windows.Forms.Application.DoEvents()
 			End If
 			'
@@ -347,12 +346,12 @@ Partial Friend Class PayrollExporter
 			'Einlesen eines Datensatzes war erfolgreich
 			'
 			'Übertragen der Lohndaten
-			Versions = 10
+			intSchritt = 10
 			varQuit = db.VWLAdd
 			' A nonzero result is used as the error ID, which selects one of the 1000 to 1005
 			' messages below.
 			If varQuit <> 0 Then
-				Versions = CShort(varQuit)
+				intSchritt = CShort(varQuit)
 				GoTo ImpError
 			Else
 				intZeilenzaehler = intZeilenzaehler + 1
@@ -387,9 +386,9 @@ Partial Friend Class PayrollExporter
 ImpError: 
 		FileClose(intImpFile)
 		db.ConClose()
-		' Versions holds the last step reached, so any runtime error is reported under that step's
-		' message.
-		Select Case Versions
+		' intSchritt holds the last step reached, so any runtime error is reported under that
+		' step's message.
+		Select Case intSchritt
 			Case 1
 				strMeldung = "Die MDB-Datei " & strMDBFile & " kann nicht geöffnet werden."
 			Case 2
@@ -407,7 +406,7 @@ ImpError:
 			Case 8
 				strMeldung = "Unerwartetes Ende der INI-Datei. Eintrag 'Type' nicht gefunden."
 			Case 9
-				strMeldung = "Fehler beim Lesen der INP-Datei an Position " & CStr(Len_Renamed) & "."
+				strMeldung = "Fehler beim Lesen der INP-Datei an Position " & CStr(intFeldPos) & "."
 			Case 1000
 				strMeldung = "Fehler beim Öffnen des Recordsets 'SELECT * FROM tblPTemp;'."
 			Case 1001
@@ -424,7 +423,7 @@ ImpError:
 				strMeldung = "Unbekannter Fehler ( " & Err.Description & ")."
 		End Select
 		'
-		varTestWert = MsgBox(strMeldung & Chr(13) & "Fehler-ID=" & CStr(Versions), CType(MsgBoxStyle.Exclamation, MsgBoxStyle), strVersion)
+		varTestWert = MsgBox(strMeldung & Chr(13) & "Fehler-ID=" & CStr(intSchritt), MsgBoxStyle.Exclamation, strVersion)
 		'
 		fktVWLImpProc = ""
 		
