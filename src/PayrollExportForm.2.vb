@@ -8,9 +8,7 @@ Partial Friend Class frmLohnEx1
 	''' </summary>
 	Private Sub ctlSVNrCheck_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ctlSVNrCheck.Click
 		
-		Dim func As Object
-		func = GenerateSVNr(ctlSVNr.Text)
-		ctlSVNr.Text = CStr(func)
+		ctlSVNr.Text = CStr(GenerateSVNr(ctlSVNr.Text))
 		
 	End Sub
 End Class

@@ -314,7 +314,6 @@ Partial Friend Class frmLohnEx1
     Private Sub ctlStImpFileSel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ctlStImpFileSel.Click
         Dim mySub As RegistryKey
         Dim lastinputdir As String = ""
-        mySub = Nothing
 
         mySub = Registry.CurrentUser.OpenSubKey("Software\\MELSARIO\LohnEx", True)
         If mySub Is Nothing Then

@@ -5,7 +5,7 @@ Partial Friend Class PayrollExporter
     ''' file is empty.
     ''' </summary>
     Public Function fktStImpTest(ByVal strImpFile As String, ByVal strINITable As String)
-        Dim conMDB As New PayrollDatabase
+        Dim objMDB As New PayrollDatabase
         Dim RsTemp As New ADODB.Recordset
         Dim intImpFile As Integer
         Dim intLine As Integer
@@ -30,7 +30,7 @@ Partial Friend Class PayrollExporter
         On Error GoTo ErrorHandler
         ' A positive result from ConInit ends the test with an empty string, before anything is
         ' read.
-        If conMDB.ConInit(strMDBFile, "<MDB_PASSWORD>") > 0 Then
+        If objMDB.ConInit(strMDBFile, "<MDB_PASSWORD>") > 0 Then
             fktStImpTest = ""
             Exit Function
         End If
@@ -38,7 +38,7 @@ Partial Friend Class PayrollExporter
         ' bar maximum.
         intFelderGesamt = 0
         strSQL = "SELECT * FROM " & strINITable & ";"
-        RsTemp.Open(strSQL, conMDB.conMDB, 1, 3)
+        RsTemp.Open(strSQL, objMDB.conMDB, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
         Do
             intFelderGesamt = intFelderGesamt + 1
             RsTemp.MoveNext()
@@ -80,32 +80,32 @@ Partial Friend Class PayrollExporter
         intFelderZähler = 0
 
         strSQL = "SELECT * FROM " & strINITable & " WHERE VerRowSize=" & CStr(iZeilenLänge) & ";"
-        RsTemp.Open(strSQL, conMDB.conMDB, 1, 3)
+        RsTemp.Open(strSQL, objMDB.conMDB, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
 
         If RsTemp.EOF Then
-            retval = MsgBox("Die tatsächliche Zeilenlänge (" & CStr(iZeilenLänge) & ") stimmt mit keinem der bekannten Formate überein.", MsgBoxStyle.OKOnly + MsgBoxStyle.Information, strVersion).ToString
+            retval = MsgBox("Die tatsächliche Zeilenlänge (" & CStr(iZeilenLänge) & ") stimmt mit keinem der bekannten Formate überein.", MsgBoxStyle.OKOnly + MsgBoxStyle.Information, strVersion)
             RsTemp.Close()
 
             ' With no exact match, this falls back to the largest known layout shorter than the
             ' measured line.
             strSQL = "SELECT MAX(VerRowSize) FROM " & strINITable & " WHERE VerRowSize<" & CStr(iZeilenLänge) & ";"
-            RsTemp.Open(strSQL, conMDB.conMDB, 1, 3)
+            RsTemp.Open(strSQL, objMDB.conMDB, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
             ' MAX gives one row, Null when no layout is shorter.
             If RsTemp.EOF = True OrElse IsDBNull(RsTemp.Fields(0).Value) Then
-                retval = MsgBox("Die Datei kann nicht getestet werden.", MsgBoxStyle.OKOnly + MsgBoxStyle.Information, strVersion).ToString
+                retval = MsgBox("Die Datei kann nicht getestet werden.", MsgBoxStyle.OKOnly + MsgBoxStyle.Information, strVersion)
                 RsTemp.Close()
-                conMDB.ConClose()
+                objMDB.ConClose()
                 fktStImpTest = ""
                 Exit Function
             End If
             intActualRowSize = RsTemp.Fields(0).Value
-            retval = MsgBox("Die Datei wird mit dem Format '" & CStr(intActualRowSize) & "' getestet.", MsgBoxStyle.OKOnly + MsgBoxStyle.Information, strVersion).ToString
+            retval = MsgBox("Die Datei wird mit dem Format '" & CStr(intActualRowSize) & "' getestet.", MsgBoxStyle.OKOnly + MsgBoxStyle.Information, strVersion)
             RsTemp.Close()
             ' Overwritten so that the ordered field query below reads the fallback layout, whose
             ' row size is then summed from zero.
             iZeilenLänge = intActualRowSize
             strSQL = "SELECT * FROM " & strINITable & " WHERE VerRowSize=" & intActualRowSize & ";"
-            RsTemp.Open(strSQL, conMDB.conMDB, 1, 3)
+            RsTemp.Open(strSQL, objMDB.conMDB, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
             intActualRowSize = 0
         End If
 
@@ -199,8 +199,8 @@ Partial Friend Class PayrollExporter
         ' Die Anzahl der Zeilen der Importdatei ermitteln.
         intLine = FileLen(strImpFile) / intActualRowSize
         If intLine = 0 Then
-            retval = MsgBox("Die Importdatei ist leer.", MsgBoxStyle.OKOnly + MsgBoxStyle.Information, strVersion).ToString
-            conMDB.ConClose()
+            retval = MsgBox("Die Importdatei ist leer.", MsgBoxStyle.OKOnly + MsgBoxStyle.Information, strVersion)
+            objMDB.ConClose()
             fktStImpTest = 0
             Exit Function
         End If
@@ -214,7 +214,7 @@ Partial Friend Class PayrollExporter
         ' Fields must come in LfdNr order, because each field's start position is the running sum
         ' of the widths before it.
         strSQL = "SELECT * FROM " & strINITable & " WHERE VerRowSize=" & CStr(iZeilenLänge) & " ORDER BY LfdNr;"
-        RsTemp.Open(strSQL, conMDB.conMDB, 1, 3)
+        RsTemp.Open(strSQL, objMDB.conMDB, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
 
         '                                                         Inputdatei
         '************************************************************************************
@@ -230,7 +230,7 @@ Partial Friend Class PayrollExporter
             Seek(intImpFile, i * intActualRowSize + 1)
             intCounter = 5
             ' Zeile aus der Importdatei auslesen, die letzte ohne Zeilenende bis zum Dateiende.
-            strImportRow = InputString(intImpFile, Math.Min(intActualRowSize, FileLen(strImpFile) - i * intActualRowSize)).ToString
+            strImportRow = InputString(intImpFile, Math.Min(intActualRowSize, FileLen(strImpFile) - i * intActualRowSize))
             intCounter = 6
             intFelderZähler = 0
             ' j is the 1-based character position in the line for Mid, and it moves forward by
@@ -322,7 +322,7 @@ Partial Friend Class PayrollExporter
                 End If
                 frmLohnEx1.ctlMsg.Text = frmLohnEx1.ctlMsg.Text & "Nummer: " & CStr(intFelderZähler + 1) & " Feld: " & strContd & " Länge: " & CStr(intFeldLänge) & " Inhalt:" & vbCrLf
                 intCounter = 8
-                strResult = Mid(strImportRow.ToString, j, intFeldLänge).ToString
+                strResult = Mid(strImportRow, j, intFeldLänge)
                 frmLohnEx1.ctlMsg.Text = frmLohnEx1.ctlMsg.Text & "|" & New String("-", intFeldLänge) & "|" & vbCrLf
                 frmLohnEx1.ctlMsg.Text = frmLohnEx1.ctlMsg.Text & "|" & strResult & "|" & vbCr & vbLf & vbCr & vbLf
                 frmLohnEx1.ProgressBar1.Value = intFelderZähler
@@ -349,12 +349,12 @@ Partial Friend Class PayrollExporter
 
         RsTemp.Close()
         FileClose(intImpFile)
-        conMDB.ConClose()
+        objMDB.ConClose()
         fktStImpTest = 0
         Exit Function
 ErrorHandler:
         FileClose(intImpFile)
-        conMDB.ConClose()
+        objMDB.ConClose()
         Select Case intCounter
             Case 1
                 strError = "Die INI-Datei " & My.Application.Info.DirectoryPath & "\tblJalleFenportStamm kann nicht gelesen werden."
@@ -375,7 +375,7 @@ ErrorHandler:
             Case Else
                 strError = "Unbekannter Fehler." & vbCr & Err.Description
         End Select
-        retval = MsgBox(strError & vbCr & "Zeile=" & CStr(intCounter), MsgBoxStyle.Exclamation + MsgBoxStyle.OKOnly, strVersion).ToString
+        retval = MsgBox(strError & vbCr & "Zeile=" & CStr(intCounter), MsgBoxStyle.Exclamation + MsgBoxStyle.OKOnly, strVersion)
 
     End Function
 

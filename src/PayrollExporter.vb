@@ -11,12 +11,12 @@ Partial Friend Class PayrollExporter
   Function fktStImpProc(ByVal strImpFile As String)
     'Stammdaten vom Personalstamm vom TARGET-System in tblLohnExportStamm importieren
     Dim strImpLine As Object
-    Dim strImpChar As Byte
-    Dim strImpLineLength As Short
-    Dim strImpRow As String
+    Dim bytImpChar As Byte
+    Dim intFeldLänge As Short
+    Dim strTabelle As String
     Dim lngImpLineLength As Integer
     Dim iImpLine As Integer
-    Dim iImpRow As Integer
+    Dim intImpFile As Integer
     Dim iLine As Integer
     Dim iRow As Short
     Dim iLineCount As Integer
@@ -25,7 +25,7 @@ Partial Friend Class PayrollExporter
     Dim strValue As Object
     Dim strFeld As String
     Dim aktRow As Short
-    Dim howBig As Short
+    Dim intSchritt As Short
     Dim HistoryImport As Boolean
     Dim strInfoMsg As String
     Dim adoPM1 As PayrollDatabase
@@ -37,7 +37,7 @@ Partial Friend Class PayrollExporter
 
     strImpLine = ""
     strValue = ""
-    strImpRow = ""
+    strTabelle = ""
 
     adoPM1 = New PayrollDatabase
     adoRS1 = New ADODB.Recordset
@@ -45,16 +45,16 @@ Partial Friend Class PayrollExporter
 
     On Error GoTo ErrHandler
 
-    howBig = 1
+    intSchritt = 1
     ' A failed connection returns "" without a message.
     If adoPM1.ConInit(strMDBFile, "<DB_PASSWORD>") > 0 Then
       fktStImpProc = ""
       Exit Function
     End If
-    howBig = 2
+    intSchritt = 2
     ' Both tables are emptied before the file is checked, so any later exit leaves them empty.
     adoPM1.StammClear()
-    howBig = 3
+    intSchritt = 3
     adoPM1.AustrittClear()
 
     frmLohnEx1.ctlDatensätze.Text = ""
@@ -63,7 +63,7 @@ Partial Friend Class PayrollExporter
 
     'Tabelle tblJalleFenportStamm lesen und Anzahl der Datensätze feststellen
     '--------------------------------------------------------------
-    howBig = 4
+    intSchritt = 4
     PMRecordsetCount = 0
     strSQLCmd = "SELECT * FROM tblJalleFenportStamm;"
     adoRS1.Open(strSQLCmd, adoPM1.conMDB, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockOptimistic)
@@ -79,7 +79,7 @@ Partial Friend Class PayrollExporter
 
     'format
     '-----------------------------------------------------
-    howBig = 5
+    intSchritt = 5
     ' Later checks win, so Unix overrides Windows, which overrides melvaTix. With none checked,
     ' the format stays 0.
     If frmLohnEx1.ctlFormatWebOpti.Checked = True Then currStFormat = 0
@@ -89,35 +89,35 @@ Partial Friend Class PayrollExporter
     'Linienlänge des Importfiles feststellen
     'Linienlänge muss der PMRowSize entsprechen
     '--------------------------------------------------
-    howBig = 6
-    iImpRow = FreeFile()
-    FileOpen(iImpRow, strImpFile, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
+    intSchritt = 6
+    intImpFile = FreeFile()
+    FileOpen(intImpFile, strImpFile, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
     iLine = 1
     ' Counts bytes up to and including the first LF, starting at 1, so "ABC" plus LF gives 4, and
     ' a CR before the LF is counted too. Without any LF, iLine is the file size plus 1.
-    Do While Not EOF(iImpRow)
-      FileGet(iImpRow, strImpChar)
-      If strImpChar = 10 Then
+    Do While Not EOF(intImpFile)
+      FileGet(intImpFile, bytImpChar)
+      If bytImpChar = 10 Then
         Exit Do
       Else
         iLine = iLine + 1
       End If
     Loop
-    FileClose(iImpRow)
+    FileClose(intImpFile)
 
     'Linienlänge der Zeile ermitteln
     'Tabelle durchgehen und die Feldlänge zusammenzählen.
     '--------------------------------------------------
-    howBig = 7
+    intSchritt = 7
     lngImpLineLength = 0
     iRow = 0
-    howBig = 8
+    intSchritt = 8
     ' The measured line length selects the layout version, because layout rows are keyed by
     ' VerRowSize.
     strSQLCmd = "SELECT * FROM tblJalleFenportStamm WHERE VerRowSize=" & iLine & ";"
     adoRS1.Open(strSQLCmd, adoPM1.conMDB, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockOptimistic)
     If adoRS1.EOF = True Then
-      objRetVal = MsgBox("Die Zeilenlänge " & iLine & " ist nicht kompatibel zu diesem Dateiformat!", MsgBoxStyle.OkCancel + MsgBoxStyle.Critical, strVersion).ToString
+      objRetVal = MsgBox("Die Zeilenlänge " & iLine & " ist nicht kompatibel zu diesem Dateiformat!", MsgBoxStyle.OkCancel + MsgBoxStyle.Critical, strVersion)
       adoRS1.Close()
       adoPM1.ConClose()
       fktStImpProc = ""
@@ -130,65 +130,65 @@ Partial Friend Class PayrollExporter
       Case "N"
         Select Case currStFormat
         Case 0 'melvaTix
-          strImpLineLength = 15
+          intFeldLänge = 15
         Case 1 'Unix
-          strImpLineLength = 30
+          intFeldLänge = 30
         Case 2 'windows
-          strImpLineLength = 85
+          intFeldLänge = 85
         End Select
       Case "B"
         Select Case currStFormat
         Case 0 'melvaTix
-          strImpLineLength = 1
+          intFeldLänge = 1
         Case 1 'Unix
-          strImpLineLength = 3
+          intFeldLänge = 3
         Case 2 'windows
-          strImpLineLength = 1
+          intFeldLänge = 1
         End Select
       Case "D"
         Select Case currStFormat
         Case 0 'melvaTix
-          strImpLineLength = 10
+          intFeldLänge = 10
         Case 1 'Unix
-          strImpLineLength = 10
+          intFeldLänge = 10
         Case 2 'windows
-          strImpLineLength = 10
+          intFeldLänge = 10
         End Select
       Case "Y"
         Select Case currStFormat
         Case 0 'melvaTix
-          strImpLineLength = 3
+          intFeldLänge = 3
         Case 1 'Unix
-          strImpLineLength = 3
+          intFeldLänge = 3
         Case 2 'windows
-          strImpLineLength = 5
+          intFeldLänge = 5
         End Select
       Case "I"
         Select Case currStFormat
         Case 0 'melvaTix
-          strImpLineLength = 10
+          intFeldLänge = 10
         Case 1 'Unix
-          strImpLineLength = 11
+          intFeldLänge = 11
         Case 2 'windows
-          strImpLineLength = 11
+          intFeldLänge = 11
         End Select
       Case "S"
         Select Case currStFormat
         Case 0 'melvaTix
-          strImpLineLength = 5
+          intFeldLänge = 5
         Case 1 'Unix
-          strImpLineLength = 6
+          intFeldLänge = 6
         Case 2 'windows
-          strImpLineLength = 6
+          intFeldLänge = 6
         End Select
       Case Else
-        strImpLineLength = adoRS1.Fields("Len").Value
+        intFeldLänge = adoRS1.Fields("Len").Value
       End Select
-      lngImpLineLength = lngImpLineLength + strImpLineLength
+      lngImpLineLength = lngImpLineLength + intFeldLänge
       iRow = iRow + 1
       adoRS1.MoveNext()
     Loop Until adoRS1.EOF
-    howBig = 9
+    intSchritt = 9
     adoRS1.Close()
 
     Select Case currStFormat
@@ -203,7 +203,7 @@ Partial Friend Class PayrollExporter
     'Linienlänge der Tabelle prüfen
     'die Linienlänge wird aufgrund PMFormat berechnet
     '--------------------------------------------------
-    howBig = 10
+    intSchritt = 10
     If iLine <> lngImpLineLength Then
       objRetVal = MsgBox("ACHTUNG: Die erwartete Zeilenlänge (" & lngImpLineLength & ") stimmt nicht mit der tatsächlichen Zeilenlänge (" & iLine & ") überein!" & Chr(13) & "BITTE ÜBERPRÜFEN SIE DAS DATEIFORMAT!", MsgBoxStyle.OkCancel + MsgBoxStyle.Critical, strVersion)
       If objRetVal = MsgBoxResult.Cancel Then
@@ -222,27 +222,27 @@ Partial Friend Class PayrollExporter
     'DATEI EINLESEN UND DATENBANKSTRUKTUR ABFRAGEN
     '=============================================================
 
-    howBig = 11
+    intSchritt = 11
     ' iLineCount is FileLen divided by lngImpLineLength, rounded, e.g. 3000 / 300 = 10.
-    iImpRow = FreeFile()
-    FileOpen(iImpRow, strImpFile, OpenMode.Input, OpenAccess.Default, OpenShare.Default, -1)
+    intImpFile = FreeFile()
+    FileOpen(intImpFile, strImpFile, OpenMode.Input, OpenAccess.Default, OpenShare.Default, -1)
 
-    howBig = 12
+    intSchritt = 12
     frmLohnEx1.ProgressBar1.Maximum = iLineCount
     frmLohnEx1.ProgressBar1.Value = 0
     frmLohnEx1.ProgressBar1.Visible = True
     strInfoMsg = "Geliefertes Import-Format:" & vbNewLine
 
-    howBig = 13
+    intSchritt = 13
     Erase mdbRecord
     ' Sized for every layout row in the table, not only the rows of the matching version.
     ReDim mdbRecord(PMRecordsetCount)
     iImpLine = 0
-    Do While Not EOF(iImpRow)
-      howBig = 14
-      Seek(iImpRow, (iImpLine * lngImpLineLength) + 1)
+    Do While Not EOF(intImpFile)
+      intSchritt = 14
+      Seek(intImpFile, (iImpLine * lngImpLineLength) + 1)
       ' A last line without its line end is read up to the end of the file.
-      strImpLine = InputString(iImpRow, Math.Min(lngImpLineLength, FileLen(strImpFile) - iImpLine * lngImpLineLength)).ToString
+      strImpLine = InputString(intImpFile, Math.Min(lngImpLineLength, FileLen(strImpFile) - iImpLine * lngImpLineLength))
       iRow = 0
       aktRow = 1
       ' The layout is reread for every line and ordered by LfdNr, which fixes the field order
@@ -251,11 +251,10 @@ Partial Friend Class PayrollExporter
       adoRS1.Open(strSQLCmd, adoPM1.conMDB, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockOptimistic)
       HistoryImport = False
       Do
-        objRetVal = ""
         objRetVal = adoRS1.Fields("Type").Value
         ' An empty Type, Zieltabelle or Contd stops the import.
         If objRetVal & "" = "" Then
-          howBig = 15
+          intSchritt = 15
           GoTo ErrHandler
         End If
         strRecTyp = objRetVal
@@ -263,84 +262,81 @@ Partial Friend Class PayrollExporter
         Case "N"
           Select Case currStFormat
           Case 0 'melvaTix
-            strImpLineLength = 15
+            intFeldLänge = 15
           Case 1 'Unix
-            strImpLineLength = 30
+            intFeldLänge = 30
           Case 2 'windows
-            strImpLineLength = 85
+            intFeldLänge = 85
           End Select
         Case "B"
           Select Case currStFormat
           Case 0 'melvaTix
-            strImpLineLength = 1
+            intFeldLänge = 1
           Case 1 'Unix
-            strImpLineLength = 3
+            intFeldLänge = 3
           Case 2 'windows
-            strImpLineLength = 1
+            intFeldLänge = 1
           End Select
         Case "D"
           Select Case currStFormat
           Case 0 'melvaTix
-            strImpLineLength = 10
+            intFeldLänge = 10
           Case 1 'Unix
-            strImpLineLength = 10
+            intFeldLänge = 10
           Case 2 'windows
-            strImpLineLength = 10
+            intFeldLänge = 10
           End Select
         Case "Y"
           Select Case currStFormat
           Case 0 'melvaTix
-            strImpLineLength = 3
+            intFeldLänge = 3
           Case 1 'Unix
-            strImpLineLength = 3
+            intFeldLänge = 3
           Case 2 'windows
-            strImpLineLength = 5
+            intFeldLänge = 5
           End Select
         Case "I"
           Select Case currStFormat
           Case 0 'melvaTix
-            strImpLineLength = 10
+            intFeldLänge = 10
           Case 1 'Unix
-            strImpLineLength = 11
+            intFeldLänge = 11
           Case 2 'windows
-            strImpLineLength = 11
+            intFeldLänge = 11
           End Select
         Case "S"
           Select Case currStFormat
           Case 0 'melvaTix
-            strImpLineLength = 5
+            intFeldLänge = 5
           Case 1 'Unix
-            strImpLineLength = 6
+            intFeldLänge = 6
           Case 2 'windows
-            strImpLineLength = 6
+            intFeldLänge = 6
           End Select
         Case Else
-          strImpLineLength = adoRS1.Fields("Len").Value
+          intFeldLänge = adoRS1.Fields("Len").Value
         End Select
 
-        objRetVal = ""
         objRetVal = adoRS1.Fields("Zieltabelle").Value
         If objRetVal & "" = "" Then
-          howBig = 16
+          intSchritt = 16
           GoTo ErrHandler
         End If
-        strImpRow = objRetVal
+        strTabelle = objRetVal
 
-        objRetVal = ""
         objRetVal = adoRS1.Fields("Contd").Value
         If objRetVal & "" = "" Then
-          howBig = 17
+          intSchritt = 17
           GoTo ErrHandler
         End If
         strFeld = objRetVal
 
-        howBig = 18
+        intSchritt = 18
         ' aktRow is the 1-based start of the field and grows by its width, so widths 10 and 15 put
         ' the second field at position 11.
-        strValue = Mid(CStr(strImpLine), aktRow, strImpLineLength).ToString
-        strValue = Trim(Mid(CStr(strImpLine), aktRow, strImpLineLength)).ToString
+        strValue = Trim(Mid(strImpLine, aktRow, intFeldLänge))
 
-        howBig = 19
+        intSchritt = 19
         ' Only the first line's Dokument1 and Dokument2 fields are reported as version and build.
         If iImpLine = 0 Then
           Select Case strFeld
@@ -351,18 +347,18 @@ Partial Friend Class PayrollExporter
           End Select
         End If
 
-        howBig = 20
-        mdbRecord(iRow).strTable = strImpRow 'Table, wohin der Record gehört
+        intSchritt = 20
+        mdbRecord(iRow).strTable = strTabelle 'Table, wohin der Record gehört
         mdbRecord(iRow).strFeld = strFeld 'Name des Feldes
-        mdbRecord(iRow).varWert = strValue.ToString 'Inhalt des Recordfeldes
-        mdbRecord(iRow).strTyp = CType(strRecTyp, Char()) 'Recordtyp
-        howBig = 21
-        aktRow = aktRow + strImpLineLength
+        mdbRecord(iRow).varWert = strValue 'Inhalt des Recordfeldes
+        mdbRecord(iRow).strTyp = strRecTyp 'Recordtyp
+        intSchritt = 21
+        aktRow = aktRow + intFeldLänge
         iRow = iRow + 1
-        howBig = 22
+        intSchritt = 22
         adoRS1.MoveNext()
       Loop Until adoRS1.EOF
-      howBig = 23
+      intSchritt = 23
       adoRS1.Close()
 
       '-------------------------------------------------------------
@@ -373,30 +369,30 @@ Partial Friend Class PayrollExporter
         Application.DoEvents()
       End If
 
-      howBig = 24
+      intSchritt = 24
       ' mdbRecord(0) is the first field in LfdNr order and is shown as the personnel number.
       frmLohnEx1.ctlMsg.Text = frmLohnEx1.ctlMsg.Text & "Personalnummer: " & mdbRecord(0).varWert.ToString() & "..."
 
       'tblPerson, tblMitarbeiter
       '................................
-      howBig = 25
+      intSchritt = 25
       objRetVal = adoPM1.StammAdd()
       If objRetVal <> 0 Then
         ' A nonzero return code replaces the step number as the error ID.
-        howBig = CShort(objRetVal)
+        intSchritt = CShort(objRetVal)
         GoTo ErrHandler
       End If
 
-      howBig = 26
+      intSchritt = 26
       objRetVal = adoPM1.AustrittAdd()
       If objRetVal <> 0 Then
-        howBig = CShort(objRetVal)
+        intSchritt = CShort(objRetVal)
         GoTo ErrHandler
       End If
 
       '................................
 
-      howBig = 27
+      intSchritt = 27
       frmLohnEx1.ProgressBar1.Value = iImpLine
       frmLohnEx1.ctlMsg.Text = frmLohnEx1.ctlMsg.Text & "OK" & Chr(13) & Chr(10)
       Application.DoEvents()
@@ -404,24 +400,24 @@ Partial Friend Class PayrollExporter
       iImpLine = iImpLine + 1
       If iImpLine >= iLineCount Then Exit Do
     Loop
-    howBig = 28
-    FileClose(iImpRow)
+    intSchritt = 28
+    FileClose(intImpFile)
 
     frmLohnEx1.ctlDatensätze.Text = CStr(adoPM1.StammCount())
     frmLohnEx1.ctlFil.Text = CStr(adoPM1.StammFil())
     frmLohnEx1.ProgressBar1.Visible = False
     frmLohnEx1.ctlMsg.Text = frmLohnEx1.ctlMsg.Text & iImpLine & " Datensätze erfolgreich importiert."
     frmLohnEx1.ctlStammOK.CheckState = CheckState.Checked
-    howBig = 29
+    intSchritt = 29
     adoPM1.ConClose()
     fktStImpProc = Chr(34)
 
     Exit Function
 ErrHandler:
-    FileClose(iImpRow)
+    FileClose(intImpFile)
     adoPM1.ConClose()
-    ' howBig holds the last step reached, or the code returned by StammAdd or AustrittAdd.
-    objRetVal = MsgBox("Ein Fehler ist aufgetreten." & Chr(13) & "Fehler-ID=" & CStr(howBig), MsgBoxStyle.Exclamation, strVersion).ToString
+    ' intSchritt holds the last step reached, or the code returned by StammAdd or AustrittAdd.
+    objRetVal = MsgBox("Ein Fehler ist aufgetreten." & Chr(13) & "Fehler-ID=" & CStr(intSchritt), MsgBoxStyle.Exclamation, strVersion)
     fktStImpProc = ""
   End Function
 
