@@ -21,11 +21,11 @@ Partial Class PayrollExporter
 		Dim varFeld As Object
 		Dim varTab As Object
 		Dim varZ1Ok As String
-		Dim varAbmahn As Object
+		Dim varNeuanlage As Object
 		Dim datVar As Date
-		Dim varLSchein As Object
+		Dim varDatei As Object
 		Dim ausz, bTest As Boolean
-		Dim fname2 As String
+		Dim strDateiname As String
 		Dim lngSaetze As Integer
 		Dim MonatsAnzahl As Short
 		Dim LohnMandant As String
@@ -49,7 +49,7 @@ Partial Class PayrollExporter
 		Dim lngPers, lngMand As Integer
 		Dim strDaten As String
 
-		Dim WinAK As String
+		Dim strOutputDir As String
 
 		Dim lng As Integer
 		
@@ -83,11 +83,11 @@ Partial Class PayrollExporter
 		lngMand = mdb.StammFil()
 		' The section name is the client number padded to six digits, so 42 becomes "000042".
 		' LuG.INI is read from the program directory.
-		LohnMandant = Pit_COM_DLL_1FileSystem_definst.GetIniKey(VB6.Format(lngMand, "000000"), "Mandantennummer", My.Application.Info.DirectoryPath & "\LuG.INI").ToString
+		LohnMandant = Pit_COM_DLL_1FileSystem_definst.GetIniKey(VB6.Format(lngMand, "000000"), "Mandantennummer", My.Application.Info.DirectoryPath & "\LuG.INI")
 		If LohnMandant & "" = "" Then
 			' With no Mandantennummer the user is told, varMand becomes 0 and the export goes on,
 			' so the "[Mandant]" record reads "2;0".
-			LohnMandant = MsgBox("Die Mandantennummer für '" & VB6.Format(lngMand, "000000") & "' ist nicht festgelegt." & Chr(13) & "Bitte bearbeiten Sie die INI-Datei (" & My.Application.Info.DirectoryPath & "\LuG.INI).", MsgBoxStyle.Critical, strVersion).ToString
+			LohnMandant = MsgBox("Die Mandantennummer für '" & VB6.Format(lngMand, "000000") & "' ist nicht festgelegt." & Chr(13) & "Bitte bearbeiten Sie die INI-Datei (" & My.Application.Info.DirectoryPath & "\LuG.INI).", MsgBoxStyle.Critical, strVersion)
 			varMand = 0
 		Else
 			varMand = LohnMandant
@@ -97,21 +97,21 @@ Partial Class PayrollExporter
 		lngRecCount = mdb.StammCount()
 		
 		lng = 1004
-		varBatch = CObj(frmLohnEx1.ctlMonat.Text)
+		varBatch = frmLohnEx1.ctlMonat.Text
         ' A non-numeric month only shows a hint. intMonth stays 0 and the export still runs, so
         ' month fields come out as "00". The year follows the same rule below.
         If IsNumeric(varBatch) Then
             intMonth = CInt(varBatch)
         Else
-            varBatch = MsgBox("Bitte geben Sie den Monat an!", MsgBoxStyle.Information, strVersion).ToString
+            varBatch = MsgBox("Bitte geben Sie den Monat an!", MsgBoxStyle.Information, strVersion)
         End If
 
 		lng = 1005
-		varBatch = CObj(frmLohnEx1.ctlJahr.Text)
+		varBatch = frmLohnEx1.ctlJahr.Text
         If IsNumeric(varBatch) Then
             intYear = CInt(varBatch)
         Else
-            varBatch = MsgBox("Bitte geben Sie das Jahr an!", MsgBoxStyle.Information, strVersion).ToString
+            varBatch = MsgBox("Bitte geben Sie das Jahr an!", MsgBoxStyle.Information, strVersion)
         End If
 
 
@@ -145,7 +145,7 @@ Partial Class PayrollExporter
 		' With no rows in tblPTemp no file is written. The recordsets are still closed and the
 		' summary reports 0 records.
 		If rpersnummern.EOF Then
-			varPersNr = MsgBox("Es sind keine Daten eingelesen worden.", MsgBoxStyle.Information, strVersion).ToString
+			varPersNr = MsgBox("Es sind keine Daten eingelesen worden.", MsgBoxStyle.Information, strVersion)
 		Else
 		
 		lng = 1012
@@ -153,31 +153,31 @@ Partial Class PayrollExporter
 		' as existing (record 4). With neither checked, GedrucktAV decides per employee: 0 means
 		' existing, any other value means new hire.
 		If frmLohnEx1.ctlNA1.Checked = True Then
-			varAbmahn = 1
+			varNeuanlage = 1
 		ElseIf frmLohnEx1.ctlNA2.Checked = True Then 
-			varAbmahn = 2
+			varNeuanlage = 2
 		Else 
-			varAbmahn = 3
+			varNeuanlage = 3
 		End If
 		
 		lng = 1013
 		
 		' The last chosen output folder is kept under HKEY_CURRENT_USER, and with no key the
-		' dialog starts in C:\TEMP. If the key exists without LastOutputDir, WinAK becomes "".
+		' dialog starts in C:\TEMP. If the key exists without LastOutputDir, strOutputDir becomes "".
 		regPath = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\\MELSARIO\\LohnEx", False)
 		If regPath Is Nothing Then
-			WinAK = "C:\TEMP"
+			strOutputDir = "C:\TEMP"
 		Else
-			WinAK = CStr(regPath.GetValue("LastOutputDir"))
+			strOutputDir = CStr(regPath.GetValue("LastOutputDir"))
 			regPath.Close()
 		End If
 		
-		varLSchein = Pit_COM_DLL_1Dialogs_definst.FileSaveDialog(, , "TXT", "Stammdatenexport Datev L&G", WinAK, "LUG_STAMM.TXT").ToString
+		varDatei = Pit_COM_DLL_1Dialogs_definst.FileSaveDialog(, , "TXT", "Stammdatenexport Datev L&G", strOutputDir, "LUG_STAMM.TXT")
 		
-		varLSchein = objRe.Replace(CStr(varLSchein), "*.", "\1").ToString
+		varDatei = objRe.Replace(varDatei, "*.", "\1")
 		' An empty path is taken as a cancelled dialog, and 0 is returned before the file is
 		' created.
-		If varLSchein & "" = "" Then
+		If varDatei & "" = "" Then
 			frmLohnEx1.ctlMsg.Text = "Stammdatenexport (L&G) abgebrochen."
 			mdb.ConClose()
 			ExportMasterData = 0
@@ -185,21 +185,21 @@ Partial Class PayrollExporter
 		End If
 		
 		frmLohnEx1.ctlMsg.Text = "Stammdatenexport (L&G)" & Chr(13) & Chr(10) & Chr(13) & Chr(10)
-		fname2 = Trim(varLSchein.ToString)
+		strDateiname = Trim(varDatei)
 		regPath = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\\MELSARIO\\LohnEx", True)
 		If regPath Is Nothing Then
 			regPath = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\\MELSARIO\\LohnEx")
 		End If
-		regPath.SetValue("LastOutputDir", Pit_COM_DLL_1FileSystem_definst.SplitPath(5, fname2))
+		regPath.SetValue("LastOutputDir", Pit_COM_DLL_1FileSystem_definst.SplitPath(5, strDateiname))
 		regPath.Close()
 		' An existing file of that name is deleted first, so each run replaces it.
-		If Pit_COM_DLL_1FileSystem_definst.FileExists(fname2) Then
-			Kill(fname2)
+		If Pit_COM_DLL_1FileSystem_definst.FileExists(strDateiname) Then
+			Kill(strDateiname)
 		End If
 			
 		lng = 1014
 		lngF = FreeFile()
-		FileOpen(lngF, fname2, OpenMode.Output)
+		FileOpen(lngF, strDateiname, OpenMode.Output)
 			
 		lng = 1015
 		' The [Allgemein] values declare the syntax of every later line: ";" between fields, "'"
@@ -400,7 +400,7 @@ Partial Class PayrollExporter
                 ' the mapped records, supplements and savings-plan lines.
                 PrintLine(lngF, "[Mitarbeiter]")
 
-                Select Case varAbmahn
+                Select Case varNeuanlage
 
 
                     Case 1

@@ -25,12 +25,12 @@ Partial Friend Class PayrollExporter
         Dim varLei As Object
         Dim strBewZeile As String
         Dim intFil As Integer
-        Dim strFil As String
+        Dim strBerater As String
         Dim strFile As String
         Dim strSql2 As String
 
         Dim saveOutputDir As String = ""
-        Dim HP As RegistryKey
+        Dim regPath As RegistryKey
         Dim outputWorkDir As String
 
 
@@ -91,24 +91,24 @@ Partial Friend Class PayrollExporter
         ' A missing advisor number is reported, and the header then starts with an empty field.
         If varTemp & "" = "" Then
             varTemp = MsgBox("Die Beraternummer für '" & VB6.Format(intFil, "000000") & "' ist nicht festgelegt." & vbCr & "Bitte bearbeiten Sie die INI-Datei (" & My.Application.Info.DirectoryPath & "\LuG.INI).", MsgBoxStyle.Critical, strVersion)
-            strFil = ""
+            strBerater = ""
         Else
-            strFil = CStr(varTemp)
+            strBerater = CStr(varTemp)
         End If
         errCode = 8
         strSQL = "SELECT * FROM tblLohnarten;"
         errCode = 9
-        rstAlg.Open(strSQL, mdb.conMDB, 1, 3)
+        rstAlg.Open(strSQL, mdb.conMDB, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
 
         errCode = 10
 
         ' The key is opened read-only here. If the key is missing, the dialog starts in C:\TEMP.
-        HP = Registry.CurrentUser.OpenSubKey("Software\\MELSARIO\\LohnEx", False) ' Pfad aus der Registry ziehen
-        If HP Is Nothing Then
+        regPath = Registry.CurrentUser.OpenSubKey("Software\\MELSARIO\\LohnEx", False) ' Pfad aus der Registry ziehen
+        If regPath Is Nothing Then
             outputWorkDir = "C:\TEMP"
         Else
-            outputWorkDir = HP.GetValue("LastOutputDir")
-            HP.Close()
+            outputWorkDir = regPath.GetValue("LastOutputDir")
+            regPath.Close()
         End If
 
         ' The folder is created before the dialog so that the dialog can open in it.
@@ -129,16 +129,16 @@ Partial Friend Class PayrollExporter
             Exit Function
         End If
         frmLohnEx1.ctlMsg.Text = "Bewegungsdatenexport (Datev Lohn & Gehalt)" & vbNewLine
-        strFile = Trim(CStr(strDatei))
+        strFile = Trim(strDatei)
 
         'Pfad des Registry Eintrages
-        HP = Registry.CurrentUser.OpenSubKey("Software\\MELSARIO\\LohnEx", True)
-        If HP Is Nothing Then
-            HP = Registry.CurrentUser.CreateSubKey("Software\\MELSARIO\\LohnEx")
+        regPath = Registry.CurrentUser.OpenSubKey("Software\\MELSARIO\\LohnEx", True)
+        If regPath Is Nothing Then
+            regPath = Registry.CurrentUser.CreateSubKey("Software\\MELSARIO\\LohnEx")
         End If
         ' Only the folder part is stored, so the next export starts in the same folder.
-        HP.SetValue("LastOutputDir", UpgradeSupport.Pit_COM_DLL_1FileSystem_definst.SplitPath(5, strFile))
-        HP.Close()
+        regPath.SetValue("LastOutputDir", UpgradeSupport.Pit_COM_DLL_1FileSystem_definst.SplitPath(5, strFile))
+        regPath.Close()
 
 
         ' Any existing file of that name is deleted before the new export is written.
@@ -152,7 +152,7 @@ Partial Friend Class PayrollExporter
         FileOpen(lngFreeFile, strFile, OpenMode.Output)
 
         ' The header line is advisor;client;MM/YYYY, with a two-digit month and a four-digit year.
-        PrintLine(lngFreeFile, (strFil & ";" & strMandant & ";" & CStr(VB6.Format(intMonat, "00")) & "/" & CStr(VB6.Format(lngJahr, "0000")) & ""))
+        PrintLine(lngFreeFile, strBerater & ";" & strMandant & ";" & VB6.Format(intMonat, "00") & "/" & VB6.Format(lngJahr, "0000"))
 
         errCode = 14
         ' On an empty recordset, ADO raises an error at MoveFirst, which leads to errTrap.
@@ -279,7 +279,7 @@ Partial Friend Class PayrollExporter
                 errCode = 32
                 strSQL = "SELECT Lohnstufe, SUM(Stunden) AS GesStunden FROM tblLohnZeiten WHERE (persnr=" & CStr(lngPersNr) & ") AND (Fil=" & CStr(intFil) & ") AND (Algorithmus='" & Replace(CStr(varLei), "'", "''") & "') GROUP BY Lohnstufe;"
                 errCode = 33
-                rstTtg.Open(strSQL, mdb.conMDB, 1, 3)
+                rstTtg.Open(strSQL, mdb.conMDB, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
                 errCode = 34
                 ' The Do ... Loop Until body runs at least once, so an empty result has to be
                 ' excluded first.
@@ -350,7 +350,7 @@ Partial Friend Class PayrollExporter
                     strSql2 = "SELECT UMonat FROM tblStd WHERE (persnr=" & CStr(lngPersNr) & ") AND (Fil=" & CStr(intFil) & ");"
 
                     errCode = 42
-                    rstTtg.Open(strSql2, mdb.conMDB, 1, 3)
+                    rstTtg.Open(strSql2, mdb.conMDB, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
                     ' An employee without a tblStd row gets no vacation line.
                     If Not rstTtg.EOF Then
                         If IsNumeric(rstTtg.Fields(0).Value) Then
