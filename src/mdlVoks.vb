@@ -94,7 +94,7 @@ Partial Module mdlVoks
         ' Tabelle Personalstamm
         intCount = 5
         strSQL = "SELECT * FROM tblPTemp;"
-        ' With a static cursor the rows are read once at open, so the loop at 108 sees
+        ' With a static cursor the rows are read once at open, so the employee loop sees
         ' tblPTemp as it was at this point.
         rstPers.Open(strSQL, mdb.conMDB, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
 
@@ -108,7 +108,7 @@ Partial Module mdlVoks
         ' Establish connection to Voks-Lohn (DAO)
         intCount = 7
         ' Nothing is written unless fktVoksConnect returns True. If it does not, the
-        ' recordsets are still closed at 553 and 555 and the summary reports 0 records.
+        ' recordsets are still closed after the loop and the summary reports 0 records.
         If fktVoksConnect(lngStammFil, True, lngJahr) Then
             ' Personalstamm-Tabelle
             intCount = 8
@@ -128,7 +128,7 @@ Partial Module mdlVoks
             ' loop: all employee
             intCount = 5075
             lngI = 0
-            ' Every row of tblPTemp is exported; only the VWL lookup at 472 is limited to the
+            ' Every row of tblPTemp is exported; only the VWL lookup is limited to the
             ' current StammFil.
             Do While Not rstPers.EOF
                 lngPersNr = rstPers.Fields("persnr").Value
@@ -139,7 +139,7 @@ Partial Module mdlVoks
                 intCount = 5076
                 ' rstSLohnDat is a second reference to the same rstPers object, not a copy.
                 ' Every field read below comes from the current tblPTemp row, and setting it
-                ' to Nothing at 538 leaves rstPers open for the MoveNext at 543.
+                ' to Nothing at the end of the loop leaves rstPers open for its MoveNext.
                 rstSLohnDat = rstPers
                 intCount = 5077
                 ' Update Personaldatensatz
@@ -435,7 +435,7 @@ Partial Module mdlVoks
                     rstPersonalstamm.Fields("PGS").Value = CShort(Left(rstSLohnDat.Fields("PGS").Value.ToString, 3))
                 End If
                 intCount = 5090
-                ' An empty kk is reported, but the assignments at 367, 384, 385, 401 and 523
+                ' An empty kk is reported, but the kk assignments below
                 ' still run and write an empty string.
                 If VB6.Format(rstSLohnDat.Fields("kk").Value) = "" Then
                     frmLohnEx1.ctlMsg.Text = frmLohnEx1.ctlMsg.Text & "Für Mitarbeiter " & lngPersNr & " ist keine Krankenkasse angegeben!" & vbCr & vbLf
@@ -579,7 +579,7 @@ Partial Module mdlVoks
                     intCount = 5113
                     intVWLNr = 1
                     ' intVWLNr is the target slot (1 or 2) and advances only after a contract
-                    ' with a number was written at 509. Contracts without a number or with a
+                    ' with a number was written. Contracts without a number or with a
                     ' non-numeric amount do not use up a slot. Every contract beyond the
                     ' second adds its own message.
                     Do '3061 & 3062
@@ -651,7 +651,7 @@ Partial Module mdlVoks
                 ' Jahr und Monat generieren
                 intCount = 5128
                 ' Jahr and Monat are set on edited rows as well. Together with Personal-Nr
-                ' they form the key searched at 121.
+                ' they form the key searched by FindFirst.
                 rstPersonalstamm.Fields("Jahr").Value = lngJahr
                 rstPersonalstamm.Fields("Monat").Value = lngMonat
                 intCount = 5129
@@ -662,12 +662,12 @@ Partial Module mdlVoks
                 intCount = 5130
                 ' After Update the current record is the one that was current before AddNew,
                 ' so on an empty VO_Pers the cursor would stay at EOF. MoveLast puts it on a
-                ' record, so the next employee takes the FindFirst path at 121 instead of the
-                ' direct AddNew at 116.
+                ' record, so the next employee takes the FindFirst path instead of the
+                ' direct AddNew.
                 rstPersonalstamm.MoveLast()
                 intCount = 5131
-                ' This releases only the alias set at 113; rstPers stays open and is advanced
-                ' at 543.
+                ' This releases only the alias set at the start of the loop; rstPers stays open
+                ' and is advanced below.
                 rstSLohnDat = Nothing
                 intCount = 5132
                 lngI = lngI + 1
@@ -780,11 +780,11 @@ ErrorProc:
             intCount = 5208
             ' The join keeps only tblSAbr rows whose employee also exists in tblPTemp with the
             ' same Fil. Grouping gives one row per persnr and ttg, and ttg becomes the first
-            ' part of the wage-type key at 748.
+            ' part of the wage-type key.
             strSQL = "SELECT tblSAbr.persnr, tblPTemp.ttg" & " FROM tblPTemp INNER JOIN tblSAbr" & " ON (tblPTemp.Fil = tblSAbr.Fil) AND (tblPTemp.persnr = tblSAbr.persnr)" & " WHERE (tblSAbr.Jahr=" & lngJahr & ") AND (tblSAbr.Monat=" & intMonat & ") AND (tblSAbr.Fil=" & lngStammFil & ")" & " GROUP BY tblSAbr.persnr, tblPTemp.ttg;"
             intCount = 5209
             ' Forward-only is enough because the loop reads once from the start. EOF is tested
-            ' at 633 before the first read, so the Do…Loop Until cannot read past the end.
+            ' before the first read, so the Do…Loop Until cannot read past the end.
             rstAbrDat.Open(strSQL, mdb.conMDB, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockOptimistic)
             intCount = 5210
             If rstAbrDat.EOF Then
@@ -794,7 +794,7 @@ ErrorProc:
                 ' Rueckmeldung • ProgressBar
                 Dim lngStammCount As Integer
                 ' Maximum comes from SAbrCount, while Value counts rows of rstAbrDat. More
-                ' rows than SAbrCount make the assignment at 825 throw into ErrorProc.
+                ' rows than SAbrCount make the Value assignment throw into ErrorProc.
                 lngStammCount = mdb.SAbrCount
                 frmLohnEx1.ProgressBar1.Maximum = lngStammCount
                 frmLohnEx1.ProgressBar1.Value = 0
@@ -902,7 +902,7 @@ ErrorProc:
                                 lngVO_AbrLfdNr = rstVO_Abr.Fields("Lfd Nr").Value
                                 ' Abgerechnet decides whether old details are replaced. Only
                                 ' an unsettled header (0) or a newly created one has its
-                                ' details deleted at 734. A settled month keeps its details,
+                                ' details deleted below. A settled month keeps its details,
                                 ' and the new rows are added to them.
                                 intCount02 = CShort(rstVO_Abr.Fields("Abgerechnet").Value)
                                 rstVO_Abr.Edit()
@@ -1005,7 +1005,7 @@ ErrorProc:
                                         ' Druckposition
                                         rstVO_AbrDetails.Fields("Druckposition").Value = 0
                                         intCount = 5238
-                                        ' AddNew at 779 always leaves EditMode set here, so
+                                        ' The AddNew above always leaves EditMode set here, so
                                         ' Jahr, Monat and the flags are written and the row is
                                         ' saved for every detail created in this loop.
                                         If rstVO_AbrDetails.EditMode Then
@@ -1095,7 +1095,7 @@ ErrorProc:
         Dim strBeschaeftigt As String
         Dim intCount02 As Integer
         Dim intCount, intMonth, intVWLAG As Short
-        Dim float1, float2, float3, float4, float5, float6 As Single
+        Dim sngKrankTage, sngUnbezUrlTg, sngUrlTage, sngUrlaubssoll, sngResturlaubVJ, sngVWLBetrag As Single
         Dim strVWL, strVWLAb As String
         Dim strStr, strALWert, strSQL As String
         Dim varStr As Object
@@ -1252,38 +1252,38 @@ ErrorProc:
                     ' Non-numeric source values count as 0. MAleist09 feeds ResturlaubVJ, 08
                     ' UrlTage, 15 Urlaubssoll, 13 KrankTage and 14 UnbezUrlTg.
                     If IsNumeric(rstLohn.Fields("MAleist09").Value) Then
-                        float5 = CSng(rstLohn.Fields("MAleist09").Value)
+                        sngResturlaubVJ = CSng(rstLohn.Fields("MAleist09").Value)
                     Else
-                        float5 = 0
+                        sngResturlaubVJ = 0
                     End If
 
                     intCount = 17021
                     If IsNumeric(rstLohn.Fields("MAleist08").Value) Then
-                        float3 = CSng(rstLohn.Fields("MAleist08").Value)
+                        sngUrlTage = CSng(rstLohn.Fields("MAleist08").Value)
                     Else
-                        float3 = 0
+                        sngUrlTage = 0
                     End If
 
                     If IsNumeric(rstLohn.Fields("MAleist15").Value) Then
-                        float4 = CSng(rstLohn.Fields("MAleist15").Value)
+                        sngUrlaubssoll = CSng(rstLohn.Fields("MAleist15").Value)
                     Else
-                        float4 = 0
+                        sngUrlaubssoll = 0
                     End If
 
                     ' Kranktage
                     intCount = 17022
                     If IsNumeric(rstLohn.Fields("MAleist13").Value) Then
-                        float1 = CSng(rstLohn.Fields("MAleist13").Value)
+                        sngKrankTage = CSng(rstLohn.Fields("MAleist13").Value)
                     Else
-                        float1 = 0
+                        sngKrankTage = 0
                     End If
                     intCount = 17023
                     ' unbezahlte Urlaubstage
                     intCount = 17024
                     If IsNumeric(rstLohn.Fields("MAleist14").Value) Then
-                        float2 = CSng(rstLohn.Fields("MAleist14").Value)
+                        sngUnbezUrlTg = CSng(rstLohn.Fields("MAleist14").Value)
                     Else
-                        float2 = 0
+                        sngUnbezUrlTg = 0
                     End If
                     intCount = 17025
                     ' update the main-record
@@ -1295,24 +1295,24 @@ ErrorProc:
                         If Not rstVO_PersZeiten.NoMatch Then
                             rstVO_PersZeiten.Edit()
                             ' Urlaubssoll
-                            rstVO_PersZeiten.Fields("Urlaubssoll").Value = CSng(CInt(float4 * 100) / 100)
+                            rstVO_PersZeiten.Fields("Urlaubssoll").Value = CSng(CInt(sngUrlaubssoll * 100) / 100)
                             ' ResturlaubVJ
-                            rstVO_PersZeiten.Fields("ResturlaubVJ").Value = CSng(CInt(float5 * 100) / 100)
+                            rstVO_PersZeiten.Fields("ResturlaubVJ").Value = CSng(CInt(sngResturlaubVJ * 100) / 100)
                             rstVO_PersZeiten.Update()
                         End If
                     Next intMonth
                     intCount = 17026
-                    ' There is no NoMatch test because the rows created at 984 guarantee a
+                    ' There is no NoMatch test because the rows created above guarantee a
                     ' match for months 1 to 12. KrankTage is rounded to one decimal (2.46 →
                     ' 24.6 → 25 → 2.5); UrlTage and UnbezUrlTg are written unrounded.
                     rstVO_PersZeiten.FindFirst("[Personal-Nr] = " & lngPersNr & " AND [Jahr] = " & lngJahr & " AND [Monat] = " & intMonat)
                     rstVO_PersZeiten.Edit()
                     ' urlaubstage
-                    rstVO_PersZeiten.Fields("UrlTage").Value = float3
+                    rstVO_PersZeiten.Fields("UrlTage").Value = sngUrlTage
                     ' kranktage
-                    rstVO_PersZeiten.Fields("KrankTage").Value = CInt(float1 * 10) / 10
+                    rstVO_PersZeiten.Fields("KrankTage").Value = CInt(sngKrankTage * 10) / 10
                     ' Unbezahlte Urlaubstage
-                    rstVO_PersZeiten.Fields("UnbezUrlTg").Value = float2
+                    rstVO_PersZeiten.Fields("UnbezUrlTg").Value = sngUnbezUrlTg
                     rstVO_PersZeiten.Update()
                     intCount = 17027
                     If rstVO_Abr.RecordCount = 0 Then
@@ -1337,7 +1337,7 @@ ErrorProc:
                             varStr = rstQuery2.Fields(0).Value
                             rstQuery2.Close()
                             If IsDBNull(varStr) Then varStr = lngJahr * 10
-                            ' Same check as at 705. Here the temporary recordset is already
+                            ' Same check as in fktAbrBSyncSVoks. Here the temporary recordset is already
                             ' closed before the jump.
                             If CInt(varStr) < lngJahr * 10 Then
                                 frmLohnEx1.ctlMsg.Text = frmLohnEx1.ctlMsg.Text & "Lohndatenbank inkonsistent (Lfd Nr)."
@@ -1366,8 +1366,7 @@ ErrorProc:
                     Else
                         ' intCount02 carries the answer across employees. 0 means ask, and 1
                         ' (asked, not suppressed) asks again. CShort(True) is -1, which fails
-                        ' this test, so later settled months are overwritten without asking
-                        ' through 1131.
+                        ' this test, so later settled months are overwritten without asking.
                         If intCount02 >= 0 Then
                             varStr = MsgBox("Der Monat " & intMonat & "/" & lngJahr & " war bereits abgerechnet!" & vbCr & "Sollen diese Daten wirklich überschrieben werden?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question Or MsgBoxStyle.Exclamation Or MsgBoxStyle.DefaultButton2, strVersion)
                             intCount = 17033
@@ -1858,9 +1857,9 @@ ErrorProc:
                         If Not rstVWL.EOF Then
                             Do 'loop all DS
                                 If IsNumeric(rstVWL.Fields("vwl_betr").Value) Then
-                                    float6 = CSng(rstVWL.Fields("vwl_betr").Value)
+                                    sngVWLBetrag = CSng(rstVWL.Fields("vwl_betr").Value)
                                     intCount = 17105
-                                    If float6 <> 0 Then
+                                    If sngVWLBetrag <> 0 Then
                                         ' VWL aktiv
                                         blnUPStunden = True
                                         ' From here on blnUPStunden means "this contract is
@@ -1930,11 +1929,11 @@ ErrorProc:
                                                         Select Case rstLohnarten.Fields("BS").Value
                                                             Case 2 ' = Manuell via fester Betrag
                                                                 rstVO_AbrDetails.Fields("Anzahl").Value = 1
-                                                                rstVO_AbrDetails.Fields("BETRAG").Value = CDec(float6 * rstLohnarten.Fields("TransA").Value / 100 + rstLohnarten.Fields("TransB").Value)
+                                                                rstVO_AbrDetails.Fields("BETRAG").Value = CDec(sngVWLBetrag * rstLohnarten.Fields("TransA").Value / 100 + rstLohnarten.Fields("TransB").Value)
                                                                 rstVO_AbrDetails.Fields("Druckposition").Value = 0
                                                             Case 3 ' = Manuell via fester Betrag
                                                                 rstVO_AbrDetails.Fields("Anzahl").Value = 1
-                                                                rstVO_AbrDetails.Fields("BETRAG").Value = CDec(float6 * rstLohnarten.Fields("TransA").Value / 100 + rstLohnarten.Fields("TransB").Value)
+                                                                rstVO_AbrDetails.Fields("BETRAG").Value = CDec(sngVWLBetrag * rstLohnarten.Fields("TransA").Value / 100 + rstLohnarten.Fields("TransB").Value)
                                                                 rstVO_AbrDetails.Fields("Druckposition").Value = 1
                                                             Case Else
                                                                 frmLohnEx1.ctlMsg.Text = frmLohnEx1.ctlMsg.Text & "FEHLER: Für die Lohnart " & strALWert & " ist nicht der richtige Buchungsschlüssel (2 oder 3) angegeben." & vbCr & vbLf
@@ -1972,9 +1971,9 @@ ErrorProc:
                                 varKeyValue = "vwl_AG" & IIf(intVWLAG = 0, "", "2")
                                 strVWLAb = "vwl_ab" & IIf(intVWLAG = 0, "", "2")
                                 If IsNumeric(rstVWL.Fields(varKeyValue).Value) Then
-                                    float6 = CSng(rstVWL.Fields(varKeyValue).Value)
+                                    sngVWLBetrag = CSng(rstVWL.Fields(varKeyValue).Value)
                                     intCount = 17117
-                                    If float6 <> 0 Then
+                                    If sngVWLBetrag <> 0 Then
                                         ' VWL aktiv
                                         blnUPStunden = True
                                         If IsDate(rstVWL.Fields(strVWLAb).Value) Then
@@ -2032,11 +2031,11 @@ ErrorProc:
                                                         Select Case rstLohnarten.Fields("BS").Value
                                                             Case 2 ' = Manuell via fester Betrag
                                                                 rstVO_AbrDetails.Fields("Anzahl").Value = 1
-                                                                rstVO_AbrDetails.Fields("BETRAG").Value = CDec(float6 * rstLohnarten.Fields("TransA").Value / 100 + rstLohnarten.Fields("TransB").Value)
+                                                                rstVO_AbrDetails.Fields("BETRAG").Value = CDec(sngVWLBetrag * rstLohnarten.Fields("TransA").Value / 100 + rstLohnarten.Fields("TransB").Value)
                                                                 rstVO_AbrDetails.Fields("Druckposition").Value = 0
                                                             Case 3 ' = Manuell via fester Betrag
                                                                 rstVO_AbrDetails.Fields("Anzahl").Value = 1
-                                                                rstVO_AbrDetails.Fields("BETRAG").Value = CDec(float6 * rstLohnarten.Fields("TransA").Value / 100 + rstLohnarten.Fields("TransB").Value)
+                                                                rstVO_AbrDetails.Fields("BETRAG").Value = CDec(sngVWLBetrag * rstLohnarten.Fields("TransA").Value / 100 + rstLohnarten.Fields("TransB").Value)
                                                                 rstVO_AbrDetails.Fields("Druckposition").Value = 1
                                                             Case Else
                                                                 frmLohnEx1.ctlMsg.Text = frmLohnEx1.ctlMsg.Text & "FEHLER: Für die Lohnart " & strALWert & " ist nicht der richtige Buchungsschlüssel (2 oder 3) angegeben." & vbCr & vbLf
@@ -2080,7 +2079,7 @@ ErrorProc:
             intCount = 17128
         End If
         intCount = 17129
-        ' Runs whether or not the connect at 924 succeeded, using the Fil of the last
+        ' Runs whether or not the connect above succeeded, using the Fil of the last
         ' processed row.
         varStr = fktVoksConnect(lngFil, False, 0)
         frmLohnEx1.ProgressBar1.Visible = False
