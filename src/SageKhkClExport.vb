@@ -12,11 +12,11 @@ Module SageKhkClExport
     ''' </summary>
     Function fktStOutputSageKHKCL() As Object
 
-        Dim Aend As Object
+        Dim varTemp As Object
         Dim clsMDB As PayrollDatabase
-        Dim rs1 As New ADODB.Recordset
-        Dim rs2 As New ADODB.Recordset
-        Dim rs3 As New ADODB.Recordset
+        Dim rsSageCL As New ADODB.Recordset
+        Dim rsLohn As New ADODB.Recordset
+        Dim rsVWL As New ADODB.Recordset
         Dim rsTemp As New ADODB.Recordset
         Dim rsLohnarten As New ADODB.Recordset
         Dim regX As RegExp.Engine
@@ -36,7 +36,7 @@ Module SageKhkClExport
         Dim strOptiField As String
         Dim intLenContent As Short
 
-        Dim strIniSection As String
+        Dim strOutputDir As String
         Dim strFileName As String
 
         clsMDB = New PayrollDatabase
@@ -50,36 +50,36 @@ Module SageKhkClExport
         'Anzahl Datensätze Stammdatei ermitteln
         lAnzahlSatzIn = clsMDB.StammCount()
 
-        Aend = frmLohnEx1.ctlMonat.Text
+        varTemp = frmLohnEx1.ctlMonat.Text
         ' A missing or non-numeric month or year only shows a message. The export still goes on.
-        If IsNumeric(Aend) Then
-            lSatzMonat = CInt(Aend)
+        If IsNumeric(varTemp) Then
+            lSatzMonat = CInt(varTemp)
         Else
-            Aend = MsgBox("Bitte geben Sie den Monat an!", MsgBoxStyle.Information, strVersion)
+            varTemp = MsgBox("Bitte geben Sie den Monat an!", MsgBoxStyle.Information, strVersion)
         End If
-        Aend = frmLohnEx1.ctlJahr.Text
-        If IsNumeric(Aend) Then
-            lSatzJahr = CInt(Aend)
+        varTemp = frmLohnEx1.ctlJahr.Text
+        If IsNumeric(varTemp) Then
+            lSatzJahr = CInt(varTemp)
         Else
-            Aend = MsgBox("Bitte geben Sie das Jahr an!", MsgBoxStyle.Information, strVersion)
+            varTemp = MsgBox("Bitte geben Sie das Jahr an!", MsgBoxStyle.Information, strVersion)
         End If
 
         'Objekt erzeugen
         strString = "SELECT * FROM tblSageCL;"
-        rs1.Open(strString, clsMDB.conMDB, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockOptimistic)
+        rsSageCL.Open(strString, clsMDB.conMDB, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockOptimistic)
         strString = "SELECT * FROM tblPTemp;"
         rsTemp.Open(strString, clsMDB.conMDB, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockOptimistic)
         strString = "SELECT * FROM tblLohn;"
-        rs2.Open(strString, clsMDB.conMDB, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockOptimistic)
+        rsLohn.Open(strString, clsMDB.conMDB, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockOptimistic)
         strString = "SELECT * FROM tblVWL;"
-        rs3.Open(strString, clsMDB.conMDB, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockOptimistic)
+        rsVWL.Open(strString, clsMDB.conMDB, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockOptimistic)
         strString = "SELECT * FROM tblLohnarten;"
         rsLohnarten.Open(strString, clsMDB.conMDB, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockOptimistic)
 
         ' With no rows in tblPTemp, no file is written. The recordsets are still closed further
         ' down, and the closing message reports 0 records.
         If rsTemp.EOF Then
-            Aend = MsgBox("Es sind keine Daten eingelesen worden.", MsgBoxStyle.Information, strVersion)
+            varTemp = MsgBox("Es sind keine Daten eingelesen worden.", MsgBoxStyle.Information, strVersion)
         Else
 
             'Variante Speicherort abfragen
@@ -88,18 +88,18 @@ Module SageKhkClExport
             ' Without the registry key, the dialog starts in C:\TEMP. Once a value has been saved
             ' below, it is used instead.
             If regSubKey Is Nothing Then
-                strIniSection = "C:\TEMP"
+                strOutputDir = "C:\TEMP"
             Else
-                strIniSection = regSubKey.GetValue("LastOutputDir")
+                strOutputDir = regSubKey.GetValue("LastOutputDir")
                 regSubKey.Close()
             End If
 
-            Aend = UpgradeSupport.Pit_COM_DLL_1Dialogs_definst.FileSaveDialog(0, False, "DIF", "Stammdatenexport Sage KHK CL", strIniSection, "KHK_STAMM.DIF")
+            varTemp = UpgradeSupport.Pit_COM_DLL_1Dialogs_definst.FileSaveDialog(0, False, "DIF", "Stammdatenexport Sage KHK CL", strOutputDir, "KHK_STAMM.DIF")
             'Check for empty String (Cancel in Dialog)
-            Aend = regX.Replace(CStr(Aend), "*.", "\1")
+            varTemp = regX.Replace(CStr(varTemp), "*.", "\1")
 
             ' An empty result from the dialog counts as Cancel.
-            If (Aend & "") = "" Then
+            If (varTemp & "") = "" Then
                 frmLohnEx1.ctlMsg.Text = "Stammdatenexport (KHK CL) abgebrochen."
                 clsMDB.ConClose()
                 Return 0
@@ -107,7 +107,7 @@ Module SageKhkClExport
                 frmLohnEx1.ctlMsg.Text = "Stammdatenexport (KHK CL)" & vbCrLf & vbCrLf
             End If
 
-            strFileName = Trim(Aend)
+            strFileName = Trim(varTemp)
 
             ' save last dir in registry
             regSubKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\\MELSARIO\\LohnEx", True)
@@ -143,7 +143,7 @@ Module SageKhkClExport
                 ' the "OK" line is still added.
                 If lPersNr > 999999 Then frmLohnEx1.ctlMsg.Text = frmLohnEx1.ctlMsg.Text & "FEHLER: Personalnummer " & lPersNr & " nicht zulässig (max. 6 Stellen)!"
 
-                With rs1
+                With rsSageCL
                     ' Each lfdSatznummer value, starting at 0, produces one output line. The loop
                     ' stops at the first number with no 'S' rows, so numbers after a gap are never
                     ' written.
@@ -151,7 +151,7 @@ Module SageKhkClExport
                     Do
                         'Zum Stamm gehörende Datenzeilen lesen
                         strFilterCriteria = "lfdSatznummer=" & CStr(i) & " AND StammBew = 'S'"
-                        ' Setting a new Filter repositions rs1 to the first matching row. That is
+                        ' Setting a new Filter repositions rsSageCL to the first matching row. That is
                         ' what lets each line start from its first field.
                         .Filter = strFilterCriteria
                         If .EOF Then Exit Do
@@ -387,10 +387,10 @@ Module SageKhkClExport
         ' This point is reached on both the empty-data and the export path, but not after Cancel.
         rsLohnarten.Close()
 
-        rs3.Close()
-        rs2.Close()
+        rsVWL.Close()
+        rsLohn.Close()
         rsTemp.Close()
-        rs1.Close()
+        rsSageCL.Close()
 
         clsMDB.ConClose()
 

@@ -33,14 +33,14 @@ Module SbsExport
 		Dim lngZeilen As Integer
 		Dim intTMonat As Integer
 		Dim intTJahr As Integer
-		Dim intTempFil As Long
-		Dim lngStdNr As Long
+		Dim intFile As Long
+		Dim lngStammFil As Long
 		Dim lngZeile As Integer
 		Dim lngPersNr As Long
 		Dim strSucheOptiFeld As String
 		Dim rstMonatslohn As Recordset
 		Dim db As PayrollDatabase
-		Dim strFiliale As String
+		Dim strFirma As String
 		Dim rstSBS As Recordset
 		Dim rstSbSa As Recordset
 		Dim strSBS As String
@@ -51,13 +51,13 @@ Module SbsExport
 
 		strSBS = ""
 		rstMonatslohn = New Recordset
-        Dim tblNamen As RegExp.Engine
+        Dim objRegExp As RegExp.Engine
 
-        tblNamen = New RegExp.Engine
+        objRegExp = New RegExp.Engine
         db = New PayrollDatabase
         rstSBS = New Recordset
         rstSbSa = New Recordset
-		strFiliale = ""
+		strFirma = ""
 		strSBSFeld = ""
 
 		' Initialisierung des Fehlerhandlers
@@ -73,7 +73,7 @@ Module SbsExport
 		frmLohnEx1.ctlMsg.Text = ""
 
 		intErrNr = 4302
-		lngStdNr = db.StammFil
+		lngStammFil = db.StammFil
 
 		intErrNr = 4303
 		' Stammdaten-Satzanzahl ermitteln
@@ -83,7 +83,6 @@ Module SbsExport
 		' Abbruch, wenn keine Stammdaten vorhanden sind
        
         If lngZeilen = 0 Then
-            'UPGRADE_WARNING: Couldn't resolve default property of object varErg. Click for more: 'ms-help://MS.VSCC.v90/dfi_warning/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
             varErg = MsgBox("Es sind keine Daten eingelesen worden.", MsgBoxStyle.Information, strVersion)
             ' No data still returns 0, the same as a completed export.
             fktStOutputSBS = 0
@@ -93,44 +92,32 @@ Module SbsExport
 
 		' Monatsabfrage
 		intErrNr = 4304
-		'UPGRADE_WARNING: Couldn't resolve default property of object varErg. Click for more: 'ms-help://MS.VSCC.v90/dfi_warning/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
         varErg = frmLohnEx1.ctlMonat.Text
-		'UPGRADE_WARNING: Couldn't resolve default property of object varErg. Click for more: 'ms-help://MS.VSCC.v90/dfi_warning/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
 		If IsNumeric(varErg) Then
-			'UPGRADE_WARNING: Couldn't resolve default property of object varErg. Click for more: 'ms-help://MS.VSCC.v90/dfi_warning/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
 			intTMonat = CInt(varErg)
 		Else
-            'UPGRADE_WARNING: Couldn't resolve default property of object varErg. Click for more: 'ms-help://MS.VSCC.v90/dfi_warning/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
             varErg = MsgBox("Bitte geben Sie den Monat an!", MsgBoxStyle.Information, strVersion)
         End If
 
 		' Jahresabfrage
 		intErrNr = 4305
-		'UPGRADE_WARNING: Couldn't resolve default property of object varErg. Click for more: 'ms-help://MS.VSCC.v90/dfi_warning/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
 		varErg = frmLohnEx1.ctlJahr.Text
-		'UPGRADE_WARNING: Couldn't resolve default property of object varErg. Click for more: 'ms-help://MS.VSCC.v90/dfi_warning/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
 		If IsNumeric(varErg) Then
-			'UPGRADE_WARNING: Couldn't resolve default property of object varErg. Click for more: 'ms-help://MS.VSCC.v90/dfi_warning/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
 			intTJahr = CInt(varErg)
 		Else
-            'UPGRADE_WARNING: Couldn't resolve default property of object varErg. Click for more: 'ms-help://MS.VSCC.v90/dfi_warning/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
             varErg = MsgBox("Bitte geben Sie das Jahr an!", MsgBoxStyle.Information, strVersion)
         End If
 
 		intErrNr = 4306
 		With UpgradeSupport.Pit_COM_DLL_1FileSystem_definst
-			'UPGRADE_WARNING: Couldn't resolve default property of object varErg. Click for more: 'ms-help://MS.VSCC.v90/dfi_warning/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-            varErg = .GetIniKey(Format(lngStdNr, "000000"), "Firmennummer", My.Application.Info.DirectoryPath & "\SBS.INI")
-			'UPGRADE_WARNING: Couldn't resolve default property of object varErg. Click for more: 'ms-help://MS.VSCC.v90/dfi_warning/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
+            varErg = .GetIniKey(Format(lngStammFil, "000000"), "Firmennummer", My.Application.Info.DirectoryPath & "\SBS.INI")
 			If varErg & "" = "" Then
-                'UPGRADE_WARNING: Couldn't resolve default property of object varErg. Click for more: 'ms-help://MS.VSCC.v90/dfi_warning/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-                varErg = MsgBox("Die Firmennummer für '" & Format(lngStdNr, "000000") & "' ist nicht festgelegt." & vbCr & "Bitte bearbeiten Sie die INI-Datei (" & My.Application.Info.DirectoryPath & "\SBS.INI).", MsgBoxStyle.Critical, strVersion)
+                varErg = MsgBox("Die Firmennummer für '" & Format(lngStammFil, "000000") & "' ist nicht festgelegt." & vbCr & "Bitte bearbeiten Sie die INI-Datei (" & My.Application.Info.DirectoryPath & "\SBS.INI).", MsgBoxStyle.Critical, strVersion)
 				' Without a company number the export continues and writes "0" in every Firmen-Nr.
 				' column.
-				strFiliale = "0"
+				strFirma = "0"
 			Else
-				'UPGRADE_WARNING: Couldn't resolve default property of object varErg. Click for more: 'ms-help://MS.VSCC.v90/dfi_warning/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-				strFiliale = varErg
+				strFirma = varErg
 			End If
 		End With
 
@@ -147,10 +134,10 @@ Module SbsExport
         With UpgradeSupport.Pit_COM_DLL_1Dialogs_definst
             ' The default name is LP_LPE plus the first five of the six digits. For example, 42
             ' gives "000042", then LP_LPE00004.TXT.
-            varErg = .FileSaveDialog(0, False, "TXT", "Stammdatenexport SBS", strOutputDir, "LP_LPE" & Microsoft.VisualBasic.Left(Format(lngStdNr, "000000"), 5) & ".TXT")
+            varErg = .FileSaveDialog(0, False, "TXT", "Stammdatenexport SBS", strOutputDir, "LP_LPE" & Microsoft.VisualBasic.Left(Format(lngStammFil, "000000"), 5) & ".TXT")
         End With
 
-        varErg = tblNamen.Replace(CStr(varErg), "*.", "\1")
+        varErg = objRegExp.Replace(CStr(varErg), "*.", "\1")
 
         ' An empty result means the dialog was cancelled. Nothing is written, and the stored
         ' folder stays unchanged.
@@ -180,8 +167,8 @@ Module SbsExport
 		intErrNr = 4308
 		' FreeFile gives an unused file number. The file is closed only at the end of the normal
 		' path.
-		intTempFil = FreeFile
-        FileOpen(intTempFil, strOutputFile, OpenMode.Output)
+		intFile = FreeFile
+        FileOpen(intFile, strOutputFile, OpenMode.Output)
 
         Dim strSQLa As String
         ' Reihenfolge sets the column order. The header and every data line come from this same
@@ -203,7 +190,7 @@ Module SbsExport
         ' longer than one character.
         If Len(strSBS) > 1 Then
             strSBS = Left(strSBS, Len(strSBS) - 1)
-            PrintLine(intTempFil, strSBS)
+            PrintLine(intFile, strSBS)
         End If
 
         strSQLa = "SELECT * FROM tblPTemp;"
@@ -335,7 +322,7 @@ Module SbsExport
                         Select Case strSucheOptiFeld
                             Case "Firmen-Nr."
                                 intErrNr = 4328
-                                strSBS = strSBS & strFiliale
+                                strSBS = strSBS & strFirma
                             Case "Letzte Änderung"
                                 intErrNr = 4329
                                 ' Six digits, day, month and two-digit year of the export day,
@@ -451,7 +438,7 @@ Module SbsExport
                                         ' The INI state is read again for every employee. Without
                                         ' a state in the INI, or without a match for state and
                                         ' konfess, this column stays empty.
-                                        varErg = .GetIniKey(Format(lngStdNr, "000000"), "Bundesland", My.Application.Info.DirectoryPath & "\SBS.INI")
+                                        varErg = .GetIniKey(Format(lngStammFil, "000000"), "Bundesland", My.Application.Info.DirectoryPath & "\SBS.INI")
                                         If varErg & "" <> "" Then
                                             ' Bundesland für KonfessExp/SBS bestimmen
                                             strSQLa = "SELECT KonfessExp FROM tblKonfessExp INNER JOIN tblBLaender ON (tblKonfessExp.BLandID=tblBLaender.BLandID)" & " WHERE (tblKonfessExp.ExpTyp='SBS') AND (tblBLaender.BLand='" & Replace(varErg.ToString, "'", "''") & "')" & " AND (tblKonfessExp.konfess='" & Replace(rstSbSa.Fields("konfess").Value.ToString, "'", "''") & "')"
@@ -477,7 +464,7 @@ Module SbsExport
 
                                 With UpgradeSupport.Pit_COM_DLL_1FileSystem_definst
 
-                                    varErg = .GetIniKey(Format(lngStdNr, "000000"), "Bundesland", My.Application.Info.DirectoryPath & "\SBS.INI")
+                                    varErg = .GetIniKey(Format(lngStammFil, "000000"), "Bundesland", My.Application.Info.DirectoryPath & "\SBS.INI")
                                     If varErg & "" <> "" Then
                                         strSQLa = "SELECT SBSNr FROM tblBLaender WHERE (BLand='" & Replace(varErg.ToString, "'", "''") & "')"
                                         intErrNr = 4347
@@ -543,7 +530,7 @@ Module SbsExport
                 Loop Until .EOF
 
                 intErrNr = 4362
-                PrintLine(intTempFil, strSBS)
+                PrintLine(intFile, strSBS)
 
                 intErrNr = 4363
             End With
@@ -563,7 +550,7 @@ Module SbsExport
         rstSBS.Close()
 
         intErrNr = 4368
-        FileClose(intTempFil)
+        FileClose(intFile)
 
         frmLohnEx1.ProgressBar1.Visible = False
         ' lngZeile counts the data lines written, not the header.
@@ -577,9 +564,8 @@ Module SbsExport
 ' Shows strSBSFeld, the error text and the last step number.
 ERR_fktSBSOutput:
 
-        'UPGRADE_WARNING: Couldn't resolve default property of object varErg. Click for more: 'ms-help://MS.VSCC.v90/dfi_warning/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
         varErg = MsgBox(strSBSFeld & vbCr & Err.Description & vbCr & "Fehler-ID=" & intErrNr, MsgBoxStyle.Exclamation, strVersion)
-        FileClose(intTempFil)
+        FileClose(intFile)
     End Function
 
     ''' <summary>
@@ -600,10 +586,10 @@ ERR_fktSBSOutput:
         Dim intPermission As Integer
         Dim intErrNr As Short
         Dim lngZeilen As Integer
-        Dim intTempFil As Integer
+        Dim intFile As Integer
         Dim lngFil As Integer
         Dim lngPersNr As Integer
-        Dim tblNamen As RegExp.Engine
+        Dim objRegExp As RegExp.Engine
         Dim regRegistry As RegistryKey
         Dim rstLohnarten As Recordset
         Dim rstLohn As Recordset
@@ -625,7 +611,7 @@ ERR_fktSBSOutput:
         strFirma = ""
         rstLohnarten = New Recordset
         rstLohnZeiten = New Recordset
-        tblNamen = New RegExp.Engine
+        objRegExp = New RegExp.Engine
         strLizenz = ""
         intPermission = 0
         strStunden = ""
@@ -690,7 +676,7 @@ ERR_fktSBSOutput:
             varErg = .FileSaveDialog(0, False, "DAT", "Bewegungsdatenexport SBS", strOutputDir, "BWA" & strFirma & ".DAT")
         End With
 
-        varErg = tblNamen.Replace(CStr(varErg), "*.", "\1")
+        varErg = objRegExp.Replace(CStr(varErg), "*.", "\1")
 
         If varErg & "" = "" Then
             frmLohnEx1.ctlMsg.Text = "Bewegungsdatenexport (SBS) abgebrochen."
@@ -726,9 +712,9 @@ ERR_fktSBSOutput:
         End If
 
         intErrNr = 16306
-        intTempFil = FreeFile
+        intFile = FreeFile
         intErrNr = 16307
-        FileOpen(intTempFil, strOutputFile, OpenMode.Output)
+        FileOpen(intFile, strOutputFile, OpenMode.Output)
 
         intErrNr = 16308
         strSQL = "SELECT * FROM tblLohnarten;"
@@ -1075,7 +1061,7 @@ ERR_fktSBSOutput:
                                             strZeile &= Space(57)
                                             strZeile = strZeile
                                             intErrNr = 16348
-                                            PrintLine(intTempFil, strZeile)
+                                            PrintLine(intFile, strZeile)
                                             intErrNr = 16349
                                         End If
                                     End If
@@ -1184,7 +1170,7 @@ ERR_fktSBSOutput:
                                                     strZeile &= Space(57)
                                                     strZeile = strZeile
                                                     intErrNr = 16366
-                                                    PrintLine(intTempFil, strZeile)
+                                                    PrintLine(intFile, strZeile)
                                                     intErrNr = 16367
                                                 End If
                                             End If
@@ -1220,7 +1206,7 @@ ERR_fktSBSOutput:
         rstLohn.Close()
         intErrNr = 16372
         rstLohnarten.Close()
-        FileClose(intTempFil)
+        FileClose(intFile)
 
         frmLohnEx1.ctlMsg.Text = frmLohnEx1.ctlMsg.Text & "Die Übernahmedatei " & strOutputFile & " (SBS Bewegungsdaten) wurde bereitgestellt." & vbCrLf
         Exit Function
@@ -1228,7 +1214,7 @@ ERR_fktSBSOutput:
 ERR_fktAbrBSyncSBS:
 
         varErg = MsgBox(strSBSFeld & vbCr & Err.Description & vbCr & "Fehler-ID=" & intErrNr, MsgBoxStyle.Exclamation, strVersion)
-        FileClose(intTempFil)
+        FileClose(intFile)
         fktAbrBSyncSBS = intErrNr
     End Function
 End Module
