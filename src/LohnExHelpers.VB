@@ -318,13 +318,13 @@ Module LohnExHelpers
             If s <> "" Then
 
                 Dim UpdValues() As String = Split(s, "|")
-                Dim doDate() As String = Split(UpdValues(0), ".")
-                Dim dontDate() As String = Split(System.Windows.Forms.Application.ProductVersion, ".")
+                Dim strServerVersion() As String = Split(UpdValues(0), ".")
+                Dim strLocalVersion() As String = Split(System.Windows.Forms.Application.ProductVersion, ".")
 
                 Dim z As Integer = 1
-                For a As Integer = dontDate.Length - 1 To 0 Step -1
-                    i = i + CInt(dontDate(a)) * z
-                    j = j + CInt(doDate(a)) * z
+                For a As Integer = strLocalVersion.Length - 1 To 0 Step -1
+                    i = i + CInt(strLocalVersion(a)) * z
+                    j = j + CInt(strServerVersion(a)) * z
                     z = z * 10
                 Next
                 System.Windows.Forms.Application.DoEvents()

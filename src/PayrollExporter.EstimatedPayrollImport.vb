@@ -74,9 +74,9 @@ Partial Friend Class PayrollExporter
 
         ' Format code 0 is webOpti, 1 is Unix (LF) and 2 is Windows (CR LF). It selects both the
         ' field widths and the number of terminator bytes.
-        If frmLohnEx1.ctlFormatWebOpti.Checked Then intFormat = 0
-        If frmLohnEx1.ctlFomatWindows.Checked Then intFormat = 2
-        If frmLohnEx1.ctlFormatUnix.Checked Then intFormat = 1
+        If frmLohnEx1.ctlFormatWebOpti.Checked Then intFormat = FORMAT_WEBOPTI
+        If frmLohnEx1.ctlFomatWindows.Checked Then intFormat = FORMAT_WINDOWS
+        If frmLohnEx1.ctlFormatUnix.Checked Then intFormat = FORMAT_LINUX
 
         'Länge einer Datenzeile in Bytes ermitteln:
         intPosMDB = 3
@@ -117,58 +117,58 @@ Partial Friend Class PayrollExporter
             Select Case strMDBTyp
                 Case "N"
                     Select Case intFormat
-                        Case 0
-                            intLenOfValue = 15
-                        Case 1
-                            intLenOfValue = 30
-                        Case 2
-                            intLenOfValue = 85
+                        Case FORMAT_WEBOPTI
+                            intLenOfValue = LEN_DOUBLE_WEBOPTI
+                        Case FORMAT_LINUX
+                            intLenOfValue = LEN_DOUBLE_LINUX
+                        Case FORMAT_WINDOWS
+                            intLenOfValue = LEN_DOUBLE_WINDOWS
                     End Select
                 Case "B"
                     Select Case intFormat
-                        Case 0
-                            intLenOfValue = 1
-                        Case 1
-                            intLenOfValue = 3
-                        Case 2
-                            intLenOfValue = 1
+                        Case FORMAT_WEBOPTI
+                            intLenOfValue = LEN_BIT_WEBOPTI
+                        Case FORMAT_LINUX
+                            intLenOfValue = LEN_BIT_LINUX
+                        Case FORMAT_WINDOWS
+                            intLenOfValue = LEN_BIT_WINDOWS
                     End Select
                 Case "D"
                     Select Case intFormat
-                        Case 0
-                            intLenOfValue = 10
-                        Case 1
-                            intLenOfValue = 10
-                        Case 2
-                            intLenOfValue = 10
+                        Case FORMAT_WEBOPTI
+                            intLenOfValue = LEN_DATE_WEBOPTI
+                        Case FORMAT_LINUX
+                            intLenOfValue = LEN_DATE_LINUX
+                        Case FORMAT_WINDOWS
+                            intLenOfValue = LEN_DATE_WINDOWS
                     End Select
                 Case "Y"
                     Select Case intFormat
-                        Case 0
-                            intLenOfValue = 3
-                        Case 1
-                            intLenOfValue = 3
-                        Case 2
-                            intLenOfValue = 5
+                        Case FORMAT_WEBOPTI
+                            intLenOfValue = LEN_BYTE_WEBOPTI
+                        Case FORMAT_LINUX
+                            intLenOfValue = LEN_BYTE_LINUX
+                        Case FORMAT_WINDOWS
+                            intLenOfValue = LEN_BYTE_WINDOWS
                     End Select
                 Case "I"
                     Select Case intFormat
-                        Case 0
-                            intLenOfValue = 10
-                        Case 1
-                            intLenOfValue = 11
-                        Case 2
-                            intLenOfValue = 11
+                        Case FORMAT_WEBOPTI
+                            intLenOfValue = LEN_INTEGER_WEBOPTI
+                        Case FORMAT_LINUX
+                            intLenOfValue = LEN_INTEGER_LINUX
+                        Case FORMAT_WINDOWS
+                            intLenOfValue = LEN_INTEGER_WINDOWS
                     End Select
                 ' Despite the note, S has a fixed width for each format here.
                 Case "S" 'Variable Länge!
                     Select Case intFormat
-                        Case 0
-                            intLenOfValue = 5
-                        Case 1
-                            intLenOfValue = 6
-                        Case 2
-                            intLenOfValue = 6
+                        Case FORMAT_WEBOPTI
+                            intLenOfValue = LEN_SMALLINT_WEBOPTI
+                        Case FORMAT_LINUX
+                            intLenOfValue = LEN_SMALLINT_LINUX
+                        Case FORMAT_WINDOWS
+                            intLenOfValue = LEN_SMALLINT_WINDOWS
                     End Select
                 Case Else
                     intLenOfValue = CShort(rsTemp.Fields("Len").Value)
@@ -182,11 +182,11 @@ Partial Friend Class PayrollExporter
 
         'letztes Zeichenende noch addieren, Byteabstand beachten!
         Select Case intFormat
-            Case 0
+            Case FORMAT_WEBOPTI
                 intFldLen = intFldLen + 1
-            Case 1
+            Case FORMAT_LINUX
                 intFldLen = intFldLen + 1
-            Case 2
+            Case FORMAT_WINDOWS
                 intFldLen = intFldLen + 2 'Windows, 2 CR's
         End Select
 
@@ -264,57 +264,57 @@ Partial Friend Class PayrollExporter
                 Select Case strMDBTyp
                     Case "N"
                         Select Case intFormat
-                            Case 0
-                                intLenOfValue = 15
-                            Case 1
-                                intLenOfValue = 30
-                            Case 2
-                                intLenOfValue = 85
+                            Case FORMAT_WEBOPTI
+                                intLenOfValue = LEN_DOUBLE_WEBOPTI
+                            Case FORMAT_LINUX
+                                intLenOfValue = LEN_DOUBLE_LINUX
+                            Case FORMAT_WINDOWS
+                                intLenOfValue = LEN_DOUBLE_WINDOWS
                         End Select
                     Case "B"
                         Select Case intFormat
-                            Case 0
-                                intLenOfValue = 1
-                            Case 1
-                                intLenOfValue = 3
-                            Case 2
-                                intLenOfValue = 1
+                            Case FORMAT_WEBOPTI
+                                intLenOfValue = LEN_BIT_WEBOPTI
+                            Case FORMAT_LINUX
+                                intLenOfValue = LEN_BIT_LINUX
+                            Case FORMAT_WINDOWS
+                                intLenOfValue = LEN_BIT_WINDOWS
                         End Select
                     Case "D"
                         Select Case intFormat
-                            Case 0
-                                intLenOfValue = 10
-                            Case 1
-                                intLenOfValue = 10
-                            Case 2
-                                intLenOfValue = 10
+                            Case FORMAT_WEBOPTI
+                                intLenOfValue = LEN_DATE_WEBOPTI
+                            Case FORMAT_LINUX
+                                intLenOfValue = LEN_DATE_LINUX
+                            Case FORMAT_WINDOWS
+                                intLenOfValue = LEN_DATE_WINDOWS
                         End Select
                     Case "Y"
                         Select Case intFormat
-                            Case 0
-                                intLenOfValue = 3
-                            Case 1
-                                intLenOfValue = 3
-                            Case 2
-                                intLenOfValue = 5
+                            Case FORMAT_WEBOPTI
+                                intLenOfValue = LEN_BYTE_WEBOPTI
+                            Case FORMAT_LINUX
+                                intLenOfValue = LEN_BYTE_LINUX
+                            Case FORMAT_WINDOWS
+                                intLenOfValue = LEN_BYTE_WINDOWS
                         End Select
                     Case "I"
                         Select Case intFormat
-                            Case 0
-                                intLenOfValue = 10
-                            Case 1
-                                intLenOfValue = 11
-                            Case 2
-                                intLenOfValue = 11
+                            Case FORMAT_WEBOPTI
+                                intLenOfValue = LEN_INTEGER_WEBOPTI
+                            Case FORMAT_LINUX
+                                intLenOfValue = LEN_INTEGER_LINUX
+                            Case FORMAT_WINDOWS
+                                intLenOfValue = LEN_INTEGER_WINDOWS
                         End Select
                     Case "S" 'Variable Länge!
                         Select Case intFormat
-                            Case 0
-                                intLenOfValue = 5
-                            Case 1
-                                intLenOfValue = 6
-                            Case 2
-                                intLenOfValue = 6
+                            Case FORMAT_WEBOPTI
+                                intLenOfValue = LEN_SMALLINT_WEBOPTI
+                            Case FORMAT_LINUX
+                                intLenOfValue = LEN_SMALLINT_LINUX
+                            Case FORMAT_WINDOWS
+                                intLenOfValue = LEN_SMALLINT_WINDOWS
                         End Select
                     Case Else
                         intLenOfValue = CShort(rsTemp.Fields("Len").Value)

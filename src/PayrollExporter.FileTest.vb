@@ -53,12 +53,12 @@ Partial Friend Class PayrollExporter
         '
         If frmLohnEx1.ctlFormatWebOpti.Checked = True Then
             ' If no option is checked, intImpFormat stays 0 (PC-Web).
-            intImpFormat = 0
+            intImpFormat = FORMAT_WEBOPTI
         End If
         If frmLohnEx1.ctlFomatWindows.Checked = True Then
-            intImpFormat = 2
+            intImpFormat = FORMAT_WINDOWS
         End If
-        If frmLohnEx1.ctlFormatUnix.Checked = True Then intImpFormat = 1
+        If frmLohnEx1.ctlFormatUnix.Checked = True Then intImpFormat = FORMAT_LINUX
         intImpFile = FreeFile()
         FileOpen(intImpFile, strImpFile, OpenMode.Binary)
 
@@ -116,63 +116,63 @@ Partial Friend Class PayrollExporter
             Select Case strType
                 Case "N"
                     Select Case intImpFormat
-                        Case 0 'PC-Web
-                            intFeldLänge = 15
-                        Case 1 'Unix
-                            intFeldLänge = 30
-                        Case 2 'Windows
-                            intFeldLänge = 85
+                        Case FORMAT_WEBOPTI 'PC-Web
+                            intFeldLänge = LEN_DOUBLE_WEBOPTI
+                        Case FORMAT_LINUX 'Unix
+                            intFeldLänge = LEN_DOUBLE_LINUX
+                        Case FORMAT_WINDOWS 'Windows
+                            intFeldLänge = LEN_DOUBLE_WINDOWS
                     End Select
 
                 Case "B"
                     Select Case intImpFormat
-                        Case 0 'PC-Web
-                            intFeldLänge = 1
-                        Case 1 'Unix
-                            intFeldLänge = 3
-                        Case 2
-                            intFeldLänge = 1
+                        Case FORMAT_WEBOPTI 'PC-Web
+                            intFeldLänge = LEN_BIT_WEBOPTI
+                        Case FORMAT_LINUX 'Unix
+                            intFeldLänge = LEN_BIT_LINUX
+                        Case FORMAT_WINDOWS
+                            intFeldLänge = LEN_BIT_WINDOWS
                     End Select
 
                 Case "D"
                     Select Case intImpFormat
-                        Case 0
-                            intFeldLänge = 10
-                        Case 1
-                            intFeldLänge = 10
-                        Case 2
-                            intFeldLänge = 10
+                        Case FORMAT_WEBOPTI
+                            intFeldLänge = LEN_DATE_WEBOPTI
+                        Case FORMAT_LINUX
+                            intFeldLänge = LEN_DATE_LINUX
+                        Case FORMAT_WINDOWS
+                            intFeldLänge = LEN_DATE_WINDOWS
                     End Select
 
                 Case "Y"
                     Select Case intImpFormat
-                        Case 0 'PC-Web
-                            intFeldLänge = 3
-                        Case 1 'Unix
-                            intFeldLänge = 3
-                        Case 2 'Windows
-                            intFeldLänge = 5
+                        Case FORMAT_WEBOPTI 'PC-Web
+                            intFeldLänge = LEN_BYTE_WEBOPTI
+                        Case FORMAT_LINUX 'Unix
+                            intFeldLänge = LEN_BYTE_LINUX
+                        Case FORMAT_WINDOWS 'Windows
+                            intFeldLänge = LEN_BYTE_WINDOWS
                     End Select
 
 
                 Case "I"
                     Select Case intImpFormat
-                        Case 0 'PC-Web
-                            intFeldLänge = 10
-                        Case 1 'Unix
-                            intFeldLänge = 11
-                        Case 2 'Windows
-                            intFeldLänge = 11
+                        Case FORMAT_WEBOPTI 'PC-Web
+                            intFeldLänge = LEN_INTEGER_WEBOPTI
+                        Case FORMAT_LINUX 'Unix
+                            intFeldLänge = LEN_INTEGER_LINUX
+                        Case FORMAT_WINDOWS 'Windows
+                            intFeldLänge = LEN_INTEGER_WINDOWS
                     End Select
 
                 Case "S"
                     Select Case intImpFormat
-                        Case 0 'PC-Web
-                            intFeldLänge = 5
-                        Case 1 'Unix
-                            intFeldLänge = 6
-                        Case 2 'Windows
-                            intFeldLänge = 6
+                        Case FORMAT_WEBOPTI 'PC-Web
+                            intFeldLänge = LEN_SMALLINT_WEBOPTI
+                        Case FORMAT_LINUX 'Unix
+                            intFeldLänge = LEN_SMALLINT_LINUX
+                        Case FORMAT_WINDOWS 'Windows
+                            intFeldLänge = LEN_SMALLINT_WINDOWS
                     End Select
 
                 Case Else
@@ -187,11 +187,11 @@ Partial Friend Class PayrollExporter
         Loop
         ' PC-Web and Unix lines end in one byte, Windows lines in two (CR LF).
         Select Case intImpFormat
-            Case 0
+            Case FORMAT_WEBOPTI
                 intActualRowSize = intActualRowSize + 1
-            Case 1
+            Case FORMAT_LINUX
                 intActualRowSize = intActualRowSize + 1
-            Case 2
+            Case FORMAT_WINDOWS
                 intActualRowSize = intActualRowSize + 2
         End Select
 
@@ -250,63 +250,63 @@ Partial Friend Class PayrollExporter
                 Select Case strType
                     Case "N"
                         Select Case intImpFormat
-                            Case 0 'PC-Web
-                                intFeldLänge = 15
-                            Case 1 'Unix
-                                intFeldLänge = 30
-                            Case 2 'Windows
-                                intFeldLänge = 85
+                            Case FORMAT_WEBOPTI 'PC-Web
+                                intFeldLänge = LEN_DOUBLE_WEBOPTI
+                            Case FORMAT_LINUX 'Unix
+                                intFeldLänge = LEN_DOUBLE_LINUX
+                            Case FORMAT_WINDOWS 'Windows
+                                intFeldLänge = LEN_DOUBLE_WINDOWS
                         End Select
 
                     Case "B"
                         Select Case intImpFormat
-                            Case 0
-                                intFeldLänge = 1
-                            Case 1
-                                intFeldLänge = 3
-                            Case 2
-                                intFeldLänge = 1
+                            Case FORMAT_WEBOPTI
+                                intFeldLänge = LEN_BIT_WEBOPTI
+                            Case FORMAT_LINUX
+                                intFeldLänge = LEN_BIT_LINUX
+                            Case FORMAT_WINDOWS
+                                intFeldLänge = LEN_BIT_WINDOWS
                         End Select
 
                     Case "D"
                         Select Case intImpFormat
-                            Case 0 'PC-Web
-                                intFeldLänge = 10
-                            Case 1 'Unix
-                                intFeldLänge = 10
-                            Case 2 'Windows
-                                intFeldLänge = 10
+                            Case FORMAT_WEBOPTI 'PC-Web
+                                intFeldLänge = LEN_DATE_WEBOPTI
+                            Case FORMAT_LINUX 'Unix
+                                intFeldLänge = LEN_DATE_LINUX
+                            Case FORMAT_WINDOWS 'Windows
+                                intFeldLänge = LEN_DATE_WINDOWS
                         End Select
 
                     Case "Y"
                         Select Case intImpFormat
-                            Case 0 'PC-Web
-                                intFeldLänge = 3
-                            Case 1 'Unix
-                                intFeldLänge = 3
-                            Case 2
-                                intFeldLänge = 5
+                            Case FORMAT_WEBOPTI 'PC-Web
+                                intFeldLänge = LEN_BYTE_WEBOPTI
+                            Case FORMAT_LINUX 'Unix
+                                intFeldLänge = LEN_BYTE_LINUX
+                            Case FORMAT_WINDOWS
+                                intFeldLänge = LEN_BYTE_WINDOWS
                         End Select
 
 
                     Case "I"
                         Select Case intImpFormat
-                            Case 0 'PC-Web
-                                intFeldLänge = 10
-                            Case 1 'Unix
-                                intFeldLänge = 11
-                            Case 2 'Windows
-                                intFeldLänge = 11
+                            Case FORMAT_WEBOPTI 'PC-Web
+                                intFeldLänge = LEN_INTEGER_WEBOPTI
+                            Case FORMAT_LINUX 'Unix
+                                intFeldLänge = LEN_INTEGER_LINUX
+                            Case FORMAT_WINDOWS 'Windows
+                                intFeldLänge = LEN_INTEGER_WINDOWS
                         End Select
 
                     Case "S"
                         Select Case intImpFormat
-                            Case 0 'PC-Web
-                                intFeldLänge = 5
-                            Case 1 'Unix
-                                intFeldLänge = 6
-                            Case 2 'Windows
-                                intFeldLänge = 6
+                            Case FORMAT_WEBOPTI 'PC-Web
+                                intFeldLänge = LEN_SMALLINT_WEBOPTI
+                            Case FORMAT_LINUX 'Unix
+                                intFeldLänge = LEN_SMALLINT_LINUX
+                            Case FORMAT_WINDOWS 'Windows
+                                intFeldLänge = LEN_SMALLINT_WINDOWS
                         End Select
 
                     Case Else

@@ -69,11 +69,11 @@ Partial Friend Class PayrollExporter
         intFieldCount = intFieldCount - 1
 
         'Ermitteln der Formatierung
-        If frmLohnEx1.ctlFormatWebOpti.Checked Then intFormat = 0
+        If frmLohnEx1.ctlFormatWebOpti.Checked Then intFormat = FORMAT_WEBOPTI
         ' If more than one option is checked, the last assignment wins. With none checked,
         ' intFormat stays 0.
-        If frmLohnEx1.ctlFomatWindows.Checked Then intFormat = 2
-        If frmLohnEx1.ctlFormatUnix.Checked Then intFormat = 1
+        If frmLohnEx1.ctlFomatWindows.Checked Then intFormat = FORMAT_WINDOWS
+        If frmLohnEx1.ctlFormatUnix.Checked Then intFormat = FORMAT_LINUX
 
         i = 3
         hin = FreeFile()
@@ -112,57 +112,57 @@ Partial Friend Class PayrollExporter
             Select Case strTyp
                 Case "N"
                     Select Case intFormat
-                        Case 0
-                            intLenData = 15
-                        Case 1
-                            intLenData = 30
-                        Case 2
-                            intLenData = 85
+                        Case FORMAT_WEBOPTI
+                            intLenData = LEN_DOUBLE_WEBOPTI
+                        Case FORMAT_LINUX
+                            intLenData = LEN_DOUBLE_LINUX
+                        Case FORMAT_WINDOWS
+                            intLenData = LEN_DOUBLE_WINDOWS
                     End Select
                 Case "B"
                     Select Case intFormat
-                        Case 0
-                            intLenData = 1
-                        Case 1
-                            intLenData = 3
-                        Case 2
-                            intLenData = 1
+                        Case FORMAT_WEBOPTI
+                            intLenData = LEN_BIT_WEBOPTI
+                        Case FORMAT_LINUX
+                            intLenData = LEN_BIT_LINUX
+                        Case FORMAT_WINDOWS
+                            intLenData = LEN_BIT_WINDOWS
                     End Select
                 Case "D"
                     Select Case intFormat
-                        Case 0
-                            intLenData = 10
-                        Case 1
-                            intLenData = 10
-                        Case 2
-                            intLenData = 10
+                        Case FORMAT_WEBOPTI
+                            intLenData = LEN_DATE_WEBOPTI
+                        Case FORMAT_LINUX
+                            intLenData = LEN_DATE_LINUX
+                        Case FORMAT_WINDOWS
+                            intLenData = LEN_DATE_WINDOWS
                     End Select
                 Case "Y"
                     Select Case intFormat
-                        Case 0
-                            intLenData = 3
-                        Case 1
-                            intLenData = 3
-                        Case 2
-                            intLenData = 5
+                        Case FORMAT_WEBOPTI
+                            intLenData = LEN_BYTE_WEBOPTI
+                        Case FORMAT_LINUX
+                            intLenData = LEN_BYTE_LINUX
+                        Case FORMAT_WINDOWS
+                            intLenData = LEN_BYTE_WINDOWS
                     End Select
                 Case "I"
                     Select Case intFormat
-                        Case 0
-                            intLenData = 10
-                        Case 1
-                            intLenData = 11
-                        Case 2
-                            intLenData = 11
+                        Case FORMAT_WEBOPTI
+                            intLenData = LEN_INTEGER_WEBOPTI
+                        Case FORMAT_LINUX
+                            intLenData = LEN_INTEGER_LINUX
+                        Case FORMAT_WINDOWS
+                            intLenData = LEN_INTEGER_WINDOWS
                     End Select
                 Case "S"
                     Select Case intFormat
-                        Case 0
-                            intLenData = 5
-                        Case 1
-                            intLenData = 6
-                        Case 2
-                            intLenData = 6
+                        Case FORMAT_WEBOPTI
+                            intLenData = LEN_SMALLINT_WEBOPTI
+                        Case FORMAT_LINUX
+                            intLenData = LEN_SMALLINT_LINUX
+                        Case FORMAT_WINDOWS
+                            intLenData = LEN_SMALLINT_WINDOWS
                     End Select
                 Case Else
                     intLenData = rdoStdTab.Fields("Len").Value
@@ -179,11 +179,11 @@ Partial Friend Class PayrollExporter
         ' Adds the line terminator: LF (one byte) for formats 0 and 1, CR LF (two bytes) for
         ' format 2. Fields summing to 98 give 99 or 100.
         Select Case intFormat
-            Case 0
+            Case FORMAT_WEBOPTI
                 intLenRecord = intLenRecord + 1
-            Case 1
+            Case FORMAT_LINUX
                 intLenRecord = intLenRecord + 1
-            Case 2
+            Case FORMAT_WINDOWS
                 intLenRecord = intLenRecord + 2
         End Select
 
@@ -252,57 +252,57 @@ Partial Friend Class PayrollExporter
                 Select Case strTyp
                     Case "N"
                         Select Case intFormat
-                            Case 0
-                                intLenData = 15
-                            Case 1
-                                intLenData = 30
-                            Case 2
-                                intLenData = 85
+                            Case FORMAT_WEBOPTI
+                                intLenData = LEN_DOUBLE_WEBOPTI
+                            Case FORMAT_LINUX
+                                intLenData = LEN_DOUBLE_LINUX
+                            Case FORMAT_WINDOWS
+                                intLenData = LEN_DOUBLE_WINDOWS
                         End Select
                     Case "B"
                         Select Case intFormat
-                            Case 0
-                                intLenData = 1
-                            Case 1
-                                intLenData = 3
-                            Case 2
-                                intLenData = 1
+                            Case FORMAT_WEBOPTI
+                                intLenData = LEN_BIT_WEBOPTI
+                            Case FORMAT_LINUX
+                                intLenData = LEN_BIT_LINUX
+                            Case FORMAT_WINDOWS
+                                intLenData = LEN_BIT_WINDOWS
                         End Select
                     Case "D"
                         Select Case intFormat
-                            Case 0
-                                intLenData = 10
-                            Case 1
-                                intLenData = 10
-                            Case 2
-                                intLenData = 10
+                            Case FORMAT_WEBOPTI
+                                intLenData = LEN_DATE_WEBOPTI
+                            Case FORMAT_LINUX
+                                intLenData = LEN_DATE_LINUX
+                            Case FORMAT_WINDOWS
+                                intLenData = LEN_DATE_WINDOWS
                         End Select
                     Case "Y"
                         Select Case intFormat
-                            Case 0
-                                intLenData = 3
-                            Case 1
-                                intLenData = 3
-                            Case 2
-                                intLenData = 5
+                            Case FORMAT_WEBOPTI
+                                intLenData = LEN_BYTE_WEBOPTI
+                            Case FORMAT_LINUX
+                                intLenData = LEN_BYTE_LINUX
+                            Case FORMAT_WINDOWS
+                                intLenData = LEN_BYTE_WINDOWS
                         End Select
                     Case "I"
                         Select Case intFormat
-                            Case 0
-                                intLenData = 10
-                            Case 1
-                                intLenData = 11
-                            Case 2
-                                intLenData = 11
+                            Case FORMAT_WEBOPTI
+                                intLenData = LEN_INTEGER_WEBOPTI
+                            Case FORMAT_LINUX
+                                intLenData = LEN_INTEGER_LINUX
+                            Case FORMAT_WINDOWS
+                                intLenData = LEN_INTEGER_WINDOWS
                         End Select
                     Case "S"
                         Select Case intFormat
-                            Case 0
-                                intLenData = 5
-                            Case 1
-                                intLenData = 6
-                            Case 2
-                                intLenData = 6
+                            Case FORMAT_WEBOPTI
+                                intLenData = LEN_SMALLINT_WEBOPTI
+                            Case FORMAT_LINUX
+                                intLenData = LEN_SMALLINT_LINUX
+                            Case FORMAT_WINDOWS
+                                intLenData = LEN_SMALLINT_WINDOWS
                         End Select
                     Case Else
                         intLenData = rdoStdTab.Fields("Len").Value

@@ -60,9 +60,9 @@ Partial Friend Class PayrollExporter
         intFieldCount = intFieldCount - 1
 
         'Dateiformat festlegen
-        If My.Forms.frmLohnEx1.ctlFormatWebOpti.Checked = True Then intFormat = 0
-        If My.Forms.frmLohnEx1.ctlFomatWindows.Checked = True Then intFormat = 2
-        If My.Forms.frmLohnEx1.ctlFormatUnix.Checked = True Then intFormat = 1
+        If My.Forms.frmLohnEx1.ctlFormatWebOpti.Checked = True Then intFormat = FORMAT_WEBOPTI
+        If My.Forms.frmLohnEx1.ctlFomatWindows.Checked = True Then intFormat = FORMAT_WINDOWS
+        If My.Forms.frmLohnEx1.ctlFormatUnix.Checked = True Then intFormat = FORMAT_LINUX
 
         'Zeilenlänge des Imports ermitteln (Ende per Linefeed)
         errPos = 3
@@ -107,57 +107,57 @@ Partial Friend Class PayrollExporter
             Select Case strFeld
                 Case "N" 'Numeric
                     Select Case intFormat
-                        Case 0 '-> WebOpti: 15 Zeichen pro Numerisches Feld
-                            x = 15
-                        Case 1 '-> Unix: 30 Zeichen pro Numerisches Feld
-                            x = 30
-                        Case 2 '-> Windows: 85 Zeichen pro Numerisches Feld
-                            x = 85
+                        Case FORMAT_WEBOPTI '-> WebOpti: 15 Zeichen pro Numerisches Feld
+                            x = LEN_DOUBLE_WEBOPTI
+                        Case FORMAT_LINUX '-> Unix: 30 Zeichen pro Numerisches Feld
+                            x = LEN_DOUBLE_LINUX
+                        Case FORMAT_WINDOWS '-> Windows: 85 Zeichen pro Numerisches Feld
+                            x = LEN_DOUBLE_WINDOWS
                     End Select
                 Case "B" 'Bool
                     Select Case intFormat
-                        Case 0 '-> WebOpti: 1 Zeichen pro Bool Feld
-                            x = 1
-                        Case 1 '-> Unix: 3 Zeichen pro Bool Feld
-                            x = 3
-                        Case 2 '-> Windows: 1 Zeichen pro Bool Feld
-                            x = 1
+                        Case FORMAT_WEBOPTI '-> WebOpti: 1 Zeichen pro Bool Feld
+                            x = LEN_BIT_WEBOPTI
+                        Case FORMAT_LINUX '-> Unix: 3 Zeichen pro Bool Feld
+                            x = LEN_BIT_LINUX
+                        Case FORMAT_WINDOWS '-> Windows: 1 Zeichen pro Bool Feld
+                            x = LEN_BIT_WINDOWS
                     End Select
                 Case "D" 'Datum
                     Select Case intFormat
-                        Case 0 '-> WebOpti: 10 Zeichen pro Datumsfeld
-                            x = 10
-                        Case 1 '-> Unix: 10 Zeichen pro Datumsfeld
-                            x = 10
-                        Case 2 '-> Windows: 10 Zeichen pro Datumsfeld
-                            x = 10
+                        Case FORMAT_WEBOPTI '-> WebOpti: 10 Zeichen pro Datumsfeld
+                            x = LEN_DATE_WEBOPTI
+                        Case FORMAT_LINUX '-> Unix: 10 Zeichen pro Datumsfeld
+                            x = LEN_DATE_LINUX
+                        Case FORMAT_WINDOWS '-> Windows: 10 Zeichen pro Datumsfeld
+                            x = LEN_DATE_WINDOWS
                     End Select
                 Case "Y" 'Year
                     Select Case intFormat
-                        Case 0 '-> WebOpti: 3 Zeichen pro Year
-                            x = 3
-                        Case 1 '-> Unix: 3 Zeichen pro Year
-                            x = 3
-                        Case 2 '-> Windows: 5 Zeichen pro Year
-                            x = 5
+                        Case FORMAT_WEBOPTI '-> WebOpti: 3 Zeichen pro Year
+                            x = LEN_BYTE_WEBOPTI
+                        Case FORMAT_LINUX '-> Unix: 3 Zeichen pro Year
+                            x = LEN_BYTE_LINUX
+                        Case FORMAT_WINDOWS '-> Windows: 5 Zeichen pro Year
+                            x = LEN_BYTE_WINDOWS
                     End Select
                 Case "I" 'Integer
                     Select Case intFormat
-                        Case 0 '-> WebOpti: 10 Zeichen pro Integer
-                            x = 10
-                        Case 1 '-> Unix: 11 Zeichen pro Integer
-                            x = 11
-                        Case 2 '-> Windows: 11 Zeichen pro Integer
-                            x = 11
+                        Case FORMAT_WEBOPTI '-> WebOpti: 10 Zeichen pro Integer
+                            x = LEN_INTEGER_WEBOPTI
+                        Case FORMAT_LINUX '-> Unix: 11 Zeichen pro Integer
+                            x = LEN_INTEGER_LINUX
+                        Case FORMAT_WINDOWS '-> Windows: 11 Zeichen pro Integer
+                            x = LEN_INTEGER_WINDOWS
                     End Select
                 Case "S" 'String
                     Select Case intFormat
-                        Case 0 '-> WebOpti: 5 Zeichen pro String
-                            x = 5
-                        Case 1 '->  Unix: 6 Zeichen pro String
-                            x = 6
-                        Case 2 '-> Windows: 6 Zeichen pro String
-                            x = 6
+                        Case FORMAT_WEBOPTI '-> WebOpti: 5 Zeichen pro String
+                            x = LEN_SMALLINT_WEBOPTI
+                        Case FORMAT_LINUX '->  Unix: 6 Zeichen pro String
+                            x = LEN_SMALLINT_LINUX
+                        Case FORMAT_WINDOWS '-> Windows: 6 Zeichen pro String
+                            x = LEN_SMALLINT_WINDOWS
                     End Select
                 Case Else
                     x = rec.Fields("Len").Value
@@ -171,11 +171,11 @@ Partial Friend Class PayrollExporter
         ' The line terminator is part of the fixed row size. In the WebOpti example above, 33 + 1
         ' = 34.
         Select Case intFormat
-            Case 0 '-> WebOpti: 1 newline pro Zeile
+            Case FORMAT_WEBOPTI '-> WebOpti: 1 newline pro Zeile
                 z = z + 1
-            Case 1 '-> Unix: 1 newline pro Zeile
+            Case FORMAT_LINUX '-> Unix: 1 newline pro Zeile
                 z = z + 1
-            Case 2 '-> Windows: CR+LF pro Zeile
+            Case FORMAT_WINDOWS '-> Windows: CR+LF pro Zeile
                 z = z + 2
         End Select
         ' Converting to Integer rounds to the nearest whole number. For example, a 3400-byte file
@@ -254,57 +254,57 @@ Partial Friend Class PayrollExporter
                 Select Case strType
                     Case "N" 'Numeric
                         Select Case intFormat
-                            Case 0 '-> WebOpti: 15 Zeichen pro Numerisches Feld
-                                y = 15
-                            Case 1 '-> Unix: 30 Zeichen pro Numerisches Feld
-                                y = 30
-                            Case 2 '-> Windows: 85 Zeichen pro Numerisches Feld
-                                y = 85
+                            Case FORMAT_WEBOPTI '-> WebOpti: 15 Zeichen pro Numerisches Feld
+                                y = LEN_DOUBLE_WEBOPTI
+                            Case FORMAT_LINUX '-> Unix: 30 Zeichen pro Numerisches Feld
+                                y = LEN_DOUBLE_LINUX
+                            Case FORMAT_WINDOWS '-> Windows: 85 Zeichen pro Numerisches Feld
+                                y = LEN_DOUBLE_WINDOWS
                         End Select
                     Case "B" 'Bool
                         Select Case intFormat
-                            Case 0 '-> WebOpti: 1 Zeichen pro Bool Feld
-                                y = 1
-                            Case 1 '-> Unix: 3 Zeichen pro Bool Feld
-                                y = 3
-                            Case 2 '-> Windows: 1 Zeichen pro Bool Feld
-                                y = 1
+                            Case FORMAT_WEBOPTI '-> WebOpti: 1 Zeichen pro Bool Feld
+                                y = LEN_BIT_WEBOPTI
+                            Case FORMAT_LINUX '-> Unix: 3 Zeichen pro Bool Feld
+                                y = LEN_BIT_LINUX
+                            Case FORMAT_WINDOWS '-> Windows: 1 Zeichen pro Bool Feld
+                                y = LEN_BIT_WINDOWS
                         End Select
                     Case "D" 'Datum
                         Select Case intFormat
-                            Case 0 '-> WebOpti: 10 Zeichen pro Datumsfeld
-                                y = 10
-                            Case 1 '-> Unix: 10 Zeichen pro Datumsfeld
-                                y = 10
-                            Case 2 '-> Windows: 10 Zeichen pro Datumsfeld
-                                y = 10
+                            Case FORMAT_WEBOPTI '-> WebOpti: 10 Zeichen pro Datumsfeld
+                                y = LEN_DATE_WEBOPTI
+                            Case FORMAT_LINUX '-> Unix: 10 Zeichen pro Datumsfeld
+                                y = LEN_DATE_LINUX
+                            Case FORMAT_WINDOWS '-> Windows: 10 Zeichen pro Datumsfeld
+                                y = LEN_DATE_WINDOWS
                         End Select
                     Case "Y" 'Year
                         Select Case intFormat
-                            Case 0 '-> WebOpti: 3 Zeichen pro Year
-                                y = 3
-                            Case 1 '-> Unix: 3 Zeichen pro Year
-                                y = 3
-                            Case 2 '-> Windows: 5 Zeichen pro Year
-                                y = 5
+                            Case FORMAT_WEBOPTI '-> WebOpti: 3 Zeichen pro Year
+                                y = LEN_BYTE_WEBOPTI
+                            Case FORMAT_LINUX '-> Unix: 3 Zeichen pro Year
+                                y = LEN_BYTE_LINUX
+                            Case FORMAT_WINDOWS '-> Windows: 5 Zeichen pro Year
+                                y = LEN_BYTE_WINDOWS
                         End Select
                     Case "I" 'Integer
                         Select Case intFormat
-                            Case 0 '-> WebOpti: 10 Zeichen pro Integer
-                                y = 10
-                            Case 1 '-> Unix: 11 Zeichen pro Integer
-                                y = 11
-                            Case 2 '-> Windows: 11 Zeichen pro Integer
-                                y = 11
+                            Case FORMAT_WEBOPTI '-> WebOpti: 10 Zeichen pro Integer
+                                y = LEN_INTEGER_WEBOPTI
+                            Case FORMAT_LINUX '-> Unix: 11 Zeichen pro Integer
+                                y = LEN_INTEGER_LINUX
+                            Case FORMAT_WINDOWS '-> Windows: 11 Zeichen pro Integer
+                                y = LEN_INTEGER_WINDOWS
                         End Select
                     Case "S" 'String
                         Select Case intFormat
-                            Case 0 '-> WebOpti: 5 Zeichen pro String
-                                y = 5
-                            Case 1 '->  Unix: 6 Zeichen pro String
-                                y = 6
-                            Case 2 '-> Windows: 6 Zeichen pro String
-                                y = 6
+                            Case FORMAT_WEBOPTI '-> WebOpti: 5 Zeichen pro String
+                                y = LEN_SMALLINT_WEBOPTI
+                            Case FORMAT_LINUX '->  Unix: 6 Zeichen pro String
+                                y = LEN_SMALLINT_LINUX
+                            Case FORMAT_WINDOWS '-> Windows: 6 Zeichen pro String
+                                y = LEN_SMALLINT_WINDOWS
                         End Select
                     Case Else
                         y = rec.Fields("Len").Value

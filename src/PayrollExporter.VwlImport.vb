@@ -80,11 +80,11 @@ Partial Friend Class PayrollExporter
 		BreiteAnzahl = BreiteAnzahl - 1
 		'
 		'Zählen der Typ-Breite
-		If frmLohnEx1.ctlFormatWebOpti.Checked Then BreiteTyp = 0 'webOpti.PM
+		If frmLohnEx1.ctlFormatWebOpti.Checked Then BreiteTyp = FORMAT_WEBOPTI 'webOpti.PM
 		' The later checks win if several options are checked. With none checked, BreiteTyp stays
 		' 0.
-		If frmLohnEx1.ctlFomatWindows.Checked Then BreiteTyp = 2
-		If frmLohnEx1.ctlFormatUnix.Checked Then BreiteTyp = 1
+		If frmLohnEx1.ctlFomatWindows.Checked Then BreiteTyp = FORMAT_WINDOWS
+		If frmLohnEx1.ctlFormatUnix.Checked Then BreiteTyp = FORMAT_LINUX
 		'
 		'Oeffnen der IMP-Datei
 		intSchritt = 3
@@ -127,57 +127,57 @@ Partial Friend Class PayrollExporter
 			Select Case strTyp
 				Case "N" 'numerisch
 					Select Case BreiteTyp
-						Case 0
-							BreiteNum = 15
-						Case 1
-							BreiteNum = 30
-						Case 2
-							BreiteNum = 85
+						Case FORMAT_WEBOPTI
+							BreiteNum = LEN_DOUBLE_WEBOPTI
+						Case FORMAT_LINUX
+							BreiteNum = LEN_DOUBLE_LINUX
+						Case FORMAT_WINDOWS
+							BreiteNum = LEN_DOUBLE_WINDOWS
 					End Select
 				Case "B" 'Boolean
 					Select Case BreiteTyp
-						Case 0
-							BreiteNum = 1
-						Case 1
-							BreiteNum = 3
-						Case 2
-							BreiteNum = 1
+						Case FORMAT_WEBOPTI
+							BreiteNum = LEN_BIT_WEBOPTI
+						Case FORMAT_LINUX
+							BreiteNum = LEN_BIT_LINUX
+						Case FORMAT_WINDOWS
+							BreiteNum = LEN_BIT_WINDOWS
 					End Select
 				Case "D" 'Datum
 					Select Case BreiteTyp
-						Case 0
-							BreiteNum = 10
-						Case 1
-							BreiteNum = 10
-						Case 2
-							BreiteNum = 10
+						Case FORMAT_WEBOPTI
+							BreiteNum = LEN_DATE_WEBOPTI
+						Case FORMAT_LINUX
+							BreiteNum = LEN_DATE_LINUX
+						Case FORMAT_WINDOWS
+							BreiteNum = LEN_DATE_WINDOWS
 					End Select
 				Case "Y" 'Jahr
 					Select Case BreiteTyp
-						Case 0
-							BreiteNum = 3
-						Case 1
-							BreiteNum = 3
-						Case 2
-							BreiteNum = 5
+						Case FORMAT_WEBOPTI
+							BreiteNum = LEN_BYTE_WEBOPTI
+						Case FORMAT_LINUX
+							BreiteNum = LEN_BYTE_LINUX
+						Case FORMAT_WINDOWS
+							BreiteNum = LEN_BYTE_WINDOWS
 					End Select
 				Case "I" 'Zeit
 					Select Case BreiteTyp
-						Case 0
-							BreiteNum = 10
-						Case 1
-							BreiteNum = 11
-						Case 2
-							BreiteNum = 11
+						Case FORMAT_WEBOPTI
+							BreiteNum = LEN_INTEGER_WEBOPTI
+						Case FORMAT_LINUX
+							BreiteNum = LEN_INTEGER_LINUX
+						Case FORMAT_WINDOWS
+							BreiteNum = LEN_INTEGER_WINDOWS
 					End Select
 				Case "S" 'Schlüssel
 					Select Case BreiteTyp
-						Case 0
-							BreiteNum = 5
-						Case 1
-							BreiteNum = 6
-						Case 2
-							BreiteNum = 6
+						Case FORMAT_WEBOPTI
+							BreiteNum = LEN_SMALLINT_WEBOPTI
+						Case FORMAT_LINUX
+							BreiteNum = LEN_SMALLINT_LINUX
+						Case FORMAT_WINDOWS
+							BreiteNum = LEN_SMALLINT_WINDOWS
 					End Select
 				Case Else
 					BreiteNum = CShort(rs.Fields("Len").Value)
@@ -190,11 +190,11 @@ Partial Friend Class PayrollExporter
 		'
 		Select Case BreiteTyp 'Zeilenende berücksichtigen; wegen Zeilenende ( Chr(13)=1 )
 			' The line end adds one byte (LF) or two bytes (CR LF) to the row size.
-			Case 0 'webOpti.PM-Format
+			Case FORMAT_WEBOPTI 'webOpti.PM-Format
 				intRowSize = intRowSize + 1
-			Case 1 'Unix-Format
+			Case FORMAT_LINUX 'Unix-Format
 				intRowSize = intRowSize + 1
-			Case 2 'Windows-Format
+			Case FORMAT_WINDOWS 'Windows-Format
 				intRowSize = intRowSize + 2
 		End Select
 		'
@@ -250,57 +250,57 @@ Partial Friend Class PayrollExporter
 				Select Case strTyp
 					Case "N" 'numerisch
 						Select Case BreiteTyp
-							Case 0
-								BreiteNum = 15
-							Case 1
-								BreiteNum = 30
-							Case 2
-								BreiteNum = 85
+							Case FORMAT_WEBOPTI
+								BreiteNum = LEN_DOUBLE_WEBOPTI
+							Case FORMAT_LINUX
+								BreiteNum = LEN_DOUBLE_LINUX
+							Case FORMAT_WINDOWS
+								BreiteNum = LEN_DOUBLE_WINDOWS
 						End Select
 					Case "B" 'Boolean
 						Select Case BreiteTyp
-							Case 0
-								BreiteNum = 1
-							Case 1
-								BreiteNum = 3
-							Case 2
-								BreiteNum = 1
+							Case FORMAT_WEBOPTI
+								BreiteNum = LEN_BIT_WEBOPTI
+							Case FORMAT_LINUX
+								BreiteNum = LEN_BIT_LINUX
+							Case FORMAT_WINDOWS
+								BreiteNum = LEN_BIT_WINDOWS
 						End Select
 					Case "D" 'Datum
 						Select Case BreiteTyp
-							Case 0
-								BreiteNum = 10
-							Case 1
-								BreiteNum = 10
-							Case 2
-								BreiteNum = 10
+							Case FORMAT_WEBOPTI
+								BreiteNum = LEN_DATE_WEBOPTI
+							Case FORMAT_LINUX
+								BreiteNum = LEN_DATE_LINUX
+							Case FORMAT_WINDOWS
+								BreiteNum = LEN_DATE_WINDOWS
 						End Select
 					Case "Y" 'Jahr
 						Select Case BreiteTyp
-							Case 0
-								BreiteNum = 3
-							Case 1
-								BreiteNum = 3
-							Case 2
-								BreiteNum = 5
+							Case FORMAT_WEBOPTI
+								BreiteNum = LEN_BYTE_WEBOPTI
+							Case FORMAT_LINUX
+								BreiteNum = LEN_BYTE_LINUX
+							Case FORMAT_WINDOWS
+								BreiteNum = LEN_BYTE_WINDOWS
 						End Select
 					Case "I" 'Zeit
 						Select Case BreiteTyp
-							Case 0
-								BreiteNum = 10
-							Case 1
-								BreiteNum = 11
-							Case 2
-								BreiteNum = 11
+							Case FORMAT_WEBOPTI
+								BreiteNum = LEN_INTEGER_WEBOPTI
+							Case FORMAT_LINUX
+								BreiteNum = LEN_INTEGER_LINUX
+							Case FORMAT_WINDOWS
+								BreiteNum = LEN_INTEGER_WINDOWS
 						End Select
 					Case "S" 'Schlüssel
 						Select Case BreiteTyp
-							Case 0
-								BreiteNum = 5
-							Case 1
-								BreiteNum = 6
-							Case 2
-								BreiteNum = 6
+							Case FORMAT_WEBOPTI
+								BreiteNum = LEN_SMALLINT_WEBOPTI
+							Case FORMAT_LINUX
+								BreiteNum = LEN_SMALLINT_LINUX
+							Case FORMAT_WINDOWS
+								BreiteNum = LEN_SMALLINT_WINDOWS
 						End Select
 					Case Else
 						BreiteNum = CShort(rs.Fields("Len").Value)

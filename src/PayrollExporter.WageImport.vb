@@ -66,9 +66,9 @@ Partial Friend Class PayrollExporter
 		intMaxLoh = intMaxLoh - 1
 		
 		'Format des Import-files
-		If frmLohnEx1.ctlFormatWebOpti.Checked = True Then intFileFormat = 0
-		If frmLohnEx1.ctlFomatWindows.Checked = True Then intFileFormat = 2
-		If frmLohnEx1.ctlFormatUnix.Checked = True Then intFileFormat = 1
+		If frmLohnEx1.ctlFormatWebOpti.Checked = True Then intFileFormat = FORMAT_WEBOPTI
+		If frmLohnEx1.ctlFomatWindows.Checked = True Then intFileFormat = FORMAT_WINDOWS
+		If frmLohnEx1.ctlFormatUnix.Checked = True Then intFileFormat = FORMAT_LINUX
 		
 		'Zeilenlänge der Input-Datei bestimmen
 		ID = 3
@@ -108,57 +108,57 @@ Partial Friend Class PayrollExporter
 			Select Case strTyp
 				Case "N"
 					Select Case intFileFormat
-						Case 0
-							sngLen = 15
-						Case 1
-							sngLen = 30
-						Case 2
-							sngLen = 85
+						Case FORMAT_WEBOPTI
+							sngLen = LEN_DOUBLE_WEBOPTI
+						Case FORMAT_LINUX
+							sngLen = LEN_DOUBLE_LINUX
+						Case FORMAT_WINDOWS
+							sngLen = LEN_DOUBLE_WINDOWS
 					End Select
 				Case "B"
 					Select Case intFileFormat
-						Case 0
-							sngLen = 1
-						Case 1
-							sngLen = 3
-						Case 2
-							sngLen = 1
+						Case FORMAT_WEBOPTI
+							sngLen = LEN_BIT_WEBOPTI
+						Case FORMAT_LINUX
+							sngLen = LEN_BIT_LINUX
+						Case FORMAT_WINDOWS
+							sngLen = LEN_BIT_WINDOWS
 					End Select
 				Case "D"
 					Select Case intFileFormat
-						Case 0
-							sngLen = 10
-						Case 1
-							sngLen = 10
-						Case 2
-							sngLen = 10
+						Case FORMAT_WEBOPTI
+							sngLen = LEN_DATE_WEBOPTI
+						Case FORMAT_LINUX
+							sngLen = LEN_DATE_LINUX
+						Case FORMAT_WINDOWS
+							sngLen = LEN_DATE_WINDOWS
 					End Select
 				Case "Y"
 					Select Case intFileFormat
-						Case 0
-							sngLen = 3
-						Case 1
-							sngLen = 3
-						Case 2
-							sngLen = 5
+						Case FORMAT_WEBOPTI
+							sngLen = LEN_BYTE_WEBOPTI
+						Case FORMAT_LINUX
+							sngLen = LEN_BYTE_LINUX
+						Case FORMAT_WINDOWS
+							sngLen = LEN_BYTE_WINDOWS
 					End Select
 				Case "I"
 					Select Case intFileFormat
-						Case 0
-							sngLen = 10
-						Case 1
-							sngLen = 11
-						Case 2
-							sngLen = 11
+						Case FORMAT_WEBOPTI
+							sngLen = LEN_INTEGER_WEBOPTI
+						Case FORMAT_LINUX
+							sngLen = LEN_INTEGER_LINUX
+						Case FORMAT_WINDOWS
+							sngLen = LEN_INTEGER_WINDOWS
 					End Select
 				Case "S"
 					Select Case intFileFormat
-						Case 0
-							sngLen = 5
-						Case 1
-							sngLen = 6
-						Case 2
-							sngLen = 6
+						Case FORMAT_WEBOPTI
+							sngLen = LEN_SMALLINT_WEBOPTI
+						Case FORMAT_LINUX
+							sngLen = LEN_SMALLINT_LINUX
+						Case FORMAT_WINDOWS
+							sngLen = LEN_SMALLINT_WINDOWS
 					End Select
 				Case Else
 					sngLen = rst.Fields("Len").Value
@@ -172,11 +172,11 @@ Partial Friend Class PayrollExporter
 		' The terminator width must match the format codes used above, because the total is
 		' compared with the measured line length, which includes the terminator.
 		Select Case intFileFormat
-			Case 0
+			Case FORMAT_WEBOPTI
 				lngLohnLen = lngLohnLen + 1 'Eine Spalte für CR.
-			Case 1
+			Case FORMAT_LINUX
 				lngLohnLen = lngLohnLen + 1 'Eine Spalte für LF.
-			Case 2
+			Case FORMAT_WINDOWS
 				lngLohnLen = lngLohnLen + 2 'Zwei Spalten für CRLF.
 		End Select
 		
@@ -233,57 +233,57 @@ Partial Friend Class PayrollExporter
 				Select Case strTyp
 					Case "N"
 						Select Case intFileFormat
-							Case 0
-								sngLen = 15
-							Case 1
-								sngLen = 30
-							Case 2
-								sngLen = 85
+							Case FORMAT_WEBOPTI
+								sngLen = LEN_DOUBLE_WEBOPTI
+							Case FORMAT_LINUX
+								sngLen = LEN_DOUBLE_LINUX
+							Case FORMAT_WINDOWS
+								sngLen = LEN_DOUBLE_WINDOWS
 						End Select
 					Case "B"
 						Select Case intFileFormat
-							Case 0
-								sngLen = 1
-							Case 1
-								sngLen = 3
-							Case 2
-								sngLen = 1
+							Case FORMAT_WEBOPTI
+								sngLen = LEN_BIT_WEBOPTI
+							Case FORMAT_LINUX
+								sngLen = LEN_BIT_LINUX
+							Case FORMAT_WINDOWS
+								sngLen = LEN_BIT_WINDOWS
 						End Select
 					Case "D"
 						Select Case intFileFormat
-							Case 0
-								sngLen = 10
-							Case 1
-								sngLen = 10
-							Case 2
-								sngLen = 10
+							Case FORMAT_WEBOPTI
+								sngLen = LEN_DATE_WEBOPTI
+							Case FORMAT_LINUX
+								sngLen = LEN_DATE_LINUX
+							Case FORMAT_WINDOWS
+								sngLen = LEN_DATE_WINDOWS
 						End Select
 					Case "Y"
 						Select Case intFileFormat
-							Case 0
-								sngLen = 3
-							Case 1
-								sngLen = 3
-							Case 2
-								sngLen = 5
+							Case FORMAT_WEBOPTI
+								sngLen = LEN_BYTE_WEBOPTI
+							Case FORMAT_LINUX
+								sngLen = LEN_BYTE_LINUX
+							Case FORMAT_WINDOWS
+								sngLen = LEN_BYTE_WINDOWS
 						End Select
 					Case "I"
 						Select Case intFileFormat
-							Case 0
-								sngLen = 10
-							Case 1
-								sngLen = 11
-							Case 2
-								sngLen = 11
+							Case FORMAT_WEBOPTI
+								sngLen = LEN_INTEGER_WEBOPTI
+							Case FORMAT_LINUX
+								sngLen = LEN_INTEGER_LINUX
+							Case FORMAT_WINDOWS
+								sngLen = LEN_INTEGER_WINDOWS
 						End Select
 					Case "S"
 						Select Case intFileFormat
-							Case 0
-								sngLen = 5
-							Case 1
-								sngLen = 6
-							Case 2
-								sngLen = 6
+							Case FORMAT_WEBOPTI
+								sngLen = LEN_SMALLINT_WEBOPTI
+							Case FORMAT_LINUX
+								sngLen = LEN_SMALLINT_LINUX
+							Case FORMAT_WINDOWS
+								sngLen = LEN_SMALLINT_WINDOWS
 						End Select
 					Case Else
 						sngLen = rst.Fields("Len").Value

@@ -98,15 +98,15 @@ Partial Friend Class PayrollExporter
 
         ' Format festlegen. Evntl. über cbo Format oder über Options).
         If frmLohnEx1.ctlFormatWebOpti.Checked Then
-            shtFormat = 0
+            shtFormat = FORMAT_WEBOPTI
         End If
         ' The checks run in sequence, so Unix overrides Windows, and Windows overrides the first
         ' option. If nothing is checked, the format stays 0.
         If frmLohnEx1.ctlFomatWindows.Checked Then
-            shtFormat = 2
+            shtFormat = FORMAT_WINDOWS
         End If
         If frmLohnEx1.ctlFormatUnix.Checked Then
-            shtFormat = 1
+            shtFormat = FORMAT_LINUX
         End If
 
 
@@ -162,60 +162,60 @@ Partial Friend Class PayrollExporter
                 Case "N"
                     Select Case shtFormat
                         ' CSV-Format
-                        Case 0
-                            shtLen = 15
-                        Case 1
-                            shtLen = 30
-                        Case 2
-                            shtLen = 85
+                        Case FORMAT_WEBOPTI
+                            shtLen = LEN_DOUBLE_WEBOPTI
+                        Case FORMAT_LINUX
+                            shtLen = LEN_DOUBLE_LINUX
+                        Case FORMAT_WINDOWS
+                            shtLen = LEN_DOUBLE_WINDOWS
                     End Select
 
                 Case "B"
                     Select Case shtFormat
                         ' CSV-Format
-                        Case 0
-                            shtLen = 1
-                        Case 1
-                            shtLen = 3
-                        Case 2
-                            shtLen = 1
+                        Case FORMAT_WEBOPTI
+                            shtLen = LEN_BIT_WEBOPTI
+                        Case FORMAT_LINUX
+                            shtLen = LEN_BIT_LINUX
+                        Case FORMAT_WINDOWS
+                            shtLen = LEN_BIT_WINDOWS
                     End Select
 
                 Case "D"
                     ' Datum
                     Select Case shtFormat
                         ' CSV-Format
-                        Case 0
-                            shtLen = 10
-                        Case 1
+                        Case FORMAT_WEBOPTI
+                            shtLen = LEN_DATE_WEBOPTI
+                        Case FORMAT_LINUX
                             ' TT.MM.JJJJ
-                            shtLen = 10
-                        Case 2
+                            shtLen = LEN_DATE_LINUX
+                        Case FORMAT_WINDOWS
                             ' TTMMJJJJ
-                            shtLen = 10
+                            shtLen = LEN_DATE_WINDOWS
                     End Select
 
                 Case "Y"
                     Select Case shtFormat
                         ' CSV-Format
-                        Case 0
-                            shtLen = 3
-                        Case 1
-                            shtLen = 3
-                        Case 2
-                            shtLen = 5
+                        Case FORMAT_WEBOPTI
+                            shtLen = LEN_BYTE_WEBOPTI
+                        Case FORMAT_LINUX
+                            shtLen = LEN_BYTE_LINUX
+                        Case FORMAT_WINDOWS
+                            shtLen = LEN_BYTE_WINDOWS
                     End Select
 
                 Case "I"
                     ' Es wird etwas Platz
                     Select Case shtFormat
                         ' CSV-Format
-                        Case 0
-                            shtLen = 10
-                        Case 1
-                            shtLen = 11
-                        Case 2
-                            shtLen = 11
+                        Case FORMAT_WEBOPTI
+                            shtLen = LEN_INTEGER_WEBOPTI
+                        Case FORMAT_LINUX
+                            shtLen = LEN_INTEGER_LINUX
+                        Case FORMAT_WINDOWS
+                            shtLen = LEN_INTEGER_WINDOWS
                     End Select
 
                 Case "S"
@@ -224,13 +224,13 @@ Partial Friend Class PayrollExporter
                     ' Es wird etwas Platz
                     Select Case shtFormat
                         ' CSV-Format
-                        Case 0
-                            shtLen = 5
-                        Case 1
-                            shtLen = 6
-                        Case 2
+                        Case FORMAT_WEBOPTI
+                            shtLen = LEN_SMALLINT_WEBOPTI
+                        Case FORMAT_LINUX
+                            shtLen = LEN_SMALLINT_LINUX
+                        Case FORMAT_WINDOWS
                             ' Absicht, weil TT.MM= 5 + 1 = 6
-                            shtLen = 6
+                            shtLen = LEN_SMALLINT_WINDOWS
                     End Select
                 Case Else
                     shtLen = rs.Fields("Len").Value
@@ -246,11 +246,11 @@ Partial Friend Class PayrollExporter
 
         ' Zusätzliche Länge von Feldern stopfen
         Select Case shtFormat
-            Case 0
+            Case FORMAT_WEBOPTI
                 lngSummeLen = lngSummeLen + 1
-            Case 1
+            Case FORMAT_LINUX
                 lngSummeLen = lngSummeLen + 1
-            Case 2
+            Case FORMAT_WINDOWS
                 lngSummeLen = lngSummeLen + 2
         End Select
 
@@ -331,48 +331,48 @@ Partial Friend Class PayrollExporter
                     Case "N"
                         Select Case shtFormat
                             ' CSV-Format
-                            Case 0
-                                shtLen = 15
-                            Case 1
-                                shtLen = 30
-                            Case 2
-                                shtLen = 85
+                            Case FORMAT_WEBOPTI
+                                shtLen = LEN_DOUBLE_WEBOPTI
+                            Case FORMAT_LINUX
+                                shtLen = LEN_DOUBLE_LINUX
+                            Case FORMAT_WINDOWS
+                                shtLen = LEN_DOUBLE_WINDOWS
                         End Select
 
                     Case "B"
                         Select Case shtFormat
                             ' CSV-Format
-                            Case 0
-                                shtLen = 1
-                            Case 1
-                                shtLen = 3
-                            Case 2
-                                shtLen = 1
+                            Case FORMAT_WEBOPTI
+                                shtLen = LEN_BIT_WEBOPTI
+                            Case FORMAT_LINUX
+                                shtLen = LEN_BIT_LINUX
+                            Case FORMAT_WINDOWS
+                                shtLen = LEN_BIT_WINDOWS
                         End Select
 
                     Case "D"
                         ' Datum
                         Select Case shtFormat
                             ' CSV-Format
-                            Case 0
-                                shtLen = 10
-                            Case 1
+                            Case FORMAT_WEBOPTI
+                                shtLen = LEN_DATE_WEBOPTI
+                            Case FORMAT_LINUX
                                 ' TT.MM.JJJJ
-                                shtLen = 10
-                            Case 2
+                                shtLen = LEN_DATE_LINUX
+                            Case FORMAT_WINDOWS
                                 ' TTMMJJJJ
-                                shtLen = 10
+                                shtLen = LEN_DATE_WINDOWS
                         End Select
 
                     Case "Y"
                         Select Case shtFormat
                             ' CSV-Format
-                            Case 0
-                                shtLen = 3
-                            Case 1
-                                shtLen = 3
-                            Case 2
-                                shtLen = 5
+                            Case FORMAT_WEBOPTI
+                                shtLen = LEN_BYTE_WEBOPTI
+                            Case FORMAT_LINUX
+                                shtLen = LEN_BYTE_LINUX
+                            Case FORMAT_WINDOWS
+                                shtLen = LEN_BYTE_WINDOWS
                         End Select
 
                     Case "I"
@@ -380,12 +380,12 @@ Partial Friend Class PayrollExporter
                         ' ausgenützt
                         Select Case shtFormat
                             ' CSV-Format
-                            Case 0
-                                shtLen = 10
-                            Case 1
-                                shtLen = 11
-                            Case 2
-                                shtLen = 11
+                            Case FORMAT_WEBOPTI
+                                shtLen = LEN_INTEGER_WEBOPTI
+                            Case FORMAT_LINUX
+                                shtLen = LEN_INTEGER_LINUX
+                            Case FORMAT_WINDOWS
+                                shtLen = LEN_INTEGER_WINDOWS
                         End Select
 
                     Case "S"
@@ -394,13 +394,13 @@ Partial Friend Class PayrollExporter
                         ' Es wird etwas Platz
                         Select Case shtFormat
                             ' CSV-Format
-                            Case 0
-                                shtLen = 5
-                            Case 1
-                                shtLen = 6
-                            Case 2
+                            Case FORMAT_WEBOPTI
+                                shtLen = LEN_SMALLINT_WEBOPTI
+                            Case FORMAT_LINUX
+                                shtLen = LEN_SMALLINT_LINUX
+                            Case FORMAT_WINDOWS
                                 ' Absicht, weil TT.MM= 5 + 1 = 6
-                                shtLen = 6
+                                shtLen = LEN_SMALLINT_WINDOWS
                         End Select
                     Case Else
                         shtLen = rs.Fields("Len").Value

@@ -82,9 +82,9 @@ Partial Friend Class PayrollExporter
     intSchritt = 5
     ' Later checks win, so Unix overrides Windows, which overrides melvaTix. With none checked,
     ' the format stays 0.
-    If frmLohnEx1.ctlFormatWebOpti.Checked = True Then currStFormat = 0
-    If frmLohnEx1.ctlFomatWindows.Checked = True Then currStFormat = 2
-    If frmLohnEx1.ctlFormatUnix.Checked = True Then currStFormat = 1
+    If frmLohnEx1.ctlFormatWebOpti.Checked = True Then currStFormat = FORMAT_WEBOPTI
+    If frmLohnEx1.ctlFomatWindows.Checked = True Then currStFormat = FORMAT_WINDOWS
+    If frmLohnEx1.ctlFormatUnix.Checked = True Then currStFormat = FORMAT_LINUX
 
     'Linienlänge des Importfiles feststellen
     'Linienlänge muss der PMRowSize entsprechen
@@ -129,57 +129,57 @@ Partial Friend Class PayrollExporter
       Select Case strRecTyp
       Case "N"
         Select Case currStFormat
-        Case 0 'melvaTix
-          intFeldLänge = 15
-        Case 1 'Unix
-          intFeldLänge = 30
-        Case 2 'windows
-          intFeldLänge = 85
+        Case FORMAT_WEBOPTI 'melvaTix
+          intFeldLänge = LEN_DOUBLE_WEBOPTI
+        Case FORMAT_LINUX 'Unix
+          intFeldLänge = LEN_DOUBLE_LINUX
+        Case FORMAT_WINDOWS 'windows
+          intFeldLänge = LEN_DOUBLE_WINDOWS
         End Select
       Case "B"
         Select Case currStFormat
-        Case 0 'melvaTix
-          intFeldLänge = 1
-        Case 1 'Unix
-          intFeldLänge = 3
-        Case 2 'windows
-          intFeldLänge = 1
+        Case FORMAT_WEBOPTI 'melvaTix
+          intFeldLänge = LEN_BIT_WEBOPTI
+        Case FORMAT_LINUX 'Unix
+          intFeldLänge = LEN_BIT_LINUX
+        Case FORMAT_WINDOWS 'windows
+          intFeldLänge = LEN_BIT_WINDOWS
         End Select
       Case "D"
         Select Case currStFormat
-        Case 0 'melvaTix
-          intFeldLänge = 10
-        Case 1 'Unix
-          intFeldLänge = 10
-        Case 2 'windows
-          intFeldLänge = 10
+        Case FORMAT_WEBOPTI 'melvaTix
+          intFeldLänge = LEN_DATE_WEBOPTI
+        Case FORMAT_LINUX 'Unix
+          intFeldLänge = LEN_DATE_LINUX
+        Case FORMAT_WINDOWS 'windows
+          intFeldLänge = LEN_DATE_WINDOWS
         End Select
       Case "Y"
         Select Case currStFormat
-        Case 0 'melvaTix
-          intFeldLänge = 3
-        Case 1 'Unix
-          intFeldLänge = 3
-        Case 2 'windows
-          intFeldLänge = 5
+        Case FORMAT_WEBOPTI 'melvaTix
+          intFeldLänge = LEN_BYTE_WEBOPTI
+        Case FORMAT_LINUX 'Unix
+          intFeldLänge = LEN_BYTE_LINUX
+        Case FORMAT_WINDOWS 'windows
+          intFeldLänge = LEN_BYTE_WINDOWS
         End Select
       Case "I"
         Select Case currStFormat
-        Case 0 'melvaTix
-          intFeldLänge = 10
-        Case 1 'Unix
-          intFeldLänge = 11
-        Case 2 'windows
-          intFeldLänge = 11
+        Case FORMAT_WEBOPTI 'melvaTix
+          intFeldLänge = LEN_INTEGER_WEBOPTI
+        Case FORMAT_LINUX 'Unix
+          intFeldLänge = LEN_INTEGER_LINUX
+        Case FORMAT_WINDOWS 'windows
+          intFeldLänge = LEN_INTEGER_WINDOWS
         End Select
       Case "S"
         Select Case currStFormat
-        Case 0 'melvaTix
-          intFeldLänge = 5
-        Case 1 'Unix
-          intFeldLänge = 6
-        Case 2 'windows
-          intFeldLänge = 6
+        Case FORMAT_WEBOPTI 'melvaTix
+          intFeldLänge = LEN_SMALLINT_WEBOPTI
+        Case FORMAT_LINUX 'Unix
+          intFeldLänge = LEN_SMALLINT_LINUX
+        Case FORMAT_WINDOWS 'windows
+          intFeldLänge = LEN_SMALLINT_WINDOWS
         End Select
       Case Else
         intFeldLänge = adoRS1.Fields("Len").Value
@@ -192,11 +192,11 @@ Partial Friend Class PayrollExporter
     adoRS1.Close()
 
     Select Case currStFormat
-    Case 0 'melvaTix
+    Case FORMAT_WEBOPTI 'melvaTix
       lngImpLineLength = lngImpLineLength + 1 'Linefeed nach letzter Spalte
-    Case 1 'Unix
+    Case FORMAT_LINUX 'Unix
       lngImpLineLength = lngImpLineLength + 1 'Linefeed nach letzter Spalte
-    Case 2 'windows
+    Case FORMAT_WINDOWS 'windows
       lngImpLineLength = lngImpLineLength + 2 'Carriage Return und Linefeed nach letzter Spalte
     End Select
 
@@ -261,57 +261,57 @@ Partial Friend Class PayrollExporter
         Select Case strRecTyp
         Case "N"
           Select Case currStFormat
-          Case 0 'melvaTix
-            intFeldLänge = 15
-          Case 1 'Unix
-            intFeldLänge = 30
-          Case 2 'windows
-            intFeldLänge = 85
+          Case FORMAT_WEBOPTI 'melvaTix
+            intFeldLänge = LEN_DOUBLE_WEBOPTI
+          Case FORMAT_LINUX 'Unix
+            intFeldLänge = LEN_DOUBLE_LINUX
+          Case FORMAT_WINDOWS 'windows
+            intFeldLänge = LEN_DOUBLE_WINDOWS
           End Select
         Case "B"
           Select Case currStFormat
-          Case 0 'melvaTix
-            intFeldLänge = 1
-          Case 1 'Unix
-            intFeldLänge = 3
-          Case 2 'windows
-            intFeldLänge = 1
+          Case FORMAT_WEBOPTI 'melvaTix
+            intFeldLänge = LEN_BIT_WEBOPTI
+          Case FORMAT_LINUX 'Unix
+            intFeldLänge = LEN_BIT_LINUX
+          Case FORMAT_WINDOWS 'windows
+            intFeldLänge = LEN_BIT_WINDOWS
           End Select
         Case "D"
           Select Case currStFormat
-          Case 0 'melvaTix
-            intFeldLänge = 10
-          Case 1 'Unix
-            intFeldLänge = 10
-          Case 2 'windows
-            intFeldLänge = 10
+          Case FORMAT_WEBOPTI 'melvaTix
+            intFeldLänge = LEN_DATE_WEBOPTI
+          Case FORMAT_LINUX 'Unix
+            intFeldLänge = LEN_DATE_LINUX
+          Case FORMAT_WINDOWS 'windows
+            intFeldLänge = LEN_DATE_WINDOWS
           End Select
         Case "Y"
           Select Case currStFormat
-          Case 0 'melvaTix
-            intFeldLänge = 3
-          Case 1 'Unix
-            intFeldLänge = 3
-          Case 2 'windows
-            intFeldLänge = 5
+          Case FORMAT_WEBOPTI 'melvaTix
+            intFeldLänge = LEN_BYTE_WEBOPTI
+          Case FORMAT_LINUX 'Unix
+            intFeldLänge = LEN_BYTE_LINUX
+          Case FORMAT_WINDOWS 'windows
+            intFeldLänge = LEN_BYTE_WINDOWS
           End Select
         Case "I"
           Select Case currStFormat
-          Case 0 'melvaTix
-            intFeldLänge = 10
-          Case 1 'Unix
-            intFeldLänge = 11
-          Case 2 'windows
-            intFeldLänge = 11
+          Case FORMAT_WEBOPTI 'melvaTix
+            intFeldLänge = LEN_INTEGER_WEBOPTI
+          Case FORMAT_LINUX 'Unix
+            intFeldLänge = LEN_INTEGER_LINUX
+          Case FORMAT_WINDOWS 'windows
+            intFeldLänge = LEN_INTEGER_WINDOWS
           End Select
         Case "S"
           Select Case currStFormat
-          Case 0 'melvaTix
-            intFeldLänge = 5
-          Case 1 'Unix
-            intFeldLänge = 6
-          Case 2 'windows
-            intFeldLänge = 6
+          Case FORMAT_WEBOPTI 'melvaTix
+            intFeldLänge = LEN_SMALLINT_WEBOPTI
+          Case FORMAT_LINUX 'Unix
+            intFeldLänge = LEN_SMALLINT_LINUX
+          Case FORMAT_WINDOWS 'windows
+            intFeldLänge = LEN_SMALLINT_WINDOWS
           End Select
         Case Else
           intFeldLänge = adoRS1.Fields("Len").Value
