@@ -9,7 +9,7 @@ Module mdlFiBu
     Function fktFiBuImpProc(ByVal strImpFile As String)
         Dim lngImpRowSize As Integer
         Dim intFormat As Short
-        Dim conMDB As clsLohnExMDB
+        Dim conMDB As PayrollDatabase
         Dim rs As ADODB.Recordset
         Dim strSQL, strTyp As String
         Dim varImpWert As Object
@@ -21,13 +21,13 @@ Module mdlFiBu
         Dim strVerImp As String
         Dim lngImpFile As Integer
         Dim lngImpFileLen As Integer
-        Dim srtImpRowEnd As Integer
+        Dim lngAnzDatensaetze As Integer
         Dim intImpRowCount As Short
         Dim intImpPos As Short
         Dim strImpStep As String
         Dim strImpWert As Object
         Dim bolContinue As Boolean
-        Dim longTemp As Integer
+        Dim lngDatensatz As Integer
         Dim shortImpStep As Short
         Dim bytChar As Byte
 
@@ -35,7 +35,7 @@ Module mdlFiBu
         varImpWert = ""
         strZieltabelle = ""
 
-        conMDB = New clsLohnExMDB
+        conMDB = New PayrollDatabase
 
         rs = New ADODB.Recordset
         bolContinue = False
@@ -117,7 +117,7 @@ Module mdlFiBu
         strSQL = "SELECT * FROM tblJalleFenportFiBu WHERE VerRowSize=" & lngImpRowSize & ";"
         rs.Open(strSQL, conMDB.conMDB, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
         If rs.EOF = True Then
-            varOutput = MsgBox("Die Zeilenlänge " & lngImpRowSize & " ist nicht kompatibel zu diesem Dateiformat!", vbOKCancel + vbCritical, strVersion).ToString
+            varOutput = MsgBox("Die Zeilenlänge " & lngImpRowSize & " ist nicht kompatibel zu diesem Dateiformat!", vbOKCancel + vbCritical, strVersion)
             rs.Close()
             conMDB.ConClose()
             fktFiBuImpProc = ""
@@ -213,9 +213,9 @@ Module mdlFiBu
         ' seeking, while lngImpRowSize keeps selecting the layout rows.
         If lngImpRowSize <> lngImpPos Then
             varOutput = MsgBox("ACHTUNG: Die erwartete Zeilenlänge (" & lngImpPos & ") stimmt nicht mit der tatsächlichen Zeilenlänge (" & lngImpRowSize & ") überein!" & Chr(13) &
-                                    "BITTE ÜBERPRÜFEN SIE DAS DATEIFORMAT!", vbOKCancel + vbCritical, strVersion).ToString
+                                    "BITTE ÜBERPRÜFEN SIE DAS DATEIFORMAT!", vbOKCancel + vbCritical, strVersion)
 
-            If varOutput = MsgBoxResult.Cancel.ToString Then
+            If varOutput = MsgBoxResult.Cancel Then
                 conMDB.ConClose()
                 fktFiBuImpProc = ""
                 Exit Function
@@ -225,7 +225,7 @@ Module mdlFiBu
         'Anzahl Sätze bestimmen
         lngImpFileLen = FileLen(strImpFile)
         ' "/" divides as Double and the assignment to Integer rounds, so 1000 / 122 = 8.2 gives 8.
-        srtImpRowEnd = lngImpFileLen / lngImpPos
+        lngAnzDatensaetze = lngImpFileLen / lngImpPos
 
         'Datei öffnen
         shortImpStep = 11
@@ -233,7 +233,7 @@ Module mdlFiBu
         FileOpen(lngImpFile, strImpFile, OpenMode.Input)
 
         shortImpStep = 12
-        frmLohnEx1.ProgressBar1.Maximum = srtImpRowEnd
+        frmLohnEx1.ProgressBar1.Maximum = lngAnzDatensaetze
         frmLohnEx1.ProgressBar1.Value = 0
         frmLohnEx1.ProgressBar1.Visible = True
 
@@ -246,7 +246,7 @@ Module mdlFiBu
         ' VerRowSize layout.
         ReDim mdbRecord(intImpRowCount)
 
-        longTemp = CType(0, Integer)
+        lngDatensatz = 0
 
         'Hauptschleife (Ein Durchlauf = ein Datensatz- Lesen, Verarbeiten und Backup)
         Do Until EOF(lngImpFile) = True
@@ -254,14 +254,14 @@ Module mdlFiBu
             shortImpStep = 14
             ' Records are read by absolute 1-based position, so record n starts at byte n *
             ' lngImpPos + 1. With a stride of 122, the third record (n = 2) starts at byte 245.
-            Seek(lngImpFile, longTemp * lngImpPos + 1)
+            Seek(lngImpFile, lngDatensatz * lngImpPos + 1)
 
             'Datensatz einlesen
             shortImpStep = 15
             ' Reads the whole stride, including the terminator. The fields cover only the leading
             ' part, so the terminator bytes are never mapped. A last record without its
             ' terminator is read up to the end of the file.
-            strImpWert = InputString(lngImpFile, Math.Min(lngImpPos, FileLen(strImpFile) - longTemp * lngImpPos)).ToString
+            strImpWert = InputString(lngImpFile, Math.Min(lngImpPos, FileLen(strImpFile) - lngDatensatz * lngImpPos))
 
             'Initialisierung
             intImpLfdNr = 0
@@ -279,7 +279,6 @@ Module mdlFiBu
             bolContinue = False
             'Schleife pro Importelement
             Do
-                varOutput = ""
                 varOutput = rs.Fields("Type").Value
                 ' An empty Type, Zieltabelle or Contd ends the field loop for this record. Later
                 ' slots of mdbRecord keep the previous record's values, because the array is
@@ -355,7 +354,6 @@ Module mdlFiBu
                 End Select
 
                 shortImpStep = 25
-                varOutput = ""
                 varOutput = rs.Fields("Zieltabelle").Value
                 If varOutput & "" = "" Then
                     shortImpStep = 26
@@ -364,7 +362,6 @@ Module mdlFiBu
                 strZieltabelle = CStr(varOutput)
 
                 shortImpStep = 27
-                varOutput = ""
                 varOutput = rs.Fields("Contd").Value
                 If varOutput & "" = "" Then
                     shortImpStep = 28
@@ -373,14 +370,13 @@ Module mdlFiBu
 
                 strImpStep = CStr(varOutput)
                 shortImpStep = 29
-                varImpWert = Mid(strImpWert, intImpPos, intImpLen).ToString
-                varImpWert = Trim(Mid(strImpWert, intImpPos, intImpLen)).ToString
+                varImpWert = Trim(Mid(strImpWert, intImpPos, intImpLen))
 
                 shortImpStep = 31
                 mdbRecord(intImpLfdNr).strTable = strZieltabelle
                 mdbRecord(intImpLfdNr).strFeld = strImpStep
-                mdbRecord(intImpLfdNr).varWert = varImpWert.ToString
-                mdbRecord(intImpLfdNr).strTyp = CType(strTyp, Char())
+                mdbRecord(intImpLfdNr).varWert = varImpWert
+                mdbRecord(intImpLfdNr).strTyp = strTyp
 
                 shortImpStep = 32
                 intImpPos = intImpPos + intImpLen
@@ -394,7 +390,7 @@ Module mdlFiBu
             rs.Close()
 
             'Kopfdaten drucken
-            If longTemp = 0 Then
+            If lngDatensatz = 0 Then
                 frmLohnEx1.ctlMsg.Text = frmLohnEx1.ctlMsg.Text & strVerImp & Chr(13) & Chr(10) & Chr(13) & Chr(10)
                 System.Windows.Forms.Application.DoEvents()
             End If
@@ -415,21 +411,21 @@ Module mdlFiBu
 
             'Datensatz abschließen
             shortImpStep = 38
-            frmLohnEx1.ProgressBar1.Value = longTemp
+            frmLohnEx1.ProgressBar1.Value = lngDatensatz
             frmLohnEx1.ctlMsg.Text = frmLohnEx1.ctlMsg.Text & "OK" & Chr(13) & Chr(10)
             System.Windows.Forms.Application.DoEvents()
 
             shortImpStep = 39
-            If longTemp >= srtImpRowEnd Then
+            If lngDatensatz >= lngAnzDatensaetze Then
                 Exit Do
             End If
 
-            longTemp = longTemp + 1
+            lngDatensatz = lngDatensatz + 1
 
             shortImpStep = 40
-            ' Three exits end the loop: EOF, reaching srtImpRowEnd, or fewer bytes left than one
-            ' record without its terminator. Example: 366 bytes at stride 122 leave 244, then
-            ' 122, then 0, so three records are read and longTemp ends at 3.
+            ' Three exits end the loop: EOF, reaching lngAnzDatensaetze, or fewer bytes left than
+            ' one record without its terminator. Example: 366 bytes at stride 122 leave 244, then
+            ' 122, then 0, so three records are read and lngDatensatz ends at 3.
             lngImpFileLen = lngImpFileLen - lngImpPos
             If lngImpFileLen < lngImpPos - IIf(intFormat = 2, 2, 1) Then Exit Do
         Loop
@@ -443,7 +439,7 @@ Module mdlFiBu
         frmLohnEx1.ctlDatensätzeFiBu.Text = conMDB.FiBuCount
         frmLohnEx1.ctlFil.Text = conMDB.FiBuFil
         frmLohnEx1.ProgressBar1.Visible = False
-        frmLohnEx1.ctlMsg.Text = frmLohnEx1.ctlMsg.Text & longTemp & " Datensätze erfolgreich importiert."
+        frmLohnEx1.ctlMsg.Text = frmLohnEx1.ctlMsg.Text & lngDatensatz & " Datensätze erfolgreich importiert."
         frmLohnEx1.ctlStammOK.CheckState = System.Windows.Forms.CheckState.Checked
         shortImpStep = 43
         conMDB.ConClose()
@@ -455,7 +451,7 @@ Module mdlFiBu
 ErrorHandler:
         FileClose(lngImpFile)
         conMDB.ConClose()
-        varOutput = MsgBox("Ein Fehler ist aufgetreten." & Chr(13) & "Fehlerbeschreibung: " & Err.Description & Chr(13) & "Fehler-ID=" & shortImpStep, MsgBoxStyle.Exclamation, strVersion).ToString
+        varOutput = MsgBox("Ein Fehler ist aufgetreten." & Chr(13) & "Fehlerbeschreibung: " & Err.Description & Chr(13) & "Fehler-ID=" & shortImpStep, MsgBoxStyle.Exclamation, strVersion)
         fktFiBuImpProc = ""
 
     End Function
@@ -465,7 +461,7 @@ ErrorHandler:
     ''' </summary>
     Function fktStOutputFiBu(ByVal intVersion As Integer)
         Dim shortStep As Short
-        Dim conMDB As New clsLohnExMDB
+        Dim conMDB As New PayrollDatabase
         Dim objCommon As RegExp.Engine
         Dim objReg As Microsoft.Win32.RegistryKey
         Dim objOutput As Object
